@@ -201,7 +201,7 @@ Public Class UI4Validate
         MyBase.New()
         Me.CommonUI = New ValidateUI(Me)
         Me.NodeUI = CommonUI
-        m_NotificationSink = New VB6Comp.NotificationSinkClass
+        m_NotificationSink = New VB6Comp.NotificationSink
     End Sub
 
     Public Overrides Function OutputXml() As System.Xml.XmlElement

@@ -617,12 +617,12 @@ Public Class Hdoc
       Dim kd As KeyDef = GetKeyDef(sTypeName)
 
       ' Create a Key Value for searching for this object
-      Dim keys As VB6Comp.VB6Coll = New VB6Comp.VB6CollClass()
+      Dim keys As VB6Comp.VB6Coll = New VB6Comp.VB6Coll()
       ' The key collection gets exactly one entry at position 1, which matches using kd.Item(1)
       ' as the single key field elsewhere.
       keys.AddStrKeyInt(sKeyFieldValue, 1)
 
-      Dim keyVal As KeyValue = New KeyValueClass()
+      Dim keyVal As KeyValue = New KeyValue()
       keyVal.Init(kd, keys.GetColl())
 
       ' Test if the object exists 
@@ -806,7 +806,7 @@ Public Class Hdoc
                                     ByVal conditions() As HdocCondition) As ArrayList
 
       Dim ho As FindObj = New FindObjClass()
-      Dim hColl As VB6Comp.VB6Coll = New VB6Comp.VB6CollClass()
+      Dim hColl As VB6Comp.VB6Coll = New VB6Comp.VB6Coll()
 
       Dim dbr As DBTreeRun = m_HDBase.GetDBTreeRun()
       Dim dbd As DBTreeDef = dbr.GetDBTreeDef()
@@ -893,7 +893,7 @@ Public Class Hdoc
                                          ByVal sHierName As String) As ArrayList
 
       Dim ho As HObject ' HObject
-      Dim hosi As ObjSetIter = New ObjSetIterClass()
+      Dim hosi As ObjSetIter = New ObjSetIter()
       Dim foundObjects As New ArrayList()
 
       With foundObjects

@@ -15,7 +15,7 @@ namespace Torvirio.Lanmelix.XmlMerge
         /// </summary>
         /// <param name="args"></param>
         [STAThread]
-        static void Main(string[] args)
+        internal static void Main(string[] args)
         {
             // With no arguments, the usage text is still printed, then the window opens instead of
             // running a merge.

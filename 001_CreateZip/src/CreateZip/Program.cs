@@ -61,7 +61,7 @@ namespace CreateZip
                             {
                                 
                                 Console.WriteLine("{0} field(s)", fields.Length);
-                                Console.WriteLine(fields);
+                                Console.WriteLine(string.Join("\t", fields));
                                 zh.AddPartFileToZip(fields[0], fields[1], fields[2]);
                                 // Only a fourth field of exactly "1" deletes the source, and only
                                 // after its copy has been added.
@@ -81,7 +81,7 @@ namespace CreateZip
                 File.Delete(paramFile);
             }
             else
-                ZipFiles(args[0], zh, ".");
+                ZipFiles(args[0], zh, "");
             // Both branches leave an open package here; exit code 1 means an archive was written,
             // 0 means nothing was done.
             zh.CloseZipPackage();
@@ -89,7 +89,7 @@ namespace CreateZip
         }
 
         /// <summary>
-        /// Part names keep the folder layout below the root, e.g. sub\a.txt becomes ".\sub\a.txt"
+        /// Part names keep the folder layout below the root, e.g. sub\a.txt becomes "/sub/a.txt"
         /// before the part URI is formed.
         /// </summary>
         static void ZipFiles(string directory, ZipHandler zh, string destinationDirectory)
@@ -111,7 +111,7 @@ namespace CreateZip
                     //test whether this object is a file or directory
                     if ((fileSystemInfo.Attributes & FileAttributes.Directory) == FileAttributes.Directory)
                     {
-                        ZipFiles(fileSystemInfo.FullName, zh, destinationDirectory + "\\" + fileSystemInfo.Name);
+                        ZipFiles(fileSystemInfo.FullName, zh, destinationDirectory + "/" + fileSystemInfo.Name);
                     }
                     else
                     {

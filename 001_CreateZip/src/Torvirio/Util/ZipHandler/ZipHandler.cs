@@ -48,7 +48,7 @@ namespace Torvirio.Util.ZipHandler
         public void AddFileToZip(string fileToAdd, string directory)
         {
             CreateZipFile();
-            string uriString = directory + "\\" + Path.GetFileName(fileToAdd);
+            string uriString = directory + "/" + Path.GetFileName(fileToAdd);
             AddPartFileToZip(fileToAdd, uriString, string.Empty);
 
         }
