@@ -40,7 +40,7 @@ Public Class Tobis
     ''' so renaming a parameter changes the XML that is sent.
     ''' </summary>
     <System.Web.Services.Protocols.SoapDocumentMethodAttribute("http://Torvirio/TOBIS/SearchIDBlocks", RequestNamespace:="http://Torvirio/TOBIS", ResponseNamespace:="http://Torvirio/TOBIS", Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=System.Web.Services.Protocols.SoapParameterStyle.Wrapped)>  _
-    Public Function SearchIdBlocks(ByVal idBlocksQuery As XmlElement, ByVal objectClassId As Integer, ByVal domainId As Integer) As RequestResultWithXml
+    Public Function SearchIDBlocks(ByVal idBlocksQuery As XmlElement, ByVal objectClassId As Integer, ByVal domainId As Integer) As RequestResultWithXml
         ' The argument array is serialized by position, so its order must follow the parameter
         ' list: query element, then class id, then domain id.
         Dim results() As Object = Me.Invoke("SearchIDBlocks", New Object() {idBlocksQuery, objectClassId, domainId})
@@ -54,7 +54,7 @@ Public Class Tobis
     ''' Sends the same request without blocking. The callback, if given, runs when the reply
     ''' arrives, and asyncState comes back through the returned IAsyncResult.
     ''' </summary>
-    Public Function BeginSearchIdBlocks(ByVal idBlocksQuery As XmlElement, ByVal objectClassId As Integer, ByVal domainId As Integer, ByVal callback As System.AsyncCallback, ByVal asyncState As Object) As System.IAsyncResult
+    Public Function BeginSearchIDBlocks(ByVal idBlocksQuery As XmlElement, ByVal objectClassId As Integer, ByVal domainId As Integer, ByVal callback As System.AsyncCallback, ByVal asyncState As Object) As System.IAsyncResult
         Return Me.BeginInvoke("SearchIDBlocks", New Object() {idBlocksQuery, objectClassId, domainId}, callback, asyncState)
     End Function
     
@@ -62,7 +62,7 @@ Public Class Tobis
     ''' Takes the IAsyncResult returned by BeginSearchIdBlocks and blocks until the reply
     ''' arrives. A failure of the call is raised here, not in the Begin method.
     ''' </summary>
-    Public Function EndSearchIdBlocks(ByVal asyncResult As System.IAsyncResult) As RequestResultWithXml
+    Public Function EndSearchIDBlocks(ByVal asyncResult As System.IAsyncResult) As RequestResultWithXml
         Dim results() As Object = Me.EndInvoke(asyncResult)
         Return CType(results(0),RequestResultWithXml)
     End Function
@@ -71,7 +71,7 @@ Public Class Tobis
     ''' Sends two arrays in one request: the guid array first, then the domain id array.
     ''' </summary>
     <System.Web.Services.Protocols.SoapDocumentMethodAttribute("http://Torvirio/TOBIS/MassRetrieveIDBlocks", RequestNamespace:="http://Torvirio/TOBIS", ResponseNamespace:="http://Torvirio/TOBIS", Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=System.Web.Services.Protocols.SoapParameterStyle.Wrapped)>  _
-    Public Function MassRetrieveIdBlocks(ByVal guidArray() As String, ByVal domainIds() As Integer) As RequestResultWithXml
+    Public Function MassRetrieveIDBlocks(ByVal guidArray() As String, ByVal domainIds() As Integer) As RequestResultWithXml
         Dim results() As Object = Me.Invoke("MassRetrieveIDBlocks", New Object() {guidArray, domainIds})
         Return CType(results(0),RequestResultWithXml)
     End Function
@@ -80,7 +80,7 @@ Public Class Tobis
     ''' Begin methods carry no SOAP attribute, so their parameter names never reach the wire.
     ''' domainIdArray fills the same slot that domainIds fills in the blocking call.
     ''' </summary>
-    Public Function BeginMassRetrieveIdBlocks(ByVal guidArray() As String, ByVal domainIdArray() As Integer, ByVal callback As System.AsyncCallback, ByVal asyncState As Object) As System.IAsyncResult
+    Public Function BeginMassRetrieveIDBlocks(ByVal guidArray() As String, ByVal domainIdArray() As Integer, ByVal callback As System.AsyncCallback, ByVal asyncState As Object) As System.IAsyncResult
         Return Me.BeginInvoke("MassRetrieveIDBlocks", New Object() {guidArray, domainIdArray}, callback, asyncState)
     End Function
     
@@ -88,7 +88,7 @@ Public Class Tobis
     ''' Use only with the IAsyncResult from BeginMassRetrieveIdBlocks. The result type is the
     ''' same as the blocking call's.
     ''' </summary>
-    Public Function EndMassRetrieveIdBlocks(ByVal asyncResult As System.IAsyncResult) As RequestResultWithXml
+    Public Function EndMassRetrieveIDBlocks(ByVal asyncResult As System.IAsyncResult) As RequestResultWithXml
         Dim results() As Object = Me.EndInvoke(asyncResult)
         Return CType(results(0),RequestResultWithXml)
     End Function
@@ -98,16 +98,16 @@ Public Class Tobis
     ''' compiles but asks about a different class and domain.
     ''' </summary>
     <System.Web.Services.Protocols.SoapDocumentMethodAttribute("http://Torvirio/TOBIS/RetrieveIDBlockSpec", RequestNamespace:="http://Torvirio/TOBIS", ResponseNamespace:="http://Torvirio/TOBIS", Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=System.Web.Services.Protocols.SoapParameterStyle.Wrapped)>  _
-    Public Function RetrieveIdBlockSpec(ByVal objectClassId As Integer, ByVal domainId As Integer) As RequestResultWithXml
+    Public Function RetrieveIDBlockSpec(ByVal objectClassId As Integer, ByVal domainId As Integer) As RequestResultWithXml
         Dim results() As Object = Me.Invoke("RetrieveIDBlockSpec", New Object() {objectClassId, domainId})
         Return CType(results(0),RequestResultWithXml)
     End Function
     
-    Public Function BeginRetrieveIdBlockSpec(ByVal objectClassId As Integer, ByVal domainId As Integer, ByVal callback As System.AsyncCallback, ByVal asyncState As Object) As System.IAsyncResult
+    Public Function BeginRetrieveIDBlockSpec(ByVal objectClassId As Integer, ByVal domainId As Integer, ByVal callback As System.AsyncCallback, ByVal asyncState As Object) As System.IAsyncResult
         Return Me.BeginInvoke("RetrieveIDBlockSpec", New Object() {objectClassId, domainId}, callback, asyncState)
     End Function
     
-    Public Function EndRetrieveIdBlockSpec(ByVal asyncResult As System.IAsyncResult) As RequestResultWithXml
+    Public Function EndRetrieveIDBlockSpec(ByVal asyncResult As System.IAsyncResult) As RequestResultWithXml
         Dim results() As Object = Me.EndInvoke(asyncResult)
         Return CType(results(0),RequestResultWithXml)
     End Function
@@ -193,16 +193,16 @@ Public Class Tobis
     ''' below, old guid first, tells the service which one is which.
     ''' </summary>
     <System.Web.Services.Protocols.SoapDocumentMethodAttribute("http://Torvirio/TOBIS/ChangeGUID", RequestNamespace:="http://Torvirio/TOBIS", ResponseNamespace:="http://Torvirio/TOBIS", Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=System.Web.Services.Protocols.SoapParameterStyle.Wrapped)>  _
-    Public Function ChangeGuid(ByVal oldGuid As String, ByVal newGuid As String) As RequestResult
+    Public Function ChangeGUID(ByVal oldGuid As String, ByVal newGuid As String) As RequestResult
         Dim results() As Object = Me.Invoke("ChangeGUID", New Object() {oldGuid, newGuid})
         Return CType(results(0),RequestResult)
     End Function
     
-    Public Function BeginChangeGuid(ByVal oldGuid As String, ByVal newGuid As String, ByVal callback As System.AsyncCallback, ByVal asyncState As Object) As System.IAsyncResult
+    Public Function BeginChangeGUID(ByVal oldGuid As String, ByVal newGuid As String, ByVal callback As System.AsyncCallback, ByVal asyncState As Object) As System.IAsyncResult
         Return Me.BeginInvoke("ChangeGUID", New Object() {oldGuid, newGuid}, callback, asyncState)
     End Function
     
-    Public Function EndChangeGuid(ByVal asyncResult As System.IAsyncResult) As RequestResult
+    Public Function EndChangeGUID(ByVal asyncResult As System.IAsyncResult) As RequestResult
         Dim results() As Object = Me.EndInvoke(asyncResult)
         Return CType(results(0),RequestResult)
     End Function
@@ -304,16 +304,16 @@ Public Class Tobis
     ''' the guid first.
     ''' </summary>
     <System.Web.Services.Protocols.SoapDocumentMethodAttribute("http://Torvirio/TOBIS/ChangeGUIDOwner", RequestNamespace:="http://Torvirio/TOBIS", ResponseNamespace:="http://Torvirio/TOBIS", Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=System.Web.Services.Protocols.SoapParameterStyle.Wrapped)>  _
-    Public Function ChangeGuidOwner(ByVal userName As String, ByVal guid As String) As RequestResult
+    Public Function ChangeGUIDOwner(ByVal userName As String, ByVal guid As String) As RequestResult
         Dim results() As Object = Me.Invoke("ChangeGUIDOwner", New Object() {userName, guid})
         Return CType(results(0),RequestResult)
     End Function
     
-    Public Function BeginChangeGuidOwner(ByVal userName As String, ByVal guid As String, ByVal callback As System.AsyncCallback, ByVal asyncState As Object) As System.IAsyncResult
+    Public Function BeginChangeGUIDOwner(ByVal userName As String, ByVal guid As String, ByVal callback As System.AsyncCallback, ByVal asyncState As Object) As System.IAsyncResult
         Return Me.BeginInvoke("ChangeGUIDOwner", New Object() {userName, guid}, callback, asyncState)
     End Function
     
-    Public Function EndChangeGuidOwner(ByVal asyncResult As System.IAsyncResult) As RequestResult
+    Public Function EndChangeGUIDOwner(ByVal asyncResult As System.IAsyncResult) As RequestResult
         Dim results() As Object = Me.EndInvoke(asyncResult)
         Return CType(results(0),RequestResult)
     End Function
@@ -344,16 +344,16 @@ Public Class Tobis
     ''' value.
     ''' </summary>
     <System.Web.Services.Protocols.SoapDocumentMethodAttribute("http://Torvirio/TOBIS/RegisterObjectIDBlock", RequestNamespace:="http://Torvirio/TOBIS", ResponseNamespace:="http://Torvirio/TOBIS", Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=System.Web.Services.Protocols.SoapParameterStyle.Wrapped)>  _
-    Public Function RegisterObjectIdBlock(ByVal idBlockSpec As XmlElement, ByVal domainId As Integer, ByVal objectClassName As String, ByVal unique As Boolean) As RequestResultWithXml
+    Public Function RegisterObjectIDBlock(ByVal idBlockSpec As XmlElement, ByVal domainId As Integer, ByVal objectClassName As String, ByVal unique As Boolean) As RequestResultWithXml
         Dim results() As Object = Me.Invoke("RegisterObjectIDBlock", New Object() {idBlockSpec, domainId, objectClassName, unique})
         Return CType(results(0),RequestResultWithXml)
     End Function
     
-    Public Function BeginRegisterObjectIdBlock(ByVal idBlockSpec As XmlElement, ByVal domainId As Integer, ByVal objectClassName As String, ByVal unique As Boolean, ByVal callback As System.AsyncCallback, ByVal asyncState As Object) As System.IAsyncResult
+    Public Function BeginRegisterObjectIDBlock(ByVal idBlockSpec As XmlElement, ByVal domainId As Integer, ByVal objectClassName As String, ByVal unique As Boolean, ByVal callback As System.AsyncCallback, ByVal asyncState As Object) As System.IAsyncResult
         Return Me.BeginInvoke("RegisterObjectIDBlock", New Object() {idBlockSpec, domainId, objectClassName, unique}, callback, asyncState)
     End Function
     
-    Public Function EndRegisterObjectIdBlock(ByVal asyncResult As System.IAsyncResult) As RequestResultWithXml
+    Public Function EndRegisterObjectIDBlock(ByVal asyncResult As System.IAsyncResult) As RequestResultWithXml
         Dim results() As Object = Me.EndInvoke(asyncResult)
         Return CType(results(0),RequestResultWithXml)
     End Function
@@ -399,16 +399,16 @@ Public Class Tobis
     ''' Same as RegisterNewObject, plus a caller-chosen guid as the fourth value.
     ''' </summary>
     <System.Web.Services.Protocols.SoapDocumentMethodAttribute("http://Torvirio/TOBIS/RegisterNewObjectWithGUID", RequestNamespace:="http://Torvirio/TOBIS", ResponseNamespace:="http://Torvirio/TOBIS", Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=System.Web.Services.Protocols.SoapParameterStyle.Wrapped)>  _
-    Public Function RegisterNewObjectWithGuid(ByVal idBlock As XmlElement, ByVal objectClassId As Integer, ByVal domainId As Integer, ByVal guid As String) As RequestResultWithXml
+    Public Function RegisterNewObjectWithGUID(ByVal idBlock As XmlElement, ByVal objectClassId As Integer, ByVal domainId As Integer, ByVal guid As String) As RequestResultWithXml
         Dim results() As Object = Me.Invoke("RegisterNewObjectWithGUID", New Object() {idBlock, objectClassId, domainId, guid})
         Return CType(results(0),RequestResultWithXml)
     End Function
     
-    Public Function BeginRegisterNewObjectWithGuid(ByVal idBlock As XmlElement, ByVal objectClassId As Integer, ByVal domainId As Integer, ByVal guid As String, ByVal callback As System.AsyncCallback, ByVal asyncState As Object) As System.IAsyncResult
+    Public Function BeginRegisterNewObjectWithGUID(ByVal idBlock As XmlElement, ByVal objectClassId As Integer, ByVal domainId As Integer, ByVal guid As String, ByVal callback As System.AsyncCallback, ByVal asyncState As Object) As System.IAsyncResult
         Return Me.BeginInvoke("RegisterNewObjectWithGUID", New Object() {idBlock, objectClassId, domainId, guid}, callback, asyncState)
     End Function
     
-    Public Function EndRegisterNewObjectWithGuid(ByVal asyncResult As System.IAsyncResult) As RequestResultWithXml
+    Public Function EndRegisterNewObjectWithGUID(ByVal asyncResult As System.IAsyncResult) As RequestResultWithXml
         Dim results() As Object = Me.EndInvoke(asyncResult)
         Return CType(results(0),RequestResultWithXml)
     End Function
@@ -418,16 +418,16 @@ Public Class Tobis
     ''' in the same order as in RegisterNewObject.
     ''' </summary>
     <System.Web.Services.Protocols.SoapDocumentMethodAttribute("http://Torvirio/TOBIS/ChangeObjectIDBlock", RequestNamespace:="http://Torvirio/TOBIS", ResponseNamespace:="http://Torvirio/TOBIS", Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=System.Web.Services.Protocols.SoapParameterStyle.Wrapped)>  _
-    Public Function ChangeObjectIdBlock(ByVal newIdBlock As XmlElement, ByVal objectClassId As Integer, ByVal domainId As Integer, ByVal guid As String) As RequestResultWithXml
+    Public Function ChangeObjectIDBlock(ByVal newIdBlock As XmlElement, ByVal objectClassId As Integer, ByVal domainId As Integer, ByVal guid As String) As RequestResultWithXml
         Dim results() As Object = Me.Invoke("ChangeObjectIDBlock", New Object() {newIdBlock, objectClassId, domainId, guid})
         Return CType(results(0),RequestResultWithXml)
     End Function
     
-    Public Function BeginChangeObjectIdBlock(ByVal newIdBlock As XmlElement, ByVal objectClassId As Integer, ByVal domainId As Integer, ByVal guid As String, ByVal callback As System.AsyncCallback, ByVal asyncState As Object) As System.IAsyncResult
+    Public Function BeginChangeObjectIDBlock(ByVal newIdBlock As XmlElement, ByVal objectClassId As Integer, ByVal domainId As Integer, ByVal guid As String, ByVal callback As System.AsyncCallback, ByVal asyncState As Object) As System.IAsyncResult
         Return Me.BeginInvoke("ChangeObjectIDBlock", New Object() {newIdBlock, objectClassId, domainId, guid}, callback, asyncState)
     End Function
     
-    Public Function EndChangeObjectIdBlock(ByVal asyncResult As System.IAsyncResult) As RequestResultWithXml
+    Public Function EndChangeObjectIDBlock(ByVal asyncResult As System.IAsyncResult) As RequestResultWithXml
         Dim results() As Object = Me.EndInvoke(asyncResult)
         Return CType(results(0),RequestResultWithXml)
     End Function
@@ -437,16 +437,16 @@ Public Class Tobis
     ''' DeleteObject.
     ''' </summary>
     <System.Web.Services.Protocols.SoapDocumentMethodAttribute("http://Torvirio/TOBIS/DeleteObjectByIDBlock", RequestNamespace:="http://Torvirio/TOBIS", ResponseNamespace:="http://Torvirio/TOBIS", Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=System.Web.Services.Protocols.SoapParameterStyle.Wrapped)>  _
-    Public Function DeleteObjectByIdBlock(ByVal idBlock As XmlElement, ByVal objectClassId As Integer, ByVal domainId As Integer) As RequestResult
+    Public Function DeleteObjectByIDBlock(ByVal idBlock As XmlElement, ByVal objectClassId As Integer, ByVal domainId As Integer) As RequestResult
         Dim results() As Object = Me.Invoke("DeleteObjectByIDBlock", New Object() {idBlock, objectClassId, domainId})
         Return CType(results(0),RequestResult)
     End Function
     
-    Public Function BeginDeleteObjectByIdBlock(ByVal idBlock As XmlElement, ByVal objectClassId As Integer, ByVal domainId As Integer, ByVal callback As System.AsyncCallback, ByVal asyncState As Object) As System.IAsyncResult
+    Public Function BeginDeleteObjectByIDBlock(ByVal idBlock As XmlElement, ByVal objectClassId As Integer, ByVal domainId As Integer, ByVal callback As System.AsyncCallback, ByVal asyncState As Object) As System.IAsyncResult
         Return Me.BeginInvoke("DeleteObjectByIDBlock", New Object() {idBlock, objectClassId, domainId}, callback, asyncState)
     End Function
     
-    Public Function EndDeleteObjectByIdBlock(ByVal asyncResult As System.IAsyncResult) As RequestResult
+    Public Function EndDeleteObjectByIDBlock(ByVal asyncResult As System.IAsyncResult) As RequestResult
         Dim results() As Object = Me.EndInvoke(asyncResult)
         Return CType(results(0),RequestResult)
     End Function
@@ -514,16 +514,16 @@ Public Class Tobis
     ''' Takes only the guid. No domain id is sent.
     ''' </summary>
     <System.Web.Services.Protocols.SoapDocumentMethodAttribute("http://Torvirio/TOBIS/GetGUIDOwner", RequestNamespace:="http://Torvirio/TOBIS", ResponseNamespace:="http://Torvirio/TOBIS", Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=System.Web.Services.Protocols.SoapParameterStyle.Wrapped)>  _
-    Public Function GetGuidOwner(ByVal guid As String) As RequestResultWithXml
+    Public Function GetGUIDOwner(ByVal guid As String) As RequestResultWithXml
         Dim results() As Object = Me.Invoke("GetGUIDOwner", New Object() {guid})
         Return CType(results(0),RequestResultWithXml)
     End Function
     
-    Public Function BeginGetGuidOwner(ByVal guid As String, ByVal callback As System.AsyncCallback, ByVal asyncState As Object) As System.IAsyncResult
+    Public Function BeginGetGUIDOwner(ByVal guid As String, ByVal callback As System.AsyncCallback, ByVal asyncState As Object) As System.IAsyncResult
         Return Me.BeginInvoke("GetGUIDOwner", New Object() {guid}, callback, asyncState)
     End Function
     
-    Public Function EndGetGuidOwner(ByVal asyncResult As System.IAsyncResult) As RequestResultWithXml
+    Public Function EndGetGUIDOwner(ByVal asyncResult As System.IAsyncResult) As RequestResultWithXml
         Dim results() As Object = Me.EndInvoke(asyncResult)
         Return CType(results(0),RequestResultWithXml)
     End Function
@@ -586,16 +586,16 @@ Public Class Tobis
     ''' Same argument layout as RegisterNewObjectWithGuid: id block, class id, domain id, guid.
     ''' </summary>
     <System.Web.Services.Protocols.SoapDocumentMethodAttribute("http://Torvirio/TOBIS/RegisterObjectAliasToGUID", RequestNamespace:="http://Torvirio/TOBIS", ResponseNamespace:="http://Torvirio/TOBIS", Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=System.Web.Services.Protocols.SoapParameterStyle.Wrapped)>  _
-    Public Function RegisterObjectAliasToGuid(ByVal idBlock As XmlElement, ByVal objectClassId As Integer, ByVal domainId As Integer, ByVal guid As String) As RequestResultWithXml
+    Public Function RegisterObjectAliasToGUID(ByVal idBlock As XmlElement, ByVal objectClassId As Integer, ByVal domainId As Integer, ByVal guid As String) As RequestResultWithXml
         Dim results() As Object = Me.Invoke("RegisterObjectAliasToGUID", New Object() {idBlock, objectClassId, domainId, guid})
         Return CType(results(0),RequestResultWithXml)
     End Function
     
-    Public Function BeginRegisterObjectAliasToGuid(ByVal idBlock As XmlElement, ByVal objectClassId As Integer, ByVal domainId As Integer, ByVal guid As String, ByVal callback As System.AsyncCallback, ByVal asyncState As Object) As System.IAsyncResult
+    Public Function BeginRegisterObjectAliasToGUID(ByVal idBlock As XmlElement, ByVal objectClassId As Integer, ByVal domainId As Integer, ByVal guid As String, ByVal callback As System.AsyncCallback, ByVal asyncState As Object) As System.IAsyncResult
         Return Me.BeginInvoke("RegisterObjectAliasToGUID", New Object() {idBlock, objectClassId, domainId, guid}, callback, asyncState)
     End Function
     
-    Public Function EndRegisterObjectAliasToGuid(ByVal asyncResult As System.IAsyncResult) As RequestResultWithXml
+    Public Function EndRegisterObjectAliasToGUID(ByVal asyncResult As System.IAsyncResult) As RequestResultWithXml
         Dim results() As Object = Me.EndInvoke(asyncResult)
         Return CType(results(0),RequestResultWithXml)
     End Function
@@ -626,16 +626,16 @@ Public Class Tobis
     ''' Same argument layout as DeleteObjectByIdBlock, but returns RequestResultWithXml.
     ''' </summary>
     <System.Web.Services.Protocols.SoapDocumentMethodAttribute("http://Torvirio/TOBIS/RetrieveGUID", RequestNamespace:="http://Torvirio/TOBIS", ResponseNamespace:="http://Torvirio/TOBIS", Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=System.Web.Services.Protocols.SoapParameterStyle.Wrapped)>  _
-    Public Function RetrieveGuid(ByVal idBlock As XmlElement, ByVal objectClassId As Integer, ByVal domainId As Integer) As RequestResultWithXml
+    Public Function RetrieveGUID(ByVal idBlock As XmlElement, ByVal objectClassId As Integer, ByVal domainId As Integer) As RequestResultWithXml
         Dim results() As Object = Me.Invoke("RetrieveGUID", New Object() {idBlock, objectClassId, domainId})
         Return CType(results(0),RequestResultWithXml)
     End Function
     
-    Public Function BeginRetrieveGuid(ByVal idBlock As XmlElement, ByVal objectClassId As Integer, ByVal domainId As Integer, ByVal callback As System.AsyncCallback, ByVal asyncState As Object) As System.IAsyncResult
+    Public Function BeginRetrieveGUID(ByVal idBlock As XmlElement, ByVal objectClassId As Integer, ByVal domainId As Integer, ByVal callback As System.AsyncCallback, ByVal asyncState As Object) As System.IAsyncResult
         Return Me.BeginInvoke("RetrieveGUID", New Object() {idBlock, objectClassId, domainId}, callback, asyncState)
     End Function
     
-    Public Function EndRetrieveGuid(ByVal asyncResult As System.IAsyncResult) As RequestResultWithXml
+    Public Function EndRetrieveGUID(ByVal asyncResult As System.IAsyncResult) As RequestResultWithXml
         Dim results() As Object = Me.EndInvoke(asyncResult)
         Return CType(results(0),RequestResultWithXml)
     End Function
@@ -645,17 +645,17 @@ Public Class Tobis
     ''' does not compare their lengths before sending.
     ''' </summary>
     <System.Web.Services.Protocols.SoapDocumentMethodAttribute("http://Torvirio/TOBIS/MassRetrieveGUIDs", RequestNamespace:="http://Torvirio/TOBIS", ResponseNamespace:="http://Torvirio/TOBIS", Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=System.Web.Services.Protocols.SoapParameterStyle.Wrapped)>  _
-    Public Function MassRetrieveGuids(ByVal idBlocks() As XmlElement, ByVal objectClassIds() As Integer, ByVal domainIds() As Integer) As RequestResultWithXml
+    Public Function MassRetrieveGUIDs(ByVal idBlocks() As XmlElement, ByVal objectClassIds() As Integer, ByVal domainIds() As Integer) As RequestResultWithXml
         ' The three arrays go as separate elements, in the order of the parameter list.
         Dim results() As Object = Me.Invoke("MassRetrieveGUIDs", New Object() {idBlocks, objectClassIds, domainIds})
         Return CType(results(0),RequestResultWithXml)
     End Function
     
-    Public Function BeginMassRetrieveGuids(ByVal idBlocks() As XmlElement, ByVal objectClassIds() As Integer, ByVal domainIds() As Integer, ByVal callback As System.AsyncCallback, ByVal asyncState As Object) As System.IAsyncResult
+    Public Function BeginMassRetrieveGUIDs(ByVal idBlocks() As XmlElement, ByVal objectClassIds() As Integer, ByVal domainIds() As Integer, ByVal callback As System.AsyncCallback, ByVal asyncState As Object) As System.IAsyncResult
         Return Me.BeginInvoke("MassRetrieveGUIDs", New Object() {idBlocks, objectClassIds, domainIds}, callback, asyncState)
     End Function
     
-    Public Function EndMassRetrieveGuids(ByVal asyncResult As System.IAsyncResult) As RequestResultWithXml
+    Public Function EndMassRetrieveGUIDs(ByVal asyncResult As System.IAsyncResult) As RequestResultWithXml
         Dim results() As Object = Me.EndInvoke(asyncResult)
         Return CType(results(0),RequestResultWithXml)
     End Function
@@ -682,16 +682,16 @@ Public Class Tobis
     ''' Guid first, then domain id, the same order as DeleteObject.
     ''' </summary>
     <System.Web.Services.Protocols.SoapDocumentMethodAttribute("http://Torvirio/TOBIS/RetrieveIDBlock", RequestNamespace:="http://Torvirio/TOBIS", ResponseNamespace:="http://Torvirio/TOBIS", Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=System.Web.Services.Protocols.SoapParameterStyle.Wrapped)>  _
-    Public Function RetrieveIdBlock(ByVal guid As String, ByVal domainId As Integer) As RequestResultWithXml
+    Public Function RetrieveIDBlock(ByVal guid As String, ByVal domainId As Integer) As RequestResultWithXml
         Dim results() As Object = Me.Invoke("RetrieveIDBlock", New Object() {guid, domainId})
         Return CType(results(0),RequestResultWithXml)
     End Function
     
-    Public Function BeginRetrieveIdBlock(ByVal guid As String, ByVal domainId As Integer, ByVal callback As System.AsyncCallback, ByVal asyncState As Object) As System.IAsyncResult
+    Public Function BeginRetrieveIDBlock(ByVal guid As String, ByVal domainId As Integer, ByVal callback As System.AsyncCallback, ByVal asyncState As Object) As System.IAsyncResult
         Return Me.BeginInvoke("RetrieveIDBlock", New Object() {guid, domainId}, callback, asyncState)
     End Function
     
-    Public Function EndRetrieveIdBlock(ByVal asyncResult As System.IAsyncResult) As RequestResultWithXml
+    Public Function EndRetrieveIDBlock(ByVal asyncResult As System.IAsyncResult) As RequestResultWithXml
         Dim results() As Object = Me.EndInvoke(asyncResult)
         Return CType(results(0),RequestResultWithXml)
     End Function
@@ -701,16 +701,16 @@ Public Class Tobis
     ''' calls. Both are Integers, so a swap compiles silently.
     ''' </summary>
     <System.Web.Services.Protocols.SoapDocumentMethodAttribute("http://Torvirio/TOBIS/RetrieveAllIDBlocksFromDomain", RequestNamespace:="http://Torvirio/TOBIS", ResponseNamespace:="http://Torvirio/TOBIS", Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=System.Web.Services.Protocols.SoapParameterStyle.Wrapped)>  _
-    Public Function RetrieveAllIdBlocksFromDomain(ByVal domainId As Integer, ByVal objectClassId As Integer) As RequestResultWithXml
+    Public Function RetrieveAllIDBlocksFromDomain(ByVal domainId As Integer, ByVal objectClassId As Integer) As RequestResultWithXml
         Dim results() As Object = Me.Invoke("RetrieveAllIDBlocksFromDomain", New Object() {domainId, objectClassId})
         Return CType(results(0),RequestResultWithXml)
     End Function
     
-    Public Function BeginRetrieveAllIdBlocksFromDomain(ByVal domainId As Integer, ByVal objectClassId As Integer, ByVal callback As System.AsyncCallback, ByVal asyncState As Object) As System.IAsyncResult
+    Public Function BeginRetrieveAllIDBlocksFromDomain(ByVal domainId As Integer, ByVal objectClassId As Integer, ByVal callback As System.AsyncCallback, ByVal asyncState As Object) As System.IAsyncResult
         Return Me.BeginInvoke("RetrieveAllIDBlocksFromDomain", New Object() {domainId, objectClassId}, callback, asyncState)
     End Function
     
-    Public Function EndRetrieveAllIdBlocksFromDomain(ByVal asyncResult As System.IAsyncResult) As RequestResultWithXml
+    Public Function EndRetrieveAllIDBlocksFromDomain(ByVal asyncResult As System.IAsyncResult) As RequestResultWithXml
         Dim results() As Object = Me.EndInvoke(asyncResult)
         Return CType(results(0),RequestResultWithXml)
     End Function
@@ -775,16 +775,16 @@ Public Class Tobis
     ''' does not appear in that header.
     ''' </summary>
     <System.Web.Services.Protocols.SoapDocumentMethodAttribute("http://Torvirio/TOBIS/WipeOutPassword", RequestNamespace:="http://Torvirio/TOBIS", ResponseNamespace:="http://Torvirio/TOBIS", Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=System.Web.Services.Protocols.SoapParameterStyle.Wrapped)>  _
-    Public Function WipeoutPassword(ByVal userName As String) As RequestResult
+    Public Function WipeOutPassword(ByVal userName As String) As RequestResult
         Dim results() As Object = Me.Invoke("WipeOutPassword", New Object() {userName})
         Return CType(results(0),RequestResult)
     End Function
     
-    Public Function BeginWipeoutPassword(ByVal userName As String, ByVal callback As System.AsyncCallback, ByVal asyncState As Object) As System.IAsyncResult
+    Public Function BeginWipeOutPassword(ByVal userName As String, ByVal callback As System.AsyncCallback, ByVal asyncState As Object) As System.IAsyncResult
         Return Me.BeginInvoke("WipeOutPassword", New Object() {userName}, callback, asyncState)
     End Function
     
-    Public Function EndWipeoutPassword(ByVal asyncResult As System.IAsyncResult) As RequestResult
+    Public Function EndWipeOutPassword(ByVal asyncResult As System.IAsyncResult) As RequestResult
         Dim results() As Object = Me.EndInvoke(asyncResult)
         Return CType(results(0),RequestResult)
     End Function
