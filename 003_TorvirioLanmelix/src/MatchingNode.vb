@@ -128,7 +128,7 @@ Partial Public Class MatchingNode
         Dim credentials As LanmelixCredentials
         Dim sMsg As String = ""
         ' With the Error message type a missing section throws, so xeDB is never Nothing here.
-        Dim xeDB As XmlElement = GetSecFromConfig(xmlConfig, "HDocDB", ILogWriter.MessageType.[Error])
+        Dim xeDB As XmlElement = GetSecFromConfig(xmlConfig, "HDocDB", ILogWriter.MessageType.ErrorMessage)
 
         m_sIniFileName = xeDB.GetAttribute("IniFile")
         If m_sIniFileName.Length = 0 Then
@@ -331,7 +331,7 @@ Partial Public Class MatchingNode
         End If
 
         sMsg = String.Format(CultureInfo.CurrentCulture, "There is no section '{0}' in config file.", sSecName)
-        If ErrType = ILogWriter.MessageType.[Error] Then
+        If ErrType = ILogWriter.MessageType.ErrorMessage Then
             Throw New ArgumentException(sMsg)
         End If
 
@@ -913,11 +913,11 @@ Partial Public Class MatchingNode
             Case 1
                 hoFound = CType(alFound(0), HObject)
                 sMsg = "Object matched by fields other than GUID."
-                LogHObject(ILogWriter.MessageType.Information, MessageId.MatchByFields, sMsg, xmlInputHobject)
+                LogHObject(ILogWriter.MessageType.InfoMessage, MessageId.MatchByFields, sMsg, xmlInputHobject)
             Case Else
                 hoFound = CallForEventForMatchedObjects(alFound, className, xmlInputHobject, idFieldName, alMatch)
                 sMsg = "Matching by fields other than GUID return more than one object."
-                LogHObject(ILogWriter.MessageType.Warning, MessageId.MatchByFields, sMsg, xmlInputHobject)
+                LogHObject(ILogWriter.MessageType.WarningMessage, MessageId.MatchByFields, sMsg, xmlInputHobject)
         End Select
 
         Return hoFound
@@ -1352,7 +1352,7 @@ Partial Public Class MatchingNode
             ' so the caller logs no move.
             Misc.RemoveHobject(xeInputHObj, InputClassInfos)
             sMsg = "Object (and all its children) was skipped."
-            LogHObject(ILogWriter.MessageType.Information, MessageId.ObjectSkipped, sMsg, xeInputHObj)
+            LogHObject(ILogWriter.MessageType.InfoMessage, MessageId.ObjectSkipped, sMsg, xeInputHObj)
             Return False
         End Try
         Return True
@@ -1380,7 +1380,7 @@ Partial Public Class MatchingNode
     ''' </summary>
     Private Sub HandleErrBadParent(xeInputHObj As XmlElement, sMsg As String, sGUID As String, ByRef hoHDocFound As HObject)
         Dim sActionList As Hashtable = New Hashtable
-        LogHObject(ILogWriter.MessageType.[Error], MessageId.BadParent, String.Format(CultureInfo.CurrentCulture, sMsg, sGUID), xeInputHObj)
+        LogHObject(ILogWriter.MessageType.ErrorMessage, MessageId.BadParent, String.Format(CultureInfo.CurrentCulture, sMsg, sGUID), xeInputHObj)
         sActionList.Add(ActionDispatcher.Action.Abort, "Abort")
         sActionList.Add(ActionDispatcher.Action.Skip, "Skip")
         sActionList.Add(ActionDispatcher.Action.ReparentInDB, "Reparent object in DB")
@@ -1394,12 +1394,12 @@ Partial Public Class MatchingNode
             Case ActionDispatcher.Action.Skip
                 Misc.RemoveHobject(xeInputHObj, InputClassInfos)
                 Dim s As String = "Object (and all its children) was skipped."
-                LogHObject(ILogWriter.MessageType.Information, MessageId.ObjectSkipped, s, xeInputHObj)
+                LogHObject(ILogWriter.MessageType.InfoMessage, MessageId.ObjectSkipped, s, xeInputHObj)
                 Exit Sub
             Case ActionDispatcher.Action.ReparentInDB
                 If MoveObjectInDBToDifferentParent(xeInputHObj, hoHDocFound) Then 'here we have deficiency for multiparent
                     Dim s As String = "Object found in DB with ID '{0}' will be moved to proper parent."
-                    LogHObject(ILogWriter.MessageType.Information, MessageId.BadParent, String.Format(CultureInfo.CurrentCulture, s, hoHDocFound.GetDBObject.GetKeyVal.GetRow.Item(1)), xeInputHObj)
+                    LogHObject(ILogWriter.MessageType.InfoMessage, MessageId.BadParent, String.Format(CultureInfo.CurrentCulture, s, hoHDocFound.GetDBObject.GetKeyVal.GetRow.Item(1)), xeInputHObj)
                 End If
             Case Else
                 ThrowException(String.Format(CultureInfo.CurrentCulture, "Supplied action not valid for '{0}' event.", EventId.BadParent.ToString))
@@ -1425,7 +1425,7 @@ Partial Public Class MatchingNode
     ''' </summary>
     Private Sub HandleErrBySkipOnly(xeInputHObj As XmlElement, mi As MessageId, sMsg As String, ev As EventId)
         Dim sActionList As Hashtable = New Hashtable
-        LogHObject(ILogWriter.MessageType.[Error], mi, sMsg, xeInputHObj)
+        LogHObject(ILogWriter.MessageType.ErrorMessage, mi, sMsg, xeInputHObj)
         sActionList.Add(ActionDispatcher.Action.Abort, "Abort")
         sActionList.Add(ActionDispatcher.Action.Skip, "Skip")
 
@@ -1438,7 +1438,7 @@ Partial Public Class MatchingNode
             Case ActionDispatcher.Action.Skip
                 Misc.RemoveHobject(xeInputHObj, InputClassInfos)
                 Dim s As String = "Object (and all its children) was skipped."
-                LogHObject(ILogWriter.MessageType.Information, MessageId.ObjectSkipped, s, xeInputHObj)
+                LogHObject(ILogWriter.MessageType.InfoMessage, MessageId.ObjectSkipped, s, xeInputHObj)
                 Exit Sub
             Case Else
                 ThrowException(String.Format(CultureInfo.CurrentCulture, "Supplied action not valid for '{0}' event.", ev.ToString))
@@ -1452,7 +1452,7 @@ Partial Public Class MatchingNode
     Private Sub HandleErrKey(xeInputHObj As XmlElement, cHDocKeys As Microsoft.VisualBasic.Collection)
         Dim sActionList As Hashtable = New Hashtable
         Dim s As String = String.Format(CultureInfo.CurrentCulture, "ID block in XML does not match one in HDoc DB.")
-        LogHObject(ILogWriter.MessageType.[Error], MessageId.WrongKey, s, xeInputHObj)
+        LogHObject(ILogWriter.MessageType.ErrorMessage, MessageId.WrongKey, s, xeInputHObj)
         sActionList.Add(ActionDispatcher.Action.Abort, "Abort")
         sActionList.Add(ActionDispatcher.Action.Skip, "Skip")
         sActionList.Add(ActionDispatcher.Action.FixKeyInTobis, "Fix in TOBIS")
@@ -1466,7 +1466,7 @@ Partial Public Class MatchingNode
             Case ActionDispatcher.Action.Skip
                 Misc.RemoveHobject(xeInputHObj, InputClassInfos)
                 s = "Object (and all its children) was skipped."
-                LogHObject(ILogWriter.MessageType.Information, MessageId.ObjectSkipped, s, xeInputHObj)
+                LogHObject(ILogWriter.MessageType.InfoMessage, MessageId.ObjectSkipped, s, xeInputHObj)
                 Exit Sub
             Case ActionDispatcher.Action.FixKeyInTobis
                 FixIdBlockInTobis(xeInputHObj, cHDocKeys)
@@ -1481,7 +1481,7 @@ Partial Public Class MatchingNode
     ''' </summary>
     Private Sub HandleObjectAlreadyMatched(xeInputHObj As XmlElement, sMsg As String)
         Dim sActionList As Hashtable = New Hashtable
-        LogHObject(ILogWriter.MessageType.Warning, MessageId.ObjectAlreadyMatched, sMsg, xeInputHObj)
+        LogHObject(ILogWriter.MessageType.WarningMessage, MessageId.ObjectAlreadyMatched, sMsg, xeInputHObj)
         sActionList.Add(ActionDispatcher.Action.Abort, "Abort")
         sActionList.Add(ActionDispatcher.Action.Skip, "Set as 'New'")
 
@@ -1543,7 +1543,7 @@ Partial Public Class MatchingNode
         Misc.BuildPostponedRegisteredListIdBlock(xeChange, sClass, cHDocKeys, InputClassInfos, InputClassInfos.TobisDomain, True, True)
 
         'Write message about fixing ID block for sGUID
-        LogHObject(ILogWriter.MessageType.Warning, MessageId.WrongCommit, String.Format(CultureInfo.CurrentCulture, sMsg, sGUID), xeHObject)
+        LogHObject(ILogWriter.MessageType.WarningMessage, MessageId.WrongCommit, String.Format(CultureInfo.CurrentCulture, sMsg, sGUID), xeHObject)
     End Sub
 
     ''' <summary>
@@ -1756,7 +1756,7 @@ Partial Public Class MatchingNode
         Catch xx As Exception
             Throw New LanmelixException("XSL transformation has failed.", xx)
         End Try
-        Write2Log(ILogWriter.MessageType.Information, MessageId.ActionEnd, "Comparing data is finished.")
+        Write2Log(ILogWriter.MessageType.InfoMessage, MessageId.ActionEnd, "Comparing data is finished.")
 
         Return CType(xd.DocumentElement, XmlElement)
 
@@ -1824,7 +1824,7 @@ Partial Public Class MatchingNode
             'test whether already alias
             If xeFix.HasAttribute("GUIDAlias") Then
                 ' should not happen
-                LogHObject(ILogWriter.MessageType.Debug, MessageId.Debug, "FixTOBISActions: Already GUID alias!", xeInpHO)
+                LogHObject(ILogWriter.MessageType.DebugMessage, MessageId.Debug, "FixTOBISActions: Already GUID alias!", xeInpHO)
                 Exit Sub
             End If
 

@@ -210,8 +210,8 @@ Public Class MainTabs
         Dim xdRep As XmlDocument
         ' Reports exist only when the matching node ran; otherwise the dialog gets Nothing for
         ' them.
-        If (m_pnMatchNode.ProcState = ProcessingNodeUI.StateId.Skipped) Or _
-           (m_pnMatchNode.ProcState = ProcessingNodeUI.StateId.Uninitialized) Then
+        If (m_pnMatchNode.ProcState = ProcessingNodeUI.StateId.InputValid) Or _
+           (m_pnMatchNode.ProcState = ProcessingNodeUI.StateId.NotInit) Then
             xdRep = Nothing
         Else
             xdRep = CType(ReportsMaker.GenerateReports(m_pnMatchNode.OutputXml(), _

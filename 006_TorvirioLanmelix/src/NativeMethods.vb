@@ -2,7 +2,7 @@
 ''' Holds only native entry points. The private constructor keeps the class from being instantiated,
 ''' so all members are used through the type.
 ''' </summary>
-Friend NotInheritable Class NativeMethods
+Partial Friend NotInheritable Class NativeMethods
     Private Sub New()
 
     End Sub

@@ -448,7 +448,7 @@ Public Class StatisticsDialog
         Dim xslt As XslCompiledTransform = Misc.SafeLoadXsl(xslFile)
         ' The stylesheet is looked up by file name in the directory of the assembly that holds
         ' Misc.
-        xslt.Load(Path.Combine(Path.GetDirectoryName(GetType(Misc).Assembly.CodeBase), xslFile))
+        xslt.Load(Path.Combine(Path.GetDirectoryName(GetType(Misc).Assembly.Location), xslFile))
 
         xslt.Transform(xpndMy, xwMy)
         xwMy.Close()
@@ -467,9 +467,10 @@ Public Class StatisticsDialog
         Dim xpndMy As New XPathDocument(xnrMy)
 
         Dim xslt As XslCompiledTransform = Misc.SafeLoadXsl(xslFile)
-        xslt.Load(Path.Combine(Path.GetDirectoryName(GetType(Misc).Assembly.CodeBase), xslFile))
+        xslt.Load(Path.Combine(Path.GetDirectoryName(GetType(Misc).Assembly.Location), xslFile))
 
         ' The CSV file is written as UTF-16 little-endian text.
+        xws = xslt.OutputSettings.Clone()
         xws.Encoding = System.Text.Encoding.Unicode
         ' Creating the writer on a path overwrites any existing file there.
         Dim xwMy As XmlWriter = XmlWriter.Create(Path.GetFullPath(outputName), xws)

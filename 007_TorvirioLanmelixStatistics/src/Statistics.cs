@@ -110,7 +110,7 @@ namespace Torvirio.Lanmelix.Statistics
     /// <returns>the newly created xml document</returns>
     public static IXPathNavigable GenerateStatistics(IXPathNavigable xmlInputDocument)
     {
-      // A relative path, so the stylesheet is looked up from the current directory.
+      // A file name: Misc.SafeLoadXsl looks the stylesheet up beside the base library.
       string xslFile = @"LanmelixStatistics.xsl";
       return StatisticsGenerator.GenerateStat(xmlInputDocument, xslFile);
     }

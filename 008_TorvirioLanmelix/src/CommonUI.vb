@@ -345,29 +345,29 @@ Public Class CommonUI
         'Set current state and execute some initial operations
         m_CurrentStateID = StID
         Select Case m_CurrentStateID
-            Case Base.ProcessingNodeUI.StateId.stNotInit
+            Case Base.ProcessingNodeUI.StateId.NotInit
                 StBar.Panels(1).Text = "Not initialized"
-                StBar.Panels(1).Icon = GetStateIcon(Base.ProcessingNodeUI.StateId.stNotInit)
+                StBar.Panels(1).Icon = GetStateIcon(Base.ProcessingNodeUI.StateId.NotInit)
                 SetControlState(False, False, False, False)
-            Case Base.ProcessingNodeUI.StateId.stInputDataReady
+            Case Base.ProcessingNodeUI.StateId.InputValid
                 StBar.Panels(1).Text = "Input data available"
-                StBar.Panels(1).Icon = GetStateIcon(Base.ProcessingNodeUI.StateId.stInputDataReady)
+                StBar.Panels(1).Icon = GetStateIcon(Base.ProcessingNodeUI.StateId.InputValid)
                 SetControlState(False, False, True, False)
-            Case Base.ProcessingNodeUI.StateId.stProcessing
+            Case Base.ProcessingNodeUI.StateId.Process
                 StBar.Panels(1).Text = "Processing data"
-                StBar.Panels(1).Icon = GetStateIcon(Base.ProcessingNodeUI.StateId.stProcessing)
+                StBar.Panels(1).Icon = GetStateIcon(Base.ProcessingNodeUI.StateId.Process)
                 SetControlState(False, False, False, False)
-            Case Base.ProcessingNodeUI.StateId.stDataAvailable
+            Case Base.ProcessingNodeUI.StateId.Ready
                 StBar.Panels(1).Text = "Data ready"
-                StBar.Panels(1).Icon = GetStateIcon(Base.ProcessingNodeUI.StateId.stDataAvailable)
+                StBar.Panels(1).Icon = GetStateIcon(Base.ProcessingNodeUI.StateId.Ready)
                 SetControlState(True, True, True, True)
-            Case Base.ProcessingNodeUI.StateId.stApproved
+            Case Base.ProcessingNodeUI.StateId.Approved
                 StBar.Panels(1).Text = "Data approved"
-                StBar.Panels(1).Icon = GetStateIcon(Base.ProcessingNodeUI.StateId.stApproved)
+                StBar.Panels(1).Icon = GetStateIcon(Base.ProcessingNodeUI.StateId.Approved)
                 SetControlState(True, True, True, True)
-            Case Base.ProcessingNodeUI.StateId.stDataInvalidated
+            Case Base.ProcessingNodeUI.StateId.Invalid
                 StBar.Panels(1).Text = "Data invalidated"
-                StBar.Panels(1).Icon = GetStateIcon(Base.ProcessingNodeUI.StateId.stDataInvalidated)
+                StBar.Panels(1).Icon = GetStateIcon(Base.ProcessingNodeUI.StateId.Invalid)
                 SetControlState(False, False, False, False)
             Case Else
                 'Invalid state
@@ -459,7 +459,7 @@ Public Class CommonUI
         For Each ObjElem In m_htChangedObjs.Values
             Base.Misc.LogHobject(m_ProcNodeUI.ProcNode.Logger, _
              m_ProcNodeUI.ProcNode.NodeName, m_sXMLIDName, _
-             Base.ILogWriter.MessageType.mtWarning, MessageId.ObjectAttributesChangedManually.ToString, _
+             Base.ILogWriter.MessageType.WarningMessage, MessageId.ObjectAttributesChangedManually.ToString, _
              "At least one attribute value was manually changed for this object.", ObjElem, _
              m_ProcNodeUI.ProcNode.OutputClassInfos)
         Next
@@ -472,7 +472,7 @@ Public Class CommonUI
         For Each ObjElem In m_htChangedDocs.Values
             Base.Misc.LogHobject(m_ProcNodeUI.ProcNode.Logger, _
              m_ProcNodeUI.ProcNode.NodeName, m_sXMLIDName, _
-             Base.ILogWriter.MessageType.mtWarning, MessageId.DocumentAttributesChangedManually.ToString, _
+             Base.ILogWriter.MessageType.WarningMessage, MessageId.DocumentAttributesChangedManually.ToString, _
              "At least one attribute value was manually changed for this document.", ObjElem, _
              m_ProcNodeUI.ProcNode.OutputClassInfos)
         Next
@@ -499,7 +499,7 @@ Public Class CommonUI
     Private Sub btProcess_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btProcess.Click
         ' Confirmation is asked only when the node has run before, meaning any state other than
         ' "Input data available".
-        If Me.ProcessingState <> Base.ProcessingNodeUI.StateId.stInputDataReady Then
+        If Me.ProcessingState <> Base.ProcessingNodeUI.StateId.InputValid Then
             Dim dlgres As DialogResult = MessageBox.Show("Do you really want to run process in this node again?", _
              MessageCaption, MessageBoxButtons.YesNo, MessageBoxIcon.Question)
             If dlgres = DialogResult.No Then

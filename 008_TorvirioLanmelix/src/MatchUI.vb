@@ -389,7 +389,7 @@ Public Class MatchUI
         Me.Cursor = New Windows.Forms.Cursor(Windows.Forms.Cursors.WaitCursor.Handle)
         ' State stays "running" and IsInteractive stays True only around Process and DoMatching.
         ' Both are reset at the end of this method.
-        NodeUI.ProcState = ProcessingNodeUI.StateId.running
+        NodeUI.ProcState = ProcessingNodeUI.StateId.Process
         GetUI4Match.MatchingNode.IsInteractive = True
         GetUI4Match.MatchingNode.Process()
         GetUI4Match.MatchingNode.DoMatching(xeMergeCurr, xeHDoc)
@@ -405,7 +405,7 @@ Public Class MatchUI
         ReloadLog(NodeUI.ProcNode.Logger.CurrentSection)
         Me.IsDirty = True
         Me.Cursor = New Windows.Forms.Cursor(Windows.Forms.Cursors.Default.Handle)
-        NodeUI.ProcState = ProcessingNodeUI.StateId.ready
+        NodeUI.ProcState = ProcessingNodeUI.StateId.Ready
     End Sub
 
     Private Sub AddRemoved(ByRef xeCurr As XmlElement, ByVal xeCurrInOri As XmlElement)

@@ -58,21 +58,21 @@ Public Class UI4Common
     ''' Dropping back to the not-started state means the step must be processed again.
     ''' </summary>
     Public Overrides Sub InvalidateInput()
-        ProcState = ProcessingNodeUI.StateId.NoStartedState
+        ProcState = ProcessingNodeUI.StateId.NotInit
     End Sub
 
     Public Overrides Sub ValidateInput()
-        ProcState = ProcessingNodeUI.StateId.StartedState
+        ProcState = ProcessingNodeUI.StateId.InputValid
     End Sub
 
     Protected Overrides Sub ProcessUIRaw()
-        HostNode.SetInput(Misc.CopyXml(InputXmlCopy), ProcessingNode.StartMode.NormalMode)
+        HostNode.SetInput(Misc.CopyXml(InputXmlCopy), ProcessingNode.StartMode.Start)
         MyBase.ProcessUIRaw()
         ' The log is reloaded only after the base processing, so it shows the entries written by
         ' this run.
         Me.CommonUI.ReloadLog(HostNode.Logger.CurrentSection)
         Dim xeResOutput As System.Xml.XmlElement
-        xeResOutput = HostNode.GetOutput(ProcessingNode.StartMode.ContinueMode)
+        xeResOutput = HostNode.GetOutput(ProcessingNode.StartMode.DoNotStart)
         m_ucCommUI.ShowXml(HostNode.InputXml, xeResOutput)
     End Sub
 

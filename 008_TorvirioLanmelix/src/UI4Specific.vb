@@ -34,11 +34,11 @@ Public Class UI4Match
         ' Assigning the WithEvents field is what connects AskForMatchObj. It is set before the
         ' input, so AskMatchObj events raised from here on are handled.
         m_pnMatchNode = Me.MatchingNode
-        Me.HostNode.SetInput(Misc.CopyXml(InputXmlCopy), ProcessingNode.StartMode.NormalMode)
+        Me.HostNode.SetInput(Misc.CopyXml(InputXmlCopy), ProcessingNode.StartMode.Start)
         HostNode.Logger.SelectSection(HostNode.NodeName, "Processing for node '" & Me.HostNode.NodeName & "' started.")
         Me.CommonUI.ReloadLog(Me.HostNode.Logger.CurrentSection)
         Dim xeResOutput As System.Xml.XmlElement
-        xeResOutput = Me.HostNode.GetOutput(ProcessingNode.StartMode.ContinueMode)
+        xeResOutput = Me.HostNode.GetOutput(ProcessingNode.StartMode.DoNotStart)
         m_xeHDocExport = Me.MatchingNode.ExportedXml
         Me.CommonUI.ShowXml(m_xeHDocExport, xeResOutput)
     End Sub
@@ -159,7 +159,7 @@ Public Class UI4Update
         ' still Nothing.
         Me.UpdateNode.ImportObjectsToHdoc(m_xeHObjects)
         ' If the import throws, the completed state and the message are never reached.
-        ProcState = StateId.CompletedState
+        ProcState = StateId.Approved
         MessageBox.Show("LANMELIX Pipeline Process successfully finished import to HyperDoc", "LANMELIX PP", MessageBoxButtons.OK, MessageBoxIcon.Information)
     End Sub
 End Class
@@ -298,7 +298,7 @@ Public Class UI4Validate
             ' The composite is reopened with the sink so that the editor's notification reaches
             ' m_NotificationSink_OnNotified, where the user accepts or rejects the edits.
             hRvcApp.OpenDocumentWithNotification(tcdFileName, m_NotificationSink)
-            Me.CommonUI.ProcessingState = ProcessingNodeUI.StateId.ProcessedState
+            Me.CommonUI.ProcessingState = ProcessingNodeUI.StateId.Ready
         Else
             AppActivate(Process.GetCurrentProcess.Id)
             MsgBox("Cannot create composite document.", MsgBoxStyle.OkOnly, "TDXMPP - TFMO Validate Node")
@@ -316,7 +316,7 @@ Public Class UI4Validate
         End If
         ' This runs whatever the answer, so the step must always be validated again after an edit
         ' session.
-        Me.ValidateUI.ProcessingState = ProcessingNodeUI.StateId.InvalidState
+        Me.ValidateUI.ProcessingState = ProcessingNodeUI.StateId.Invalid
     End Sub
 
     Public Overrides Sub ValidateInput()

@@ -314,7 +314,7 @@ Public Class ValidateUI
                     sMessageId = MessageId.ObjectSpotsAdd.ToString
                     sMessage = String.Format(System.Globalization.CultureInfo.CurrentCulture, "Spot is added to layer {0}", vChangeLayer.ToString)
             End Select
-            m_oValidateNodeUI.ProcNode.Logger.Write(m_oValidateNodeUI.ProcNode.NodeName, ILogWriter.MessageType.Warning, sMessageId, sMessage, vChangeItem.ToString, oProperty)
+            m_oValidateNodeUI.ProcNode.Logger.Write(m_oValidateNodeUI.ProcNode.NodeName, ILogWriter.MessageType.WarningMessage, sMessageId, sMessage, vChangeItem.ToString, oProperty)
 
         Next
 

@@ -441,9 +441,9 @@ Public Class DomainsNode
                              Args.Severity, Args.Message)
 
         If Args.Severity = Xml.Schema.XmlSeverityType.Error Then
-            enumMsgType = Base.ILogWriter.MessageType.mtError
+            enumMsgType = Base.ILogWriter.MessageType.ErrorMessage
         Else
-            enumMsgType = Base.ILogWriter.MessageType.mtWarning
+            enumMsgType = Base.ILogWriter.MessageType.WarningMessage
         End If
 
         LogWrite(enumMsgType, MessageId.SchemaError, sMsg)
@@ -613,7 +613,7 @@ Public Class DomainsNode
                                  ho.ClassName)
 
         ' log error
-        LogWrite(Base.ILogWriter.MessageType.mtWarning, _
+        LogWrite(Base.ILogWriter.MessageType.WarningMessage, _
                  MessageId.KeyEmpty, _
                  sMessage, _
                  ho, cis)
@@ -661,7 +661,7 @@ Public Class DomainsNode
                                  ReturnDomainName(cis))
 
         ' log error
-        LogWrite(Base.ILogWriter.MessageType.mtWarning, _
+        LogWrite(Base.ILogWriter.MessageType.WarningMessage, _
                  MessageId.KeyDuplicated, _
                  sMessage, _
                  ho, cis)
@@ -706,7 +706,7 @@ Public Class DomainsNode
                                  ho.Guid, ReturnDomainName(cis))
 
         ' log error
-        LogWrite(Base.ILogWriter.MessageType.mtWarning, _
+        LogWrite(Base.ILogWriter.MessageType.WarningMessage, _
                  MessageId.WrongGuid, _
                  sMessage, ho, cis)
 
@@ -755,7 +755,7 @@ Public Class DomainsNode
                                  "GUID '{0}' is not unique - already encountered in this XML.", ho.Guid)
 
         ' log error
-        LogWrite(Base.ILogWriter.MessageType.mtWarning, _
+        LogWrite(Base.ILogWriter.MessageType.WarningMessage, _
                  MessageId.GuidDuplicated, _
                  sMessage, ho, cis)
 
@@ -804,7 +804,7 @@ Public Class DomainsNode
         ' log error
         If cis Is Me.InputClassInfos Then
 
-            LogWrite(Base.ILogWriter.MessageType.mtWarning, _
+            LogWrite(Base.ILogWriter.MessageType.WarningMessage, _
                      MessageId.WrongIdBlock, _
                      sMessage, ho, cis)
 
@@ -860,7 +860,7 @@ Public Class DomainsNode
         ho.FixInTobis = True
 
         ' actually, it is not neccessary to fix it in TOBIS
-        LogWrite(Base.ILogWriter.MessageType.mtWarning, _
+        LogWrite(Base.ILogWriter.MessageType.WarningMessage, _
                  MessageId.TobisFixed, _
                  sLogMsg, _
                  ho, cis)
@@ -887,7 +887,7 @@ Public Class DomainsNode
 
         ' log it not in FixGUID since direct call to FixGUID can
         ' indicate only fix of object to xml consistency
-        LogWrite(Base.ILogWriter.MessageType.mtWarning, _
+        LogWrite(Base.ILogWriter.MessageType.WarningMessage, _
                  MessageId.GuidFixed, _
                  String.Format(CultureInfo.CurrentCulture, sLogMsg, ho.Guid, ho.TobisGuid), _
                  ho, cis)
@@ -913,7 +913,7 @@ Public Class DomainsNode
         ' exchange GUID in xml
         Misc.ReplaceAttributeInHObj(ho.XmlHobject, sGuidNameXml, "")
 
-        LogWrite(Base.ILogWriter.MessageType.mtWarning, _
+        LogWrite(Base.ILogWriter.MessageType.WarningMessage, _
                  MessageId.GuidCleared, _
                  String.Format(CultureInfo.CurrentCulture, sLogMsg, ho.Guid), _
                  ho, cis)
@@ -964,7 +964,7 @@ Public Class DomainsNode
             ' throw an exception (process abort)
             If (Not sTessKeyValue = ".") And _
                 sTobisKeyValue <> ho.IdBlockValuesCollection(idField) Then
-                LogWrite(Base.ILogWriter.MessageType.mtError, _
+                LogWrite(Base.ILogWriter.MessageType.ErrorMessage, _
                          MessageId.IdBlockCanNotBeFixed, _
                          String.Format(CultureInfo.CurrentCulture, sErrLogMsg, idField), _
                          ho, cis)
@@ -983,7 +983,7 @@ Public Class DomainsNode
 
         ' log message for the above
         If fReport Then
-            LogWrite(Base.ILogWriter.MessageType.mtWarning, _
+            LogWrite(Base.ILogWriter.MessageType.WarningMessage, _
                      MessageId.IdBlockFixed, _
                      String.Format(CultureInfo.CurrentCulture, sLogMsg, ho.TobisGuid), _
                      ho, cis)
@@ -1020,7 +1020,7 @@ Public Class DomainsNode
         ho.FixInTobis = True
 
         ' log message
-        LogWrite(Base.ILogWriter.MessageType.mtWarning, _
+        LogWrite(Base.ILogWriter.MessageType.WarningMessage, _
                  MessageId.SubmitToAlterTobis, _
                   String.Format(CultureInfo.CurrentCulture, sLogMsg, ho.Guid, ReturnDomainName(cis)), _
                   ho, cis)
@@ -1082,7 +1082,7 @@ Public Class DomainsNode
 
                     ' log that
                     sLogMsg = "Object (and all its children) was skipped."
-                    LogWrite(Base.ILogWriter.MessageType.mtInformation, _
+                    LogWrite(Base.ILogWriter.MessageType.InfoMessage, _
                              MessageId.ObjectSkipped, _
                              sLogMsg, ho, cis)
                 End If

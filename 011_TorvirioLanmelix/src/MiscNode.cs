@@ -187,21 +187,21 @@ namespace Torvirio.Lanmelix {
             if(xnl.Count == 0) {
               xePhysDoc.ParentNode.RemoveChild(xePhysDoc);
               string sMessage = String.Format(CultureInfo.CurrentCulture, "Warning: drawing file (for vector file '{0}') not found - physical doc. element removed from XML", sName);
-              Logger.Write(this.NodeName, ILogWriter.MessageType.Warning, MiscNode.MessageId.PhysicalDocumentRemoved.ToString(), sMessage);
+              Logger.Write(this.NodeName, ILogWriter.MessageType.WarningMessage, MiscNode.MessageId.PhysicalDocumentRemoved.ToString(), sMessage);
             }
             else if(TryUseEmptyBackground(xePhysDoc, ref sCandidateFileName)) {
               xePhysDoc.SetAttribute("AttachFrom", sCandidateFileName);
               string sMessage = String.Format(CultureInfo.CurrentCulture, "Warning: drawing file (for vector file '{0}') not found - empty background '{1}' is used instead", sName, sCandidateFileName);
-              Logger.Write(this.NodeName, ILogWriter.MessageType.Warning, MiscNode.MessageId.PhysicalDocumentSubstituted.ToString(), sMessage);
+              Logger.Write(this.NodeName, ILogWriter.MessageType.WarningMessage, MiscNode.MessageId.PhysicalDocumentSubstituted.ToString(), sMessage);
             }
             else if(String.Compare(sCandidateFileName, "", false)==0) {
               xePhysDoc.ParentNode.RemoveChild(xePhysDoc);
               string sMessage = String.Format(CultureInfo.CurrentCulture, "Warning: drawing file (for vector file '{0}') has empty PhysDoc 'name' attribute - physical doc. element removed from XML", sName);
-              Logger.Write(this.NodeName, ILogWriter.MessageType.Warning, MiscNode.MessageId.PhysicalDocumentEmpty.ToString(), sMessage);
+              Logger.Write(this.NodeName, ILogWriter.MessageType.WarningMessage, MiscNode.MessageId.PhysicalDocumentEmpty.ToString(), sMessage);
             }
             else {
               string sMessage = String.Format(CultureInfo.CurrentCulture, "Warning: writing to file '{0}' failed", sCandidateFileName);
-              Logger.Write(this.NodeName, ILogWriter.MessageType.Warning, MiscNode.MessageId.WriteToTafFailed.ToString(), sMessage);
+              Logger.Write(this.NodeName, ILogWriter.MessageType.WarningMessage, MiscNode.MessageId.WriteToTafFailed.ToString(), sMessage);
             }
           }
         }
@@ -378,7 +378,7 @@ namespace Torvirio.Lanmelix {
         File.SetAttributes(sCopyPath, File.GetAttributes(sCopyPath) & ~(FileAttributes.ReadOnly));
       }
       catch(IOException IOExc) {
-        Logger.Write(this.NodeName, ILogWriter.MessageType.Error, "ABORT", IOExc.ToString());
+        Logger.Write(this.NodeName, ILogWriter.MessageType.ErrorMessage, "ABORT", IOExc.ToString());
         return false;
       }
 

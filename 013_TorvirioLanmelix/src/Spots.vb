@@ -127,7 +127,7 @@ Public Class Spots
                 ElseIf m_sMsgErr.Length > 0 Then
                     ' The message is cleared after logging so the same SVG error is not logged
                     ' twice.
-                    m_Log.Write(m_Parent.NodeName, ILogWriter.MessageType.Err, MessageId.SvgFormatError.ToString, m_sMsgErr)
+                    m_Log.Write(m_Parent.NodeName, ILogWriter.MessageType.ErrorMessage, MessageId.SvgFormatError.ToString, m_sMsgErr)
                     m_sMsgErr = ""
                 End If
             End If
@@ -344,7 +344,7 @@ Public Class Spots
             ReportValidation(xmlProblems, xmlSolutions)
             RemoveOrphanedLinks()
         ElseIf m_sMsgErr.Length > 0 Then
-            m_Log.Write(m_Parent.NodeName, ILogWriter.MessageType.Err, MessageId.SvgFormatError.ToString, m_sMsgErr)
+            m_Log.Write(m_Parent.NodeName, ILogWriter.MessageType.ErrorMessage, MessageId.SvgFormatError.ToString, m_sMsgErr)
             m_sMsgErr = ""
         End If
     End Sub
@@ -472,7 +472,7 @@ Public Class Spots
 
             sMsg = String.Format(Globalization.CultureInfo.CurrentCulture, "{0} {1} geometry problem.", sMsg, sTmpPolText)
             m_Log.Write(Me.m_Parent.NodeName, _
-                      ILogWriter.MessageType.Warning, _
+                      ILogWriter.MessageType.WarningMessage, _
                       MessageId.GeometryProblem.ToString, _
                       sMsg, _
                       sItem, _
@@ -570,7 +570,7 @@ Public Class Spots
                     SetFilters(xeHObject, sAppliedSolution)
 
                     m_Log.Write(Me.m_Parent.NodeName, _
-                                          ILogWriter.MessageType.Warning, _
+                                          ILogWriter.MessageType.WarningMessage, _
                                           lmidErr.ToString(), _
                                           sMsg, _
                                           sClassName, _
@@ -615,7 +615,7 @@ Public Class Spots
                 sClassSpot = "Unknown"
 
                 m_Log.Write(Me.m_Parent.NodeName, _
-                                      ILogWriter.MessageType.Warning, _
+                                      ILogWriter.MessageType.WarningMessage, _
                                       MessageId.OrphanedSpots.ToString(), _
                                       sMsg, _
                                       sClassSpot, _

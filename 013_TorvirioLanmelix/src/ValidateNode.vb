@@ -59,15 +59,15 @@ Public Class ValidateNode
     InitData(xmlData)
     '--------------
     If m_Spots.LogDoc IsNot Nothing Then
-      Logger.Write(NodeName, ILogWriter.MessageType.Info, "", "TFMO Validation started.")
+      Logger.Write(NodeName, ILogWriter.MessageType.InfoMessage, "", "TFMO Validation started.")
       ValidateLogDoc()
-      Logger.Write(NodeName, ILogWriter.MessageType.Info, "", "TFMO Validation finished.")
+      Logger.Write(NodeName, ILogWriter.MessageType.InfoMessage, "", "TFMO Validation finished.")
 
       ' m_xeData is the working copy set by InitData, not the input.
       Return m_xeData
 
     Else
-      Logger.Write(NodeName, ILogWriter.MessageType.Info, "", "TFMO Validation skipped.")
+      Logger.Write(NodeName, ILogWriter.MessageType.InfoMessage, "", "TFMO Validation skipped.")
       ' Without a log document the input is returned unchanged and the working copy is dropped.
       Return xmlInput
     End If

@@ -410,7 +410,7 @@ Public Class Hdoc
 
          ' Add extra document element, if required
          If isExportDocuments Then
-            Dim xeLogDoc As Xml.XmlElement = DirectCast(inputXml.ConfigXmlDoc.SelectSingleNode("//LogDoc"), Xml.XmlElement)
+            Dim xeLogDoc As Xml.XmlElement = DirectCast(inputXml.Element.SelectSingleNode("//LogDoc"), Xml.XmlElement)
             Dim sDocType As String
             If Not xeLogDoc Is Nothing Then
                sLogDocFileId = xeLogDoc.GetAttribute("ID")
@@ -632,7 +632,7 @@ Public Class Hdoc
          lDownLevels = 0
 
          Dim xe As Xml.XmlElement = _
-         DirectCast(m_hoInputXML.ConfigXmlDoc.SelectSingleNode("//HObject[HObject/@Class='" + sTypeName + "']"), _
+         DirectCast(m_hoInputXML.Element.SelectSingleNode("//HObject[HObject/@Class='" + sTypeName + "']"), _
          Xml.XmlElement)
 
          If xe Is Nothing Then

@@ -140,7 +140,7 @@ Module LanmelixStatGen
         Dim sbHTMLOutput As New StringBuilder
         Dim xwHTMLOutput As XmlWriter = xmlwriter.Create(sbHTMLOutput)
         Dim xtRep As Xsl.XslCompiledTransform = Misc.SafeLoadXsl(sXSL)
-        xtRep.Load(Io.Path.Combine(IO.Path.GetDirectoryName(GetType(Misc).Assembly.CodeBase), sXSL))
+        xtRep.Load(Io.Path.Combine(IO.Path.GetDirectoryName(GetType(Misc).Assembly.Location), sXSL))
         xtRep.Transform(xpdInput, xwHTMLOutput)
         xt_Output.LoadXml(sbHTMLOutput.ToString)
         xt_Output.Save(System.IO.Path.GetFullPath(sOutputName))
@@ -155,8 +155,9 @@ Module LanmelixStatGen
         Dim xnrInput As XmlNodeReader = New XmlNodeReader(xd)
         Dim xpdInput As XPath.XPathDocument = New XPath.XPathDocument(xnrInput)
         Dim xtStat As Xsl.XslCompiledTransform = Misc.SafeLoadXsl(sXSL)
-        xtStat.Load(IO.Path.Combine(IO.Path.GetDirectoryName(GetType(Misc).Assembly.CodeBase), sXSL))
+        xtStat.Load(IO.Path.Combine(IO.Path.GetDirectoryName(GetType(Misc).Assembly.Location), sXSL))
         Dim xwCSVOutput As XmlWriter
+        xwsCSVSettings = xtStat.OutputSettings.Clone()
         xwsCSVSettings.Encoding = System.Text.UnicodeEncoding.Unicode
         xwCSVOutput = xmlwriter.Create(System.IO.Path.GetFullPath(sOutputName), xwsCSVSettings)
         xtStat.Transform(xpdInput, xwCSVOutput)
@@ -184,7 +185,7 @@ Module LanmelixStatGen
     Private Function GetAttribs(ByRef htFiles As Hashtable, ByVal sCmdArgs() As String, ByVal iStartIndex As Integer) As Boolean
         Dim i As Integer
         Dim sVal As String
-        Dim appexp As ApplicationException
+        Dim appexp As ArgumentException
 
         Try
             ' An option given twice makes Hashtable.Add throw.
@@ -544,9 +545,9 @@ Module LanmelixStatGen
 
         For Each dbClassInfo In dbConv.DBClassInfo
             ' Classes with no output name, and the ROOT class in any case, are left out. Keys are
-            ' the 1-based index as a string, which AddCollumnsNamesToXD reads back in order.
+            ' "1" to Count in class order, which AddCollumnsNamesToXD reads back in order.
             If dbClassInfo.OutputClassName <> "" AndAlso UCase(dbClassInfo.OutputClassName) <> "ROOT" Then
-                ht.Add(CStr((dbClassInfo.CurrentIndex) + 1), dbClassInfo.OutputClassName)
+                ht.Add(CStr(ht.Count + 1), dbClassInfo.OutputClassName)
             End If
         Next
         Return ht

@@ -196,7 +196,7 @@ Namespace Base
                     ' Only XmlException is turned into a LanmelixException, and the original is not
                     ' attached. Other exceptions propagate unchanged.
                     clsInfoConfDoc = Misc.SafeLoadXml(Path.Combine( _
-                        Path.GetDirectoryName(GetType(ClassInfoCollection).Assembly.CodeBase), _
+                        Path.GetDirectoryName(GetType(ClassInfoCollection).Assembly.Location), _
                         "HDocClassInfo.xml"))
                 Catch ex As XmlException
                     Throw New LanmelixException("InitClassInfos failed (load XML)")

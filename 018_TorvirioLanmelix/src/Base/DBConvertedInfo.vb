@@ -321,7 +321,7 @@ Namespace Base
                     ' Passing Nothing loads HDocDBConv.xml from the directory of the assembly.
                     ' Only an XmlException is converted to LanmelixException; other load failures
                     ' propagate unchanged.
-                    myXML = Misc.SafeLoadXml(Path.Combine(Path.GetDirectoryName(GetType(ClassInfoCollection).Assembly.CodeBase), "HDocDBConv.xml"))
+                    myXML = Misc.SafeLoadXml(Path.Combine(Path.GetDirectoryName(GetType(ClassInfoCollection).Assembly.Location), "HDocDBConv.xml"))
                 Catch ex As XmlException
                     Throw New LanmelixException("InitDBConvInfo failed (load XML)")
                 End Try
@@ -330,7 +330,7 @@ Namespace Base
             End If
 
             Dim strNameSpace As String = Misc.GetTargetNamespace(Path.Combine(Path.GetDirectoryName( _
-            GetType(Misc).Assembly.CodeBase), "TDXMDBConfig.xsd"))
+            GetType(Misc).Assembly.Location), "TDXMDBConfig.xsd"))
 
             ' Every XPath below needs the "t:" prefix. In XPath 1.0, an unprefixed name matches
             ' only elements in no namespace.

@@ -2,7 +2,7 @@ Imports System.Xml
 Namespace Base
     Public Interface ILogWriter
         ''' <summary>
-        ''' Members take the values 0 to 4 in declaration order, so reordering or inserting one
+        ''' Members take the values 0 to 5 in declaration order, so reordering or inserting one
         ''' renumbers the rest.
         ''' </summary>
         Enum MessageType
@@ -11,6 +11,7 @@ Namespace Base
             StatusMessage
             InfoMessage
             DebugMessage
+            ParamMessage
         End Enum
 
         Sub Write(ByVal nodeId As String, ByVal messageType As ILogWriter.MessageType, ByVal messageId As String, ByVal message As String)
@@ -19,6 +20,7 @@ Namespace Base
         Sub SelectSection(ByVal nodeId As String, ByVal message As String)
         Sub NewSection(ByVal nodeId As String, ByVal message As String)
         Sub NewConfig(ByVal nodeId As String, ByVal type As Type)
+        ReadOnly Property CurrentSection() As XmlElement
         Sub Save()
         Sub Save(ByVal fileName As String)
     End Interface

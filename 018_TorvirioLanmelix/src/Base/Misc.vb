@@ -77,7 +77,7 @@ Public Module Misc
         xslTransform = New XslCompiledTransform
         ' fileName is resolved against the assembly's directory, whereas SafeLoadXml uses the path
         ' as given.
-        xslTransform.Load(System.IO.Path.Combine(System.IO.Path.GetDirectoryName(GetType(Misc).Assembly.CodeBase), fileName))
+        xslTransform.Load(System.IO.Path.Combine(System.IO.Path.GetDirectoryName(GetType(Misc).Assembly.Location), fileName))
 
         Return xslTransform
     End Function
@@ -1409,7 +1409,7 @@ Public Module Misc
         Dim merge As XmlDocument
 
         xmlStyleSheet = New XmlDocument
-        xmlStyleSheet.Load(System.IO.Path.Combine(System.IO.Path.GetDirectoryName(GetType(Misc).Assembly.CodeBase), "MergeXml.xsl"))
+        xmlStyleSheet.Load(System.IO.Path.Combine(System.IO.Path.GetDirectoryName(GetType(Misc).Assembly.Location), "MergeXml.xsl"))
 
         'set xmlnamespave manager to be able to resolve xsl:key tag
         xmlNamespaceManager = New XmlNamespaceManager(xmlStyleSheet.NameTable)
@@ -1484,7 +1484,7 @@ Public Module Misc
 
     Public Function ValidateXmlConfigFile(ByVal configFileName As String) As ValidateReplyData
         Dim result As ValidateReplyData
-        result = ValidateConfigFile(System.IO.Path.Combine(System.IO.Path.GetDirectoryName(GetType(Misc).Assembly.CodeBase), "TDXMXMLConf.xsd"), configFileName)
+        result = ValidateConfigFile(System.IO.Path.Combine(System.IO.Path.GetDirectoryName(GetType(Misc).Assembly.Location), "TDXMXMLConf.xsd"), configFileName)
         Return result
     End Function
 
@@ -1501,7 +1501,7 @@ Public Module Misc
             ' once per pass.
             If Not processedFiles.Contains(fileName) Then
                 'Validate only newly added config files
-                partialResult = ValidateConfigFile(System.IO.Path.Combine(System.IO.Path.GetDirectoryName(GetType(Misc).Assembly.CodeBase), "TDXMDBConfig.xsd"), fileName)
+                partialResult = ValidateConfigFile(System.IO.Path.Combine(System.IO.Path.GetDirectoryName(GetType(Misc).Assembly.Location), "TDXMDBConfig.xsd"), fileName)
                 ' The first invalid file ends the whole call, and later files are not checked.
                 If Not partialResult.Result Then
                     result = New ValidateConfigFilesReplyData(partialResult.ValidationMessage, ValidateConfigFilesResult.DBConfigNotValid)
@@ -1518,7 +1518,7 @@ Public Module Misc
             fileName = xeDbconfigFile.GetAttribute("Name")
             If Not processedFiles.Contains(fileName) Then
                 'Validate only newly added config files
-                partialResult = ValidateConfigFile(System.IO.Path.Combine(System.IO.Path.GetDirectoryName(GetType(Misc).Assembly.CodeBase), "LANMELIXClassInfo.xsd"), fileName)
+                partialResult = ValidateConfigFile(System.IO.Path.Combine(System.IO.Path.GetDirectoryName(GetType(Misc).Assembly.Location), "LANMELIXClassInfo.xsd"), fileName)
                 If Not partialResult.Result Then
                     result = New ValidateConfigFilesReplyData(partialResult.ValidationMessage, ValidateConfigFilesResult.ClassInfoNotValid)
                     GoTo Finally_1

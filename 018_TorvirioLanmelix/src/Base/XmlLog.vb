@@ -78,6 +78,10 @@ Public Class XmlLog
                 sMsgElemName = "Status"
             Case ILogWriter.MessageType.WarningMessage
                 sMsgElemName = "Warning"
+            Case ILogWriter.MessageType.DebugMessage
+                sMsgElemName = "Debug"
+            Case ILogWriter.MessageType.ParamMessage
+                sMsgElemName = "Param"
         End Select
         '
         Dim xeMsg As XmlElement

@@ -177,8 +177,8 @@ namespace Torvirio.Lanmelix
             m_xslt = Torvirio.Lanmelix.Base.Misc.SafeLoadXsl(StylesheetReplacedTxt);
 
             // A missing HDocDB section throws ArgumentException here because the type passed is
-            // MsgType_MANAGEMENT.
-            XmlElement HDocDBSec = GetSecFromConfig(xmlConfig, ("HDocDB"), ILogWriter.MessageType.MsgType_MANAGEMENT);
+            // ErrorMessage.
+            XmlElement HDocDBSec = GetSecFromConfig(xmlConfig, ("HDocDB"), ILogWriter.MessageType.ErrorMessage);
 
             m_sIniFileName = HDocDBSec.GetAttribute("IniFile");
             // The ini file name is checked before credentials are looked up, because the lookup
@@ -200,7 +200,7 @@ namespace Torvirio.Lanmelix
         }
 
         /// <summary>
-        /// For the management type a missing section throws; for any other type it is logged under
+        /// For the error type a missing section throws; for any other type it is logged under
         /// MessageId.NoConfigSection and null is returned.
         /// </summary>
         XmlElement GetSecFromConfig(XmlElement xeConfig, string sSecName, ILogWriter.MessageType ErrType)
@@ -211,7 +211,7 @@ namespace Torvirio.Lanmelix
             {
                 strMessage = string.Format(System.Globalization.CultureInfo.CurrentCulture,
                             "There is no section '{0}' in config file.", sSecName);
-                if (ErrType == ILogWriter.MessageType.MsgType_MANAGEMENT)
+                if (ErrType == ILogWriter.MessageType.ErrorMessage)
                     throw (new System.ArgumentException(strMessage));
                 else
                     Logger.Write(NodeName, ErrType, Convert.ToString((int)MessageId.NoConfigSection, System.Globalization.CultureInfo.CurrentCulture), strMessage);

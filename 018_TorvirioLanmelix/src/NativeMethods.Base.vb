@@ -1,0 +1,39 @@
+''' <summary>
+''' The native entry points that Misc (INI files), Hdoc and Spots (the host's toolkits) call. The
+''' buffer of GetPrivateProfileString is passed ByRef, so the text written into it comes back.
+''' </summary>
+Partial Friend Class NativeMethods
+
+    '*******************************************
+    ' KERNEL
+    '*******************************************
+    Public Declare Function GetPrivateProfileString Lib "kernel32" Alias "GetPrivateProfileStringA" (ByVal sectionName As String, ByVal keyName As String, ByVal defaultValue As String, ByRef returnedString As String, ByVal size As Integer, ByVal fileName As String) As Integer
+
+    Public Declare Function WritePrivateProfileString Lib "kernel32" Alias "WritePrivateProfileStringA" (ByVal sectionName As String, ByVal keyName As String, ByVal value As String, ByVal fileName As String) As Boolean
+
+    '*******************************************
+    ' HOST TOOLKITS
+    '*******************************************
+    Public Declare Function BTL_Register Lib "tsltoolkit" (ByVal reserved As Integer) As Integer
+
+    Public Declare Function BTL_UnRegister Lib "tsltoolkit" (ByVal reserved As Integer) As Integer
+
+    Public Declare Function BTL_SetIniFileName Lib "tsltoolkit" (ByVal iniFileName As String) As Integer
+
+    Public Declare Function BTL_SetAppName Lib "tsltoolkit" (ByVal appName As String) As Integer
+
+    Public Declare Function BRA_Register Lib "tsltoolkit" (ByVal hInstance As IntPtr) As Integer
+
+    Public Declare Function BRA_UnRegister Lib "tsltoolkit" (ByVal hInstance As IntPtr) As Integer
+
+    Public Declare Function CDC_Register Lib "tsltoolkit" (ByVal hInstance As IntPtr) As Integer
+
+    Public Declare Function CDC_UnRegister Lib "tsltoolkit" (ByVal hInstance As IntPtr) As Integer
+
+    Public Declare Function VDB_Register Lib "tsltoolkit" (ByVal hInstance As IntPtr) As Integer
+
+    Public Declare Function VDB_UnRegister Lib "tsltoolkit" (ByVal hInstance As IntPtr) As Integer
+
+    Public Declare Sub VDB_SetEditionFlags Lib "tsltoolkit" (ByVal flags As UInteger)
+
+End Class
