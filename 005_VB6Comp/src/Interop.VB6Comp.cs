@@ -106,7 +106,7 @@ namespace VB6Comp {
     [global::System.Runtime.InteropServices.TypeLibTypeAttribute(((short)(2)))]
     [global::System.Runtime.InteropServices.GuidAttribute("29A02408-2EB9-4D12-8D05-BF3726DCCD96")]
     [global::System.Runtime.InteropServices.ComSourceInterfacesAttribute("VB6Comp.__NotificationSink\0\0")]
-    public class NotificationSinkClass : _NotificationSink, NotificationSink, __NotificationSink_Event {
+    public partial class NotificationSinkClass : _NotificationSink, NotificationSink, __NotificationSink_Event {
         
         /// <summary>
         /// Dispatch ids must match _NotificationSink exactly. The extern body is provided by the

@@ -19,7 +19,7 @@ namespace HDocBase
 	/// </summary>
 	[ComImport, Guid("834B0166-D914-41BC-829A-801B1FB222A8")]
 	[TypeLibType(TypeLibTypeFlags.FHidden)]
-	public interface Base
+	public partial interface Base
 	{
 		#region Vanilla methods
 

@@ -336,5 +336,7 @@ namespace DalriLio {
         /// Highest bit in use. A new mask would take 0x200 to avoid overlapping an existing flag.
         /// </summary>
         hobjxmlAddSecurityClassId = 0x100,
+        husags_Unknown = 0,
+        husufresh_NoConstraints = 0,
     }
 }

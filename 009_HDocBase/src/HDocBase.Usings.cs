@@ -1,0 +1,2 @@
+// HDOCBASELib.cs names DBTreeRun without importing DalriLio, where it lives.
+global using DBTreeRun = DalriLio.DBTreeRun;
