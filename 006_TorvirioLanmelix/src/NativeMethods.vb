@@ -21,6 +21,6 @@ Partial Friend NotInheritable Class NativeMethods
 
     Public Declare Sub OEM_Release Lib "tdxmoem" ()
 
-    Public Declare Function OEM_GetText Lib "tdxmoem" (ByVal textId As Integer, ByRef buffer As String, ByVal bufferSize As Integer) As Integer
+    Public Declare Function OEM_GetText Lib "tdxmoem" (ByVal textId As Integer, ByVal buffer As String, ByVal bufferSize As Integer) As Integer
 
 End Class

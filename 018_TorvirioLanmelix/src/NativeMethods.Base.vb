@@ -1,15 +1,18 @@
+Imports System.Runtime.InteropServices
+
 ''' <summary>
-''' The native entry points that Misc (INI files), Hdoc and Spots (the host's toolkits) call. The
-''' buffer of GetPrivateProfileString is passed ByRef, so the text written into it comes back.
+''' The native entry points that Misc (INI files), Hdoc and Spots (the host's toolkits) call. A
+''' Declare passes a ByVal String by reference, so the text written into the buffer of
+''' GetPrivateProfileString comes back; the other strings go in only, and Nothing as NULL.
 ''' </summary>
 Partial Friend Class NativeMethods
 
     '*******************************************
     ' KERNEL
     '*******************************************
-    Public Declare Function GetPrivateProfileString Lib "kernel32" Alias "GetPrivateProfileStringA" (ByVal sectionName As String, ByVal keyName As String, ByVal defaultValue As String, ByRef returnedString As String, ByVal size As Integer, ByVal fileName As String) As Integer
+    Public Declare Function GetPrivateProfileString Lib "kernel32" Alias "GetPrivateProfileStringA" (<MarshalAs(UnmanagedType.LPStr)> ByVal sectionName As String, <MarshalAs(UnmanagedType.LPStr)> ByVal keyName As String, <MarshalAs(UnmanagedType.LPStr)> ByVal defaultValue As String, ByVal returnedString As String, ByVal size As Integer, <MarshalAs(UnmanagedType.LPStr)> ByVal fileName As String) As Integer
 
-    Public Declare Function WritePrivateProfileString Lib "kernel32" Alias "WritePrivateProfileStringA" (ByVal sectionName As String, ByVal keyName As String, ByVal value As String, ByVal fileName As String) As Boolean
+    Public Declare Function WritePrivateProfileString Lib "kernel32" Alias "WritePrivateProfileStringA" (<MarshalAs(UnmanagedType.LPStr)> ByVal sectionName As String, <MarshalAs(UnmanagedType.LPStr)> ByVal keyName As String, <MarshalAs(UnmanagedType.LPStr)> ByVal value As String, <MarshalAs(UnmanagedType.LPStr)> ByVal fileName As String) As Boolean
 
     '*******************************************
     ' HOST TOOLKITS
