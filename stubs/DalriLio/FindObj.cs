@@ -1,7 +1,7 @@
 // Stand-in for the DalriLio FindObj and FindCond components of the HyperDoc database: a search
-// condition, and the search of a type's objects by a collection of conditions. The search comes
-// with the database stand-in.
-using System;
+// condition, and the search of a type's objects in the database stand-in by a collection of
+// conditions, all of which an object must meet (HyperDoc.Database.Meets).
+using HyperDoc;
 using TSLDBTreeDef;
 
 namespace DalriLio
@@ -10,7 +10,15 @@ namespace DalriLio
     {
         public HObjSet Find(DBTreeRun dbr, ObjType ot, VBA.Collection colConds)
         {
-            throw new NotImplementedException();
+            return new HObjSetStandIn(((DBTreeRunStandIn)dbr).Database.GetObjects(ot).FindAll(o => MeetsAll(o, colConds)));
+        }
+
+        private static bool MeetsAll(DataObject o, VBA.Collection colConds)
+        {
+            foreach (FindCond fc in colConds)
+                if (!Database.Meets(o.GetValue(fc.m_AttribDef.GetName()), fc.m_iCondition, fc.m_sValue, fc.m_AttribDef.IsNumeric()))
+                    return false;
+            return true;
         }
     }
 

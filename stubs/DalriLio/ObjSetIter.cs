@@ -1,29 +1,44 @@
 // Stand-in for the DalriLio ObjSetIter component of the HyperDoc database: walks the objects of
-// an HObjSet within one hierarchy. Its behaviour comes with the database stand-in.
+// an HObjSet within one hierarchy of the database stand-in, passing over those not placed in it.
 using System;
+using System.Collections.Generic;
+using HyperDoc;
 
 namespace DalriLio
 {
     public class ObjSetIterStandIn : ObjSetIter
     {
+        private List<DataObject> m_Objects;
+        private DBTreeStandIn m_Tree;
+        private int m_lNext;
+
         public void Init(ref HObjSet hos)
         {
-            throw new NotImplementedException();
+            m_Objects = ((HObjSetStandIn)hos).Objects;
+            m_lNext = 0;
         }
 
         public void SetDBTree(ref DBTree t)
         {
-            throw new NotImplementedException();
+            m_Tree = (DBTreeStandIn)t;
         }
 
         public HObject GetFirst()
         {
-            throw new NotImplementedException();
+            m_lNext = 0;
+            return GetNext();
         }
 
+        /// <summary>The next object of the set that has a place in the hierarchy, or null past the last.</summary>
         public HObject GetNext()
         {
-            throw new NotImplementedException();
+            while (m_lNext < m_Objects.Count)
+            {
+                TreeNode node = TreeNode.Find(m_Tree.GetTreeDef(), m_Objects[m_lNext++]);
+                if (node != null)
+                    return new HObjectStandIn(node, m_Tree);
+            }
+            return null;
         }
 
         public void SetReturnDerived(ref bool fReturnDerived)

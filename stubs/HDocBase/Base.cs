@@ -1,6 +1,6 @@
 // Stand-in for the HDocBase Base component of the HyperDoc host: the session that opens the
-// database and hands out its tools (DBA, DBTreeRun, document manager). Its behaviour comes with
-// the database stand-in, which keeps its data in the file that OpenDB's INI file names.
+// database stand-in (HyperDoc.Database, kept in the data file that OpenDB's INI file names) for
+// a user the data file holds, and hands out its tools (DBA, DBTreeRun, document manager).
 using System;
 using DalriLio;
 using MSXML2;
@@ -15,6 +15,10 @@ namespace HDocBase
 {
     public class BaseStandIn : Base
     {
+        private DBA m_DBA;
+        private bool m_fToolsReady;
+        private DocumentDatabase m_DocMan;
+
         public void SetUISink(IUISink uis)
         {
             throw new NotImplementedException();
@@ -32,7 +36,7 @@ namespace HDocBase
 
         public _DBA GetDBA()
         {
-            throw new NotImplementedException();
+            return m_DBA;
         }
 
         public string GetCommonLoginUserName()
@@ -70,9 +74,10 @@ namespace HDocBase
             throw new NotImplementedException();
         }
 
+        /// <summary>The database's run-time side once InitTools has run, else null.</summary>
         public DBTreeRun GetDBTreeRun()
         {
-            throw new NotImplementedException();
+            return m_fToolsReady ? new DBTreeRunStandIn(m_DBA.Database) : null;
         }
 
         public Collection GetDocTypes()
@@ -92,12 +97,14 @@ namespace HDocBase
 
         public DocumentDatabase GetDocMan()
         {
-            throw new NotImplementedException();
+            if (m_DocMan == null && m_fToolsReady)
+                m_DocMan = new DocumentDatabase(m_DBA.Database);
+            return m_DocMan;
         }
 
         public void UnInitDocMan()
         {
-            throw new NotImplementedException();
+            m_DocMan = null;
         }
 
         public Presents GetPresents()
@@ -120,14 +127,17 @@ namespace HDocBase
             throw new NotImplementedException();
         }
 
+        /// <summary>True when DB is the session OpenDB opened.</summary>
         public bool InitTools(_DBA DB)
         {
-            throw new NotImplementedException();
+            m_fToolsReady = DB != null && DB == m_DBA;
+            return m_fToolsReady;
         }
 
         public void UnInitTools()
         {
-            throw new NotImplementedException();
+            m_fToolsReady = false;
+            m_DocMan = null;
         }
 
         public void SetOpenDBParams(bool fMSAccess, string sExternalMDB, string sExternalMDA)
@@ -140,14 +150,22 @@ namespace HDocBase
             throw new NotImplementedException();
         }
 
+        /// <summary>
+        /// Opens the database the INI file names for the user: null when its data file holds no
+        /// such user with that password. A missing INI or data file throws.
+        /// </summary>
         public _DBA OpenDB(ref string sUserName, ref string sPassword, string sDBVer, bool fDoubleLogin, string parIniFileName, string sVariantID, ref object vDBActVer)
         {
-            throw new NotImplementedException();
+            HyperDoc.Database db = HyperDoc.Database.OpenIni(parIniFileName);
+            string sUser = db.FindUser(sUserName, sPassword);
+            m_DBA = sUser == null ? null : new DBA(db, sUser);
+            return m_DBA;
         }
 
         public void CloseDB()
         {
-            throw new NotImplementedException();
+            UnInitTools();
+            m_DBA = null;
         }
 
         public TSLLOG.Logger GetLogger()

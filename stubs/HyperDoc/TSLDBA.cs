@@ -1,5 +1,6 @@
-// Stand-in for the TSLDBA type library (the HyperDoc host's database access): the open database
-// session that HDocBase.Base.OpenDB hands back. Its behaviour comes with the database stand-in.
+// Stand-in for the TSLDBA type library (the HyperDoc host's database access): the open session of
+// the database stand-in (HyperDoc.Database) that HDocBase.Base.OpenDB hands back for a user the
+// data file holds.
 using System;
 
 namespace TSLDBA
@@ -13,14 +14,29 @@ namespace TSLDBA
 
     public class DBA : _DBA
     {
+        private readonly HyperDoc.Database m_Db;
+        private readonly string m_sUserName;
+
+        public DBA(HyperDoc.Database db, string sUserName)
+        {
+            m_Db = db;
+            m_sUserName = sUserName;
+        }
+
+        /// <summary>The database of the session.</summary>
+        public HyperDoc.Database Database
+        {
+            get { return m_Db; }
+        }
+
         public string GetUserName()
         {
-            throw new NotImplementedException();
+            return m_sUserName;
         }
 
         public string DBPrefix
         {
-            get { throw new NotImplementedException(); }
+            get { return m_Db.Prefix; }
         }
     }
 

@@ -1,20 +1,32 @@
-// Stand-in for the TSLDocMan type library (the HyperDoc host's document manager). Its behaviour
-// comes with the database stand-in.
-using System;
-
+// Stand-in for the TSLDocMan type library (the HyperDoc host's document manager): the logical
+// documents of the database stand-in (HyperDoc.Database).
 namespace TSLDocMan
 {
     public class DocumentDatabase
     {
-        /// <summary>The document of that id, or null.</summary>
+        private readonly HyperDoc.Database m_Db;
+        private bool m_fCopyDocsOnAttach;
+
+        public DocumentDatabase(HyperDoc.Database db)
+        {
+            m_Db = db;
+        }
+
+        /// <summary>The logical document (its LogDoc element in the data file) of that ID, or null.</summary>
         public object FindDocument(string sDocId)
         {
-            throw new NotImplementedException();
+            return m_Db.FindDocument(sDocId);
+        }
+
+        /// <summary>Whether attaching a document copies its files into the database.</summary>
+        public bool CopyDocsOnAttach
+        {
+            get { return m_fCopyDocsOnAttach; }
         }
 
         public void SetCopyDocsOnAttach(bool fCopy)
         {
-            throw new NotImplementedException();
+            m_fCopyDocsOnAttach = fCopy;
         }
     }
 }
