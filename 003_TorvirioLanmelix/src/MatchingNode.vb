@@ -398,11 +398,11 @@ Partial Public Class MatchingNode
             ThrowException("Invalid input XML format.")
         End If
 
-        ValidateInputXml(m_hoInputXML.HobjectXml)
+        ValidateInputXml(m_hoInputXML.Element)
 
         ' The input must contain a Hierarchy with a Name attribute. Otherwise SelectSingleNode
         ' returns Nothing and this line throws.
-        Dim sHName As String = m_hoInputXML.HobjectXml.SelectSingleNode("Hierarchies/Hierarchy/@Name").InnerText
+        Dim sHName As String = m_hoInputXML.Element.SelectSingleNode("Hierarchies/Hierarchy/@Name").InnerText
 
         ' The name goes into the markup unescaped, so a quote, '<' or '&' in it makes LoadXml
         ' fail.
@@ -433,18 +433,18 @@ Partial Public Class MatchingNode
         InitTopSiblingsIfNeeded(htTopSiblings, sHName, sRootTobis)
 
         'go thru all hobject elements with given class and match
-        For Each xeHL In m_hoInputXML.HobjectXml.SelectNodes("Hierarchies/Hierarchy//HObject[@Class='" & sRootTobis & "']")
+        For Each xeHL In m_hoInputXML.Element.SelectNodes("Hierarchies/Hierarchy//HObject[@Class='" & sRootTobis & "']")
             ' Every object of the root class anywhere in the hierarchy is matched at root level,
             ' with no parent.
             MatchObj(CmpObj, xeHL, sHName, Nothing, htTopSiblings, True, rHDocImp)
         Next
         ' Must follow all root matches. Each match removes its object from htTopSiblings, so only
         ' unmatched database objects are added as deleted.
-        AddTopNotMatchedChildrenAsDeleted(m_hoInputXML.HobjectXml, htTopSiblings)
+        AddTopNotMatchedChildrenAsDeleted(m_hoInputXML.Element, htTopSiblings)
 
         'read LogDoc from HyperDoc and mark them at matched
         ' we must verify that mdoc is present under the HL (not links under the objects)
-        Dim xeLog As XmlElement = m_hoInputXML.HobjectXml.SelectSingleNode("//LogDocs/LogDoc")
+        Dim xeLog As XmlElement = m_hoInputXML.Element.SelectSingleNode("//LogDocs/LogDoc")
         ' Only the first LogDoc is matched.
         If Not xeLog Is Nothing Then
             Dim sID As String
@@ -668,7 +668,7 @@ Partial Public Class MatchingNode
         InitTOBISActions(xmlCurrentHobject.OwnerDocument)
 
         'get Hdoc part from input XML
-        Dim sHierName As String = m_hoInputXML.HobjectXml.SelectSingleNode("Hierarchies/Hierarchy/@Name").InnerText
+        Dim sHierName As String = m_hoInputXML.Element.SelectSingleNode("Hierarchies/Hierarchy/@Name").InnerText
 
         Dim sClass As String = xmlCurrentHobject.GetAttribute("Class")
         Dim sAction As String
@@ -1383,7 +1383,7 @@ Partial Public Class MatchingNode
         LogHObject(ILogWriter.MessageType.ErrorMessage, MessageId.BadParent, String.Format(CultureInfo.CurrentCulture, sMsg, sGUID), xeInputHObj)
         sActionList.Add(ActionDispatcher.Action.Abort, "Abort")
         sActionList.Add(ActionDispatcher.Action.Skip, "Skip")
-        sActionList.Add(ActionDispatcher.Action.ReparentInDB, "Reparent object in DB")
+        sActionList.Add(ActionDispatcher.Action.FixDB, "Reparent object in DB")
 
         'Get the action and execute them
         Actions.Context = New ContextForEvent(InputClassInfos, xeInputHObj, "", sMsg, sActionList)
@@ -1396,7 +1396,7 @@ Partial Public Class MatchingNode
                 Dim s As String = "Object (and all its children) was skipped."
                 LogHObject(ILogWriter.MessageType.InfoMessage, MessageId.ObjectSkipped, s, xeInputHObj)
                 Exit Sub
-            Case ActionDispatcher.Action.ReparentInDB
+            Case ActionDispatcher.Action.FixDB
                 If MoveObjectInDBToDifferentParent(xeInputHObj, hoHDocFound) Then 'here we have deficiency for multiparent
                     Dim s As String = "Object found in DB with ID '{0}' will be moved to proper parent."
                     LogHObject(ILogWriter.MessageType.InfoMessage, MessageId.BadParent, String.Format(CultureInfo.CurrentCulture, s, hoHDocFound.GetDBObject.GetKeyVal.GetRow.Item(1)), xeInputHObj)
@@ -1455,7 +1455,7 @@ Partial Public Class MatchingNode
         LogHObject(ILogWriter.MessageType.ErrorMessage, MessageId.WrongKey, s, xeInputHObj)
         sActionList.Add(ActionDispatcher.Action.Abort, "Abort")
         sActionList.Add(ActionDispatcher.Action.Skip, "Skip")
-        sActionList.Add(ActionDispatcher.Action.FixKeyInTobis, "Fix in TOBIS")
+        sActionList.Add(ActionDispatcher.Action.FixTobis, "Fix in TOBIS")
 
         'Get the action and execute them
         Actions.Context = New ContextForEvent(InputClassInfos, xeInputHObj, "", s, sActionList)
@@ -1468,7 +1468,7 @@ Partial Public Class MatchingNode
                 s = "Object (and all its children) was skipped."
                 LogHObject(ILogWriter.MessageType.InfoMessage, MessageId.ObjectSkipped, s, xeInputHObj)
                 Exit Sub
-            Case ActionDispatcher.Action.FixKeyInTobis
+            Case ActionDispatcher.Action.FixTobis
                 FixIdBlockInTobis(xeInputHObj, cHDocKeys)
             Case Else
                 ThrowException(String.Format(CultureInfo.CurrentCulture, "Supplied action not valid for '{0}' event.", EventId.WrongKey.ToString))

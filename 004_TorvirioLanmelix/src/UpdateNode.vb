@@ -414,11 +414,11 @@ Public Class UpdateNode
     'verify and log error if it is the case
     'and the action is registered with that purpose
     Private Sub CheckResult(ByVal result As RequestResult, ByVal ev As EventId)
-        ' Any action other than Proceed, such as Abort or Ignore, throws. The per-object
+        ' Any action other than Proceed, such as Abort or Skip, throws. The per-object
         ' context is set first so the dispatcher sees the data of the object being processed.
         If result.ResultCode <> 0 Then
             Actions.Context = m_Contxt4Evs
-            Dim act As Base.ActionDispatcher.Action = Actions.Item(ev.ToString())
+            Dim act As Base.ActionDispatcher.Action = Actions.GetAction(ev.ToString())
             If act <> Base.ActionDispatcher.Action.Proceed Then ThrowException(result.ErrorMessage)
         End If
     End Sub
@@ -540,16 +540,16 @@ Public Class UpdateNode
         If m_fFindDeletedObjects Then Return
         If xeHObjs.SelectSingleNode("//HObject[@Status='del']") Is Nothing Then Return
         hash.Add(Base.ActionDispatcher.Action.Abort, "Abort")
-        hash.Add(Base.ActionDispatcher.Action.Ignore, "Filter out objects to be deleted")
+        hash.Add(Base.ActionDispatcher.Action.Skip, "Filter out objects to be deleted")
         hash.Add(Base.ActionDispatcher.Action.Proceed, "Proceed with delete")
         Dim cntxt As ContextForEvent = New ContextForEvent("Deleting objects", msg + " " + optn, hash)
         Actions.Context = cntxt
 
-        ' Abort, or any action other than Proceed or Ignore, stops processing.
-        Select Case Actions.Item(EventId.ObjectsToBeDeletedFromDB.ToString())
+        ' Abort, or any action other than Proceed or Skip, stops processing.
+        Select Case Actions.GetAction(EventId.ObjectsToBeDeletedFromDB.ToString())
             Case Base.ActionDispatcher.Action.Proceed
                 LogInfo("Objects will be deleted from database.")
-            Case Base.ActionDispatcher.Action.Ignore
+            Case Base.ActionDispatcher.Action.Skip
                 m_fFindDeletedObjects = True
             Case Else
                 Throw New LanmelixException(msg)

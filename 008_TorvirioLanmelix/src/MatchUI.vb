@@ -639,11 +639,11 @@ Public Class MatchUI
                 ' it, which also switches it off.
                 If .UseIdBlock Then
                     If dlgMatchFields.chkUseIDBlock.CheckState = System.Windows.Forms.CheckState.Unchecked Then
-                        .SetMatchFields(dlgMatchFields.HashtableToSend)
+                        .SetMatchFields(dlgMatchFields.Fields)
                         .UseIdBlock = False
                     End If
                 Else
-                    .SetMatchFields(dlgMatchFields.HashtableToSend)
+                    .SetMatchFields(dlgMatchFields.Fields)
                 End If
             End If
         End With

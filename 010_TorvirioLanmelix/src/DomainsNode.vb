@@ -619,8 +619,8 @@ Public Class DomainsNode
                  ho, cis)
 
         ' prepare actions description
-        ht.Add(ActionDispatcher.Action.actAbort, "Abort")
-        ht.Add(ActionDispatcher.Action.actSkip, "Skip")
+        ht.Add(ActionDispatcher.Action.Abort, "Abort")
+        ht.Add(ActionDispatcher.Action.Skip, "Skip")
 
 
         ' set actions and resolve conflict
@@ -628,15 +628,15 @@ Public Class DomainsNode
 
         ' select flow according to action
         Select Case Me.Actions(EventIds.Ev.evNoKey.ToString)
-            Case ActionDispatcher.Action.actAbort
+            Case ActionDispatcher.Action.Abort
                 Throw New LanmelixException(sMessage)
-            Case ActionDispatcher.Action.actSkip
+            Case ActionDispatcher.Action.Skip
 
-            Case ActionDispatcher.Action.actFixXml
+            Case ActionDispatcher.Action.FixXml
                 ' illegal actions
                 ThrowInvActionException(EventIds.Ev.evNoKey)
 
-            Case ActionDispatcher.Action.actFixTobis
+            Case ActionDispatcher.Action.FixTobis
                 ThrowInvActionException(EventIds.Ev.evNoKey)
 
             Case Else
@@ -667,23 +667,23 @@ Public Class DomainsNode
                  ho, cis)
 
         ' prepare actions description
-        ht.Add(ActionDispatcher.Action.actAbort, "Abort")
-        ht.Add(ActionDispatcher.Action.actSkip, "Skip")
+        ht.Add(ActionDispatcher.Action.Abort, "Abort")
+        ht.Add(ActionDispatcher.Action.Skip, "Skip")
 
         ' set actions and resolve conflict
         Me.Actions.Context = New ContextForEvent(cis, ho, "", sMessage, ht)
 
         ' select flow according to action
         Select Case Me.Actions(EventIds.Ev.evKeyNonUnique.ToString)
-            Case ActionDispatcher.Action.actAbort
+            Case ActionDispatcher.Action.Abort
                 Throw New LanmelixException(sMessage)
-            Case ActionDispatcher.Action.actSkip
+            Case ActionDispatcher.Action.Skip
 
-            Case ActionDispatcher.Action.actFixXml
+            Case ActionDispatcher.Action.FixXml
                 ' illegal actions
                 ThrowInvActionException(EventIds.Ev.evKeyNonUnique)
 
-            Case ActionDispatcher.Action.actFixTobis
+            Case ActionDispatcher.Action.FixTobis
                 ThrowInvActionException(EventIds.Ev.evKeyNonUnique)
 
             Case Else
@@ -711,25 +711,25 @@ Public Class DomainsNode
                  sMessage, ho, cis)
 
         ' prepare actions description
-        ht.Add(ActionDispatcher.Action.actAbort, "Abort")
-        ht.Add(ActionDispatcher.Action.actSkip, "Skip")
-        ht.Add(ActionDispatcher.Action.actFixXml, "Fix in XML")
-        ht.Add(ActionDispatcher.Action.actFixTobis, "Fix in TOBIS")
+        ht.Add(ActionDispatcher.Action.Abort, "Abort")
+        ht.Add(ActionDispatcher.Action.Skip, "Skip")
+        ht.Add(ActionDispatcher.Action.FixXml, "Fix in XML")
+        ht.Add(ActionDispatcher.Action.FixTobis, "Fix in TOBIS")
 
         ' set actions and resolve conflict
         Me.Actions.Context = New ContextForEvent(cis, ho, "", sMessage, ht)
 
         ' select flow according to action
         Select Case Me.Actions(EventIds.Ev.evErrGuid.ToString)
-            Case ActionDispatcher.Action.actAbort
+            Case ActionDispatcher.Action.Abort
                 Throw New LanmelixException(sMessage)
-            Case ActionDispatcher.Action.actSkip
+            Case ActionDispatcher.Action.Skip
 
-            Case ActionDispatcher.Action.actFixXml
+            Case ActionDispatcher.Action.FixXml
                 ' try to fetch current GUID
                 Me.FixGUID(ho, cis)
 
-            Case ActionDispatcher.Action.actFixTobis
+            Case ActionDispatcher.Action.FixTobis
                 ' add GUID in TOBIS
                 ' since current GUID maybe already registered (as ague current one must be an alias)
                 ' set up GUID alias flag
@@ -760,25 +760,25 @@ Public Class DomainsNode
                  sMessage, ho, cis)
 
         ' prepare actions description
-        ht.Add(ActionDispatcher.Action.actAbort, "Abort")
-        ht.Add(ActionDispatcher.Action.actSkip, "Skip")
-        ht.Add(ActionDispatcher.Action.actFixXml, "Fix in XML")
+        ht.Add(ActionDispatcher.Action.Abort, "Abort")
+        ht.Add(ActionDispatcher.Action.Skip, "Skip")
+        ht.Add(ActionDispatcher.Action.FixXml, "Fix in XML")
 
         ' set actions and resolve conflict
         Me.Actions.Context = New ContextForEvent(cis, ho, "", sMessage, ht)
 
         ' select flow according to action
         Select Case Me.Actions(EventIds.Ev.evGuidNonUnique.ToString)
-            Case ActionDispatcher.Action.actAbort
+            Case ActionDispatcher.Action.Abort
                 Throw New LanmelixException(sMessage)
-            Case ActionDispatcher.Action.actSkip
+            Case ActionDispatcher.Action.Skip
                 ' Erroneous with NonUniqGuid gets the object removed and skipped by CheckInTOBIS.
                 ho.Status = Status.Erroneous
                 ho.ErrorNumber = ErrorMasks.NonUniqGuid
-            Case ActionDispatcher.Action.actFixXml
+            Case ActionDispatcher.Action.FixXml
                 Me.ClearGUID(ho, cis)
 
-            Case ActionDispatcher.Action.actFixTobis
+            Case ActionDispatcher.Action.FixTobis
                 ThrowInvActionException(EventIds.Ev.evKeyNonUnique)
 
             Case Else
@@ -809,25 +809,25 @@ Public Class DomainsNode
                      sMessage, ho, cis)
 
             ' prepare actions description
-            ht.Add(ActionDispatcher.Action.actAbort, "Abort")
-            ht.Add(ActionDispatcher.Action.actSkip, "Skip")
-            ht.Add(ActionDispatcher.Action.actFixXml, "Fix in XML")
-            ht.Add(ActionDispatcher.Action.actFixTobis, "Fix in TOBIS")
+            ht.Add(ActionDispatcher.Action.Abort, "Abort")
+            ht.Add(ActionDispatcher.Action.Skip, "Skip")
+            ht.Add(ActionDispatcher.Action.FixXml, "Fix in XML")
+            ht.Add(ActionDispatcher.Action.FixTobis, "Fix in TOBIS")
 
             ' set actions and resolve conflict
             Me.Actions.Context = New ContextForEvent(cis, ho, "", sMessage, ht)
 
             ' select flow according to action
             Select Case Me.Actions(EventIds.Ev.evErrIdBlock.ToString)
-                Case ActionDispatcher.Action.actAbort
+                Case ActionDispatcher.Action.Abort
                     Throw New LanmelixException(sMessage)
-                Case ActionDispatcher.Action.actSkip
+                Case ActionDispatcher.Action.Skip
 
-                Case ActionDispatcher.Action.actFixXml
+                Case ActionDispatcher.Action.FixXml
                     ' change values of all fields missing or incorrect in xml
                     Me.FixIdBlockAccTobis(ho, cis, True)
 
-                Case ActionDispatcher.Action.actFixTobis
+                Case ActionDispatcher.Action.FixTobis
                     Me.FixIdBlockInTobis(ho, cis)
 
                 Case Else

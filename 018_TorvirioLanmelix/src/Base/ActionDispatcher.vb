@@ -55,6 +55,7 @@ Namespace Base
       Ask
       FixTobis
       FixDB
+      Proceed
     End Enum
     ''' <summary>
     ''' m_Storage holds configured actions and m_Default holds answers remembered with ApplyForAll,
@@ -115,6 +116,8 @@ Namespace Base
             act = Action.FixTobis
           Case "fixdb"
             act = Action.FixDB
+          Case "proceed"
+            act = Action.Proceed
           Case Else
             Throw New LanmelixException(String.Format(
               CultureInfo.CurrentCulture,
