@@ -43,6 +43,10 @@ Public Module Misc
     ''' </summary>
     Private g_ni As NumberFormatInfo
     ''' <summary>
+    ''' The first schema error ValidationEventHandler met in the running validation.
+    ''' </summary>
+    Private g_sValidationError As String
+    ''' <summary>
     ''' translate folds a to z to upper case, and callers pass UCase(name), so names match
     ''' regardless of case: tobisusername finds TobisUserName. Letters outside a to z are not folded
     ''' on the document side.
@@ -1608,7 +1612,9 @@ Finally_1:
             'And then import given node into this document
             xml.OwnerDocument.Schemas.Add(schemaTargetNamespace, xmlrdr)
             ' As above, the whole owner document is validated against all schemas added so far.
+            g_sValidationError = Nothing
             xml.OwnerDocument.Validate(validationHandler)
+            If g_sValidationError IsNot Nothing Then Return New ValidateReplyData(g_sValidationError, False)
         Catch ex As XmlException
             Console.WriteLine(ex.Message)
 
@@ -1639,7 +1645,9 @@ Finally_1:
             xml.OwnerDocument.Schemas.Add(schemaTargetNamespace, schemaFile)
             ' Validate checks the whole owner document, not only the given element, against every
             ' schema added to it. Schemas.Add accumulates across calls on the same document.
+            g_sValidationError = Nothing
             xml.OwnerDocument.Validate(validationHandler)
+            If g_sValidationError IsNot Nothing Then Return New ValidateReplyData(g_sValidationError, False)
         Catch ex As XmlException
             Console.WriteLine(ex.Message)
             Return New ValidateReplyData(ex.Message, False)
@@ -1656,12 +1664,12 @@ Finally_1:
     ''' <remarks></remarks>
     Private Sub ValidationEventHandler(ByVal sender As Object, ByVal e As ValidationEventArgs)
 
-        ' Errors and warnings are only written to the console. Nothing here records them in a
-        ' reply.
+        ' Errors and warnings are written to the console; the first error is kept for the reply.
         Select Case e.Severity
 
             Case XmlSeverityType.Error
                 Console.WriteLine("Error: {0}", e.Message)
+                If g_sValidationError Is Nothing Then g_sValidationError = e.Message
             Case XmlSeverityType.Warning
                 Console.WriteLine("Warning {0}", e.Message)
         End Select
