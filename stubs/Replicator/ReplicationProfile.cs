@@ -1,14 +1,137 @@
 // Stand-in for the Replicator ReplicationProfile component of the HyperDoc host: a replication
-// profile that, on Execute, writes an export package of the database to files. Its behaviour
-// comes with the database stand-in.
+// profile that, on Execute, writes an export package of the database stand-in (HyperDoc.Database,
+// reached through the session's DBA) into the destination folder:
+//   the package file (SetDestinationTypeFile's sPackage): <Package><file type="HDocData" name=".."/>
+//     <file type="Spots" name="...tvd"/>..</Package>;
+//   the HDocData file: <HDocDatabase version="1.0"><ObjectTypes><ObjectType TableName DisplayName>
+//     <DBObject Type><ObjectAttr Name Value/>..</DBObject>..</ObjectType></ObjectTypes>
+//     <LogDocs>(the documents linked to those objects, each Spots as <Spots File="...tvd"/>)</LogDocs>
+//     <Links>(the links between them)</Links></HDocDatabase>;
+//   one drawing file (.tvd, the Spots element as the TSLVDB stand-in reads it) per Spots.
+// The objects are those of the content's ObjectList (ObjectType Name, DBObject with the key's
+// ObjectAttr) in its hierarchy, or the hierarchy's root with option AllObjects 1; option SubTrees 1
+// adds the objects below them, FullParentData 1 those above, and Spots 0 leaves the spots out. The
+// stand-in always exports in full (no filter, not incremental) and only the members Hdoc calls
+// work. Execute is False for a hierarchy or object type the database doesn't know.
 using System;
+using System.Collections.Generic;
+using System.IO;
+using System.Xml;
 using HDocBase;
+using HyperDoc;
 using MSXML2;
+using TSLDBTreeDef;
 
 namespace Replicator
 {
     public class ReplicationProfileStandIn : ReplicationProfile
     {
+        private const string HDocDataFile = "HDocData.xml";
+
+        private readonly XmlDocument m_Content = new XmlDocument();
+        private readonly Dictionary<string, string> m_Options = new Dictionary<string, string>(StringComparer.OrdinalIgnoreCase);
+        private string m_sDir = "";
+        private string m_sPackage = "";
+
+        private string Option(string sName)
+        {
+            string sVal;
+            return m_Options.TryGetValue(sName, out sVal) ? sVal : "0";
+        }
+
+        /// <summary>
+        /// Adds the DBObject elements of the objects to export in the hierarchy td (see the top);
+        /// False when the ObjectList names an object type the database doesn't know.
+        /// </summary>
+        private bool AddObjects(Database db, TreeDef td, List<XmlElement> objects)
+        {
+            List<HyperDoc.TreeNode> starts = new List<HyperDoc.TreeNode>();
+            if (Option("AllObjects") == "1")
+                starts.Add(HyperDoc.TreeNode.GetRoot(td));
+            else
+                foreach (XmlElement xeType in m_Content.SelectNodes("//ObjectList/ObjectType"))
+                {
+                    ObjType ot = db.TreeDef.GetObjTypes().Item(xeType.GetAttribute("Name"));
+                    if (ot == null)
+                        return false;
+                    foreach (XmlElement xeObj in xeType.SelectNodes("DBObject"))
+                    {
+                        DataObject o = Find(db, ot, xeObj);
+                        HyperDoc.TreeNode node = o == null ? null : HyperDoc.TreeNode.Find(td, o);
+                        if (node != null)
+                            starts.Add(node);
+                    }
+                }
+            foreach (HyperDoc.TreeNode start in starts)
+            {
+                AddBranch(start, Option("SubTrees") == "1", objects);
+                for (HyperDoc.TreeNode up = start.GetParent(); up != null && Option("FullParentData") == "1"; up = up.GetParent())
+                    AddBranch(up, false, objects);
+            }
+            return true;
+        }
+
+        private static void AddBranch(HyperDoc.TreeNode node, bool fSubTree, List<XmlElement> objects)
+        {
+            if (!node.IsRoot && !objects.Contains(node.Object.Element))
+                objects.Add(node.Object.Element);
+            if (fSubTree || node.IsRoot)
+                foreach (HyperDoc.TreeNode child in node.GetChildren())
+                    AddBranch(child, fSubTree, objects);
+        }
+
+        /// <summary>The object of type ot whose key fields hold the values of xeObj's ObjectAttr, or null.</summary>
+        private static DataObject Find(Database db, ObjType ot, XmlElement xeObj)
+        {
+            KeyDef kd = ot.GetKeyDef();
+            List<string> values = new List<string>();
+            for (int i = 1; i <= kd.Count; i++)
+            {
+                XmlElement xeAttr = (XmlElement)xeObj.SelectSingleNode("ObjectAttr[@Name='" + kd.Item(i).GetName() + "']");
+                values.Add(xeAttr == null ? "" : xeAttr.GetAttribute("Value"));
+            }
+            return db.FindObject(ot, kd, values);
+        }
+
+        /// <summary>Whether the link's DBObject is one of the objects exported.</summary>
+        private static bool IsExported(Database db, XmlElement xeLink, List<XmlElement> objects)
+        {
+            XmlElement xeObj = (XmlElement)xeLink.SelectSingleNode("DBObject");
+            ObjType ot = db.TreeDef.GetObjTypes().Item(xeObj.GetAttribute("Type"));
+            DataObject o = ot == null ? null : Find(db, ot, xeObj);
+            return o != null && objects.Contains(o.Element);
+        }
+
+        /// <summary>Adds a copy of the document, each of its Spots written to a drawing file (or left out with option Spots 0).</summary>
+        private void AddDocument(XmlElement xeDocs, XmlElement xeDoc, XmlElement xePkg)
+        {
+            XmlElement xeCopy = (XmlElement)xeDocs.AppendChild(xeDocs.OwnerDocument.ImportNode(xeDoc, true));
+            int n = 0;
+            foreach (XmlElement xeSpots in xeCopy.SelectNodes("PhysDoc/Spots"))
+            {
+                if (Option("Spots") == "1")
+                {
+                    XmlElement xeRef = xeDocs.OwnerDocument.CreateElement("Spots");
+                    string sFile = string.Join("_", xeDoc.GetAttribute("ID").Split(Path.GetInvalidFileNameChars())) + "_" + (++n) + ".tvd";
+                    XmlDocument xdDrawing = new XmlDocument();
+                    xdDrawing.AppendChild(xdDrawing.ImportNode(xeSpots, true));
+                    xdDrawing.Save(Path.Combine(m_sDir, sFile));
+                    AddFile(xePkg, "Spots", sFile);
+                    xeRef.SetAttribute("File", sFile);
+                    xeSpots.ParentNode.ReplaceChild(xeRef, xeSpots);
+                }
+                else
+                    xeSpots.ParentNode.RemoveChild(xeSpots);
+            }
+        }
+
+        private static void AddFile(XmlElement xePkg, string sType, string sName)
+        {
+            XmlElement xeFile = (XmlElement)xePkg.AppendChild(xePkg.OwnerDocument.CreateElement("file"));
+            xeFile.SetAttribute("type", sType);
+            xeFile.SetAttribute("name", sName);
+        }
+
         public void SetAllContent(IXMLDOMElement xe)
         {
             throw new NotImplementedException();
@@ -21,7 +144,7 @@ namespace Replicator
 
         public void SetAllContentXML(ref string sXML)
         {
-            throw new NotImplementedException();
+            m_Content.LoadXml(sXML);
         }
 
         public string GetAllContentXML()
@@ -41,7 +164,7 @@ namespace Replicator
 
         public void SetOption(string sName, string sVal, ParamsSide psSide)
         {
-            throw new NotImplementedException();
+            m_Options[sName] = sVal;
         }
 
         public string GetOption(string sName, ParamsSide psSide)
@@ -86,7 +209,8 @@ namespace Replicator
 
         public void SetDestinationTypeFile(string sDir, string sSaveSignature, string sPackage, string sFilter, string sRefSign)
         {
-            throw new NotImplementedException();
+            m_sDir = sDir;
+            m_sPackage = Path.Combine(sDir, sPackage);
         }
 
         public void GetDestinationTypeFile(ref string sDir, ref string sSaveSignature, ref string sPackage, ref string sFilter, ref string sRefSign)
@@ -96,7 +220,7 @@ namespace Replicator
 
         public void SetIncremental(bool fIncremental)
         {
-            throw new NotImplementedException();
+            // A full export, always.
         }
 
         public bool GetIncremental()
@@ -106,7 +230,7 @@ namespace Replicator
 
         public void SetFilter(bool fFilter)
         {
-            throw new NotImplementedException();
+            // No filter, always.
         }
 
         public bool GetFilter()
@@ -126,7 +250,52 @@ namespace Replicator
 
         public bool Execute(Base HDBase, object psSide)
         {
-            throw new NotImplementedException();
+            Database db = ((TSLDBA.DBA)HDBase.GetDBA()).Database;
+            XmlDocument xdData = new XmlDocument();
+            XmlElement xeData = (XmlElement)xdData.AppendChild(xdData.CreateElement("HDocDatabase"));
+            xeData.SetAttribute("version", "1.0");
+            XmlElement xeTypes = (XmlElement)xeData.AppendChild(xdData.CreateElement("ObjectTypes"));
+            List<XmlElement> objects = new List<XmlElement>();
+            foreach (XmlElement xeHier in m_Content.SelectNodes("//Hierarchies/Hierarchy"))
+            {
+                TreeDef td = db.TreeDef.GetTreeDef(xeHier.GetAttribute("Name"));
+                if (td == null || !AddObjects(db, td, objects))
+                    return false;
+            }
+            foreach (XmlElement xeObj in objects)
+            {
+                string sType = xeObj.GetAttribute("Type");
+                XmlElement xeType = (XmlElement)xeTypes.SelectSingleNode("ObjectType[@TableName='" + sType + "']");
+                if (xeType == null)
+                {
+                    xeType = (XmlElement)xeTypes.AppendChild(xdData.CreateElement("ObjectType"));
+                    xeType.SetAttribute("TableName", sType);
+                    xeType.SetAttribute("DisplayName", db.TreeDef.GetObjTypes().Item(sType).GetDispName());
+                }
+                xeType.AppendChild(xdData.ImportNode(xeObj, true));
+            }
+            XmlDocument xdPkg = new XmlDocument();
+            XmlElement xePkg = (XmlElement)xdPkg.AppendChild(xdPkg.CreateElement("Package"));
+            AddFile(xePkg, "HDocData", HDocDataFile);
+            XmlElement xeDocs = (XmlElement)xeData.AppendChild(xdData.CreateElement("LogDocs"));
+            XmlElement xeLinks = (XmlElement)xeData.AppendChild(xdData.CreateElement("Links"));
+            XmlElement xeObjDocLinks = (XmlElement)xeLinks.AppendChild(xdData.CreateElement("ObjDocLinks"));
+            XmlElement xeSpotObjLinks = (XmlElement)xeLinks.AppendChild(xdData.CreateElement("SpotObjLinks"));
+            foreach (XmlElement xeLink in db.Document.SelectNodes("/HDocData/Links/ObjDocLinks/Link"))
+            {
+                XmlElement xeDoc = db.FindDocument(((XmlElement)xeLink.SelectSingleNode("LogDoc")).GetAttribute("ID"));
+                if (xeDoc == null || !IsExported(db, xeLink, objects))
+                    continue;
+                xeObjDocLinks.AppendChild(xdData.ImportNode(xeLink, true));
+                if (xeDocs.SelectSingleNode("LogDoc[@ID='" + xeDoc.GetAttribute("ID") + "']") == null)
+                    AddDocument(xeDocs, xeDoc, xePkg);
+            }
+            foreach (XmlElement xeLink in db.Document.SelectNodes("/HDocData/Links/SpotObjLinks/Link"))
+                if (xeDocs.SelectSingleNode("LogDoc[@ID='" + ((XmlElement)xeLink.SelectSingleNode("Spot")).GetAttribute("LogDocID") + "']") != null && IsExported(db, xeLink, objects))
+                    xeSpotObjLinks.AppendChild(xdData.ImportNode(xeLink, true));
+            xdData.Save(Path.Combine(m_sDir, HDocDataFile));
+            xdPkg.Save(m_sPackage);
+            return true;
         }
 
         public string GetID()
