@@ -87,6 +87,7 @@ Public Class Hdoc
                                  ByVal classInfos As Base.ClassInfoCollection) As MSXML2.DOMDocument30
 
       Dim typeName As String = xmlInputHObj.GetAttribute("Class")
+      m_hoInputXML = New HobjectXml(xmlInputHObj)
       Dim keys As Hashtable = Base.Misc.GetObjectAttributes(xmlInputHObj, typeName, "", classInfos)
 
       Return ExportExtended(hierarchyName, typeName, keys, objectOnly, directory)
@@ -131,6 +132,7 @@ Public Class Hdoc
          ' This rpl file is also the source of the header xml
          xmlHD = ExportUsingProfile(directory, xmlDoc, hierarchyName, _
                                    typeName, keyFieldName, keyFieldValue)
+         If xmlHD Is Nothing Then Return Nothing
          ' Before going on, fix up .tvd files in the export dir
          FixTVDFiles(xmlHD, directory)
 

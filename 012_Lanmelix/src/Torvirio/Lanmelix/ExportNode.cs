@@ -174,7 +174,7 @@ namespace Torvirio.Lanmelix
 
             string strMessage;
             string StylesheetReplacedTxt = StylesheetTxt.Replace("%XMLIDName%", XmlIdName);
-            m_xslt = Torvirio.Lanmelix.Base.Misc.SafeLoadXsl(StylesheetReplacedTxt);
+            m_xslt.Load(XmlReader.Create(new StringReader(StylesheetReplacedTxt)));
 
             // A missing HDocDB section throws ArgumentException here because the type passed is
             // ErrorMessage.
