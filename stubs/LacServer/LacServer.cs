@@ -16,19 +16,13 @@
 // (SpaceEditInfo, <SpaceEditInfo><Room GUID="..."><Field Name="...">...</Field></Room></SpaceEditInfo>).
 using System;
 using System.Collections.Generic;
-using System.IO;
-using System.Net;
-using System.Net.Sockets;
-using System.Text;
-using System.Threading;
 using System.Xml;
 
 namespace LacStandIn
 {
-    public class LacServer
+    public class LacServer : SoapStandIn.SoapServer
     {
         public const string NamespaceLac = "http://tempuri.org/LacSoapConnector/Service1";
-        private const string NamespaceSoap = "http://schemas.xmlsoap.org/soap/envelope/";
 
         // Status codes of LACExecCommand; 0 is success.
         public const int Success = 0, BadRequest = 1, NotLoggedIn = 2, UnknownCommand = 3, NotFound = 4;
@@ -39,86 +33,21 @@ namespace LacStandIn
             { "BYGGNAD-INFO", "Building" }, { "FORVOBJ-INFO", "Property" }, { "PLAN-INFO", "Floor" }, { "RUM-INFO", "Room" }
         };
 
-        private HttpListener m_Listener;
-        private Thread m_Thread;
-        private XmlDocument m_Data;
-        private string m_DataFile;
         private readonly HashSet<string> m_Sessions = new HashSet<string>();
 
-        public int Port { get; private set; }
+        protected override string EmptyData { get { return "<LAC/>"; } }
 
-        /// <summary>Loads the data file (when given and present) and serves on 127.0.0.1:port; port 0 takes a free one.</summary>
-        public void Start(int port, string dataFile)
-        {
-            m_DataFile = dataFile;
-            m_Data = new XmlDocument();
-            if (dataFile != null && File.Exists(dataFile))
-                m_Data.Load(dataFile);
-            else
-                m_Data.LoadXml("<LAC/>");
-            if (port == 0)
-            {
-                TcpListener probe = new TcpListener(IPAddress.Loopback, 0);
-                probe.Start();
-                port = ((IPEndPoint)probe.LocalEndpoint).Port;
-                probe.Stop();
-            }
-            Port = port;
-            m_Listener = new HttpListener();
-            m_Listener.Prefixes.Add("http://127.0.0.1:" + port + "/");
-            m_Listener.Start();
-            m_Thread = new Thread(Serve) { IsBackground = true };
-            m_Thread.Start();
-        }
-
-        public void Stop()
-        {
-            m_Listener.Close();
-            m_Thread.Join(5000);
-        }
-
-        private void Serve()
-        {
-            while (true)
-            {
-                HttpListenerContext ctx;
-                try { ctx = m_Listener.GetContext(); }
-                catch (Exception) { return; }   // Stop closed the listener
-                try { Answer(ctx); }
-                catch (Exception ex) { Console.Error.WriteLine(ex); }
-                finally { ctx.Response.Close(); }
-            }
-        }
+        protected override string Title { get { return "5D LAC"; } }
 
         // One SOAP call: <op><param>...</param></op> in the Body, <opResponse><opResult>xml</opResult></opResponse> back.
-        private void Answer(HttpListenerContext ctx)
+        protected override bool Respond(XmlElement xeCall, XmlElement xeBody)
         {
-            XmlDocument xdReq = new XmlDocument();
-            xdReq.Load(ctx.Request.InputStream);
-            XmlElement xeCall = xdReq.SelectSingleNode("/*[local-name()='Envelope']/*[local-name()='Body']/*") as XmlElement;
-            string sResult = null;
-            if (xeCall != null)
-                lock (m_Data)
-                    sResult = Call(xeCall.LocalName, xeCall);
-
-            XmlDocument xdResp = new XmlDocument();
-            XmlElement xeBody = (XmlElement)xdResp.AppendChild(xdResp.CreateElement("soap", "Envelope", NamespaceSoap))
-                .AppendChild(xdResp.CreateElement("soap", "Body", NamespaceSoap));
+            string sResult = Call(xeCall.LocalName, xeCall);
             if (sResult == null)
-            {
-                ctx.Response.StatusCode = 500;
-                XmlElement xeFault = (XmlElement)xeBody.AppendChild(xdResp.CreateElement("soap", "Fault", NamespaceSoap));
-                xeFault.AppendChild(xdResp.CreateElement("faultcode")).InnerText = "soap:Client";
-                xeFault.AppendChild(xdResp.CreateElement("faultstring")).InnerText =
-                    "The 5D LAC stand-in does not serve '" + (xeCall == null ? "" : xeCall.LocalName) + "'.";
-            }
-            else
-                xeBody.AppendChild(xdResp.CreateElement(xeCall.LocalName + "Response", NamespaceLac))
-                    .AppendChild(xdResp.CreateElement(xeCall.LocalName + "Result", NamespaceLac)).InnerText = sResult;
-            byte[] abBody = new UTF8Encoding(false).GetBytes(xdResp.OuterXml);
-            ctx.Response.ContentType = "text/xml; charset=utf-8";
-            ctx.Response.ContentLength64 = abBody.Length;
-            ctx.Response.OutputStream.Write(abBody, 0, abBody.Length);
+                return false;
+            xeBody.AppendChild(xeBody.OwnerDocument.CreateElement(xeCall.LocalName + "Response", NamespaceLac))
+                .AppendChild(xeBody.OwnerDocument.CreateElement(xeCall.LocalName + "Result", NamespaceLac)).InnerText = sResult;
+            return true;
         }
 
         private string Call(string op, XmlElement args)
@@ -260,12 +189,6 @@ namespace LacStandIn
                 xeField.SetAttribute("Name", sName);
             }
             xeField.InnerText = sValue;
-        }
-
-        private void Save()
-        {
-            if (m_DataFile != null)
-                m_Data.Save(m_DataFile);
         }
 
         // <LACRESPONSE><STATUS><CODE>n</CODE><DESCRIPTION>...</DESCRIPTION></STATUS></LACRESPONSE>

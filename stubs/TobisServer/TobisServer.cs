@@ -13,30 +13,18 @@
 // belongs to one object. An alias GUID resolves to the object whose active GUID it was.
 using System;
 using System.Collections.Generic;
-using System.IO;
-using System.Net;
-using System.Net.Sockets;
-using System.Text;
-using System.Threading;
 using System.Xml;
 
 namespace TobisStandIn
 {
-    public class TobisServer
+    public class TobisServer : SoapStandIn.SoapServer
     {
         public const string NamespaceTobis = "http://Torvirio/TOBIS";
-        private const string NamespaceSoap = "http://schemas.xmlsoap.org/soap/envelope/";
 
         // Result codes; DomainsNode and UpdateNode branch on 5, 14 and 29.
         public const int Success = 0, BadRequest = 1, UnknownDomain = 2, UnknownClass = 3, UnknownGuid = 5,
             IdBlockNotFound = 14, IdBlockTaken = 20, GuidTaken = 21, DomainTaken = 22, NotInDomain = 29;
 
-        private HttpListener m_Listener;
-        private Thread m_Thread;
-        private XmlDocument m_Data;
-        private string m_DataFile;
-
-        public int Port { get; private set; }
 
         private class Reply
         {
@@ -46,90 +34,26 @@ namespace TobisStandIn
             public XmlElement Xml;
         }
 
-        /// <summary>Loads the data file (when given and present) and serves on 127.0.0.1:port; port 0 takes a free one.</summary>
-        public void Start(int port, string dataFile)
-        {
-            m_DataFile = dataFile;
-            m_Data = new XmlDocument();
-            if (dataFile != null && File.Exists(dataFile))
-                m_Data.Load(dataFile);
-            else
-                m_Data.LoadXml("<TOBIS><Domains/><Classes/><Objects/></TOBIS>");
-            if (port == 0)
-            {
-                TcpListener probe = new TcpListener(IPAddress.Loopback, 0);
-                probe.Start();
-                port = ((IPEndPoint)probe.LocalEndpoint).Port;
-                probe.Stop();
-            }
-            Port = port;
-            m_Listener = new HttpListener();
-            m_Listener.Prefixes.Add("http://127.0.0.1:" + port + "/");
-            m_Listener.Start();
-            m_Thread = new Thread(Serve) { IsBackground = true };
-            m_Thread.Start();
-        }
+        protected override string EmptyData { get { return "<TOBIS><Domains/><Classes/><Objects/></TOBIS>"; } }
 
-        public void Stop()
-        {
-            m_Listener.Close();
-            m_Thread.Join(5000);
-        }
+        protected override string Title { get { return "TOBIS"; } }
 
-        private void Serve()
+        protected override bool Respond(XmlElement xeCall, XmlElement xeBody)
         {
-            while (true)
-            {
-                HttpListenerContext ctx;
-                try { ctx = m_Listener.GetContext(); }
-                catch (Exception) { return; }   // Stop closed the listener
-                try { Answer(ctx); }
-                catch (Exception ex) { Console.Error.WriteLine(ex); }
-                finally { ctx.Response.Close(); }
-            }
-        }
-
-        private void Answer(HttpListenerContext ctx)
-        {
-            XmlDocument xdReq = new XmlDocument();
-            xdReq.Load(ctx.Request.InputStream);
-            XmlElement xeCall = null;
-            XmlNode xnBody = xdReq.DocumentElement == null ? null : xdReq.DocumentElement.SelectSingleNode("*[local-name()='Body']");
-            if (xnBody != null)
-                xeCall = xnBody.SelectSingleNode("*") as XmlElement;
-
-            XmlDocument xdResp = new XmlDocument();
-            XmlElement xeBody = (XmlElement)xdResp.AppendChild(xdResp.CreateElement("soap", "Envelope", NamespaceSoap))
-                .AppendChild(xdResp.CreateElement("soap", "Body", NamespaceSoap));
-            Reply reply = null;
-            if (xeCall != null)
-                lock (m_Data)
-                    reply = Call(xeCall.LocalName, xeCall);
+            Reply reply = Call(xeCall.LocalName, xeCall);
             if (reply == null)
-            {
-                ctx.Response.StatusCode = 500;
-                XmlElement xeFault = (XmlElement)xeBody.AppendChild(xdResp.CreateElement("soap", "Fault", NamespaceSoap));
-                xeFault.AppendChild(xdResp.CreateElement("faultcode")).InnerText = "soap:Client";
-                xeFault.AppendChild(xdResp.CreateElement("faultstring")).InnerText =
-                    "The TOBIS stand-in does not serve '" + (xeCall == null ? "" : xeCall.LocalName) + "'.";
-                xeFault.AppendChild(xdResp.CreateElement("detail"));
-            }
-            else
-            {
-                string sOp = xeCall.LocalName;
-                XmlElement xeResult = (XmlElement)xeBody.AppendChild(xdResp.CreateElement(sOp + "Response", NamespaceTobis))
-                    .AppendChild(xdResp.CreateElement(sOp + "Result", NamespaceTobis));
-                xeResult.AppendChild(xdResp.CreateElement("ResultCode", NamespaceTobis)).InnerText = reply.Code.ToString();
-                xeResult.AppendChild(xdResp.CreateElement("ErrorMessage", NamespaceTobis)).InnerText = reply.Message;
-                if (reply.Id != null)
-                    xeResult.AppendChild(xdResp.CreateElement("Id", NamespaceTobis)).InnerText = reply.Id;
-                if (reply.Xml != null)
-                    xeResult.AppendChild(xdResp.CreateElement("Xml", NamespaceTobis)).AppendChild(xdResp.ImportNode(reply.Xml, true));
-            }
-            byte[] abBody = new UTF8Encoding(false).GetBytes(xdResp.OuterXml);
-            ctx.Response.ContentType = "text/xml; charset=utf-8";
-            ctx.Response.ContentLength64 = abBody.Length;
-            ctx.Response.OutputStream.Write(abBody, 0, abBody.Length);
+                return false;
+            XmlDocument xdResp = xeBody.OwnerDocument;
+            string sOp = xeCall.LocalName;
+            XmlElement xeResult = (XmlElement)xeBody.AppendChild(xdResp.CreateElement(sOp + "Response", NamespaceTobis))
+                .AppendChild(xdResp.CreateElement(sOp + "Result", NamespaceTobis));
+            xeResult.AppendChild(xdResp.CreateElement("ResultCode", NamespaceTobis)).InnerText = reply.Code.ToString();
+            xeResult.AppendChild(xdResp.CreateElement("ErrorMessage", NamespaceTobis)).InnerText = reply.Message;
+            if (reply.Id != null)
+                xeResult.AppendChild(xdResp.CreateElement("Id", NamespaceTobis)).InnerText = reply.Id;
+            if (reply.Xml != null)
+                xeResult.AppendChild(xdResp.CreateElement("Xml", NamespaceTobis)).AppendChild(xdResp.ImportNode(reply.Xml, true));
+            return true;
         }
 
         // Parameter elements carry the names of Tobis.vb's parameters; an XmlElement parameter
@@ -383,12 +307,6 @@ namespace TobisStandIn
             if (xeOwner != null && xeOwner != xeObj)
                 return Error(IdBlockTaken, "The ID block is already registered for GUID '" + xeOwner.GetAttribute("GUID") + "'.");
             return null;
-        }
-
-        private void Save()
-        {
-            if (m_DataFile != null)
-                m_Data.Save(m_DataFile);
         }
 
         // --- the messages ---------------------------------------------------------------------
