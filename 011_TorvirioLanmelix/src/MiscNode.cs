@@ -266,7 +266,7 @@ namespace Torvirio.Lanmelix {
         sCopyPath = sShortName;
       }
 
-      sBckFileName = sFileDirectory + @"\" + sCopyPath;
+      sBckFileName = Path.Combine(sFileDirectory, sCopyPath);
 
       foreach(XmlElement xePolygon in xe.SelectNodes("//svg:polygon", nsmgrPolygons)) {
         string aaa = xePolygon.GetAttribute("points");
@@ -316,8 +316,8 @@ namespace Torvirio.Lanmelix {
       double cornerX = centerX - commonSide;
       double cornerY = centerY - commonSide;
 
-      string sInsertionX = cornerX.ToString(CultureInfo.CurrentCulture);
-      string sInsertionY = cornerY.ToString(CultureInfo.CurrentCulture);
+      string sInsertionX = cornerX.ToString(CultureInfo.InvariantCulture);
+      string sInsertionY = cornerY.ToString(CultureInfo.InvariantCulture);
 
       sResult = Misc.GetProfileString(this.m_sEmptyTAF, sSECTION, "Units", "1");
       int outUnits = (int)Misc.GetUnitsCode(sResult);
@@ -358,8 +358,8 @@ namespace Torvirio.Lanmelix {
 
       y = x;
 
-      string sScaleXRes = x.ToString(CultureInfo.CurrentCulture);
-      string sScaleYRes = y.ToString(CultureInfo.CurrentCulture);
+      string sScaleXRes = x.ToString(CultureInfo.InvariantCulture);
+      string sScaleYRes = y.ToString(CultureInfo.InvariantCulture);
 
       try {
         File.Copy(this.m_sEmptyGIF, sBckFileName, true);
@@ -373,7 +373,7 @@ namespace Torvirio.Lanmelix {
         }
         // If the TAF template has no extension, sCopyPath still holds the GIF copy name, and the
         // GIF copy would be the file written to.
-        sCopyPath = sFileDirectory + @"\" + sCopyPath;
+        sCopyPath = Path.Combine(sFileDirectory, sCopyPath);
         File.Copy(m_sEmptyTAF, sCopyPath, true);
         File.SetAttributes(sCopyPath, File.GetAttributes(sCopyPath) & ~(FileAttributes.ReadOnly));
       }

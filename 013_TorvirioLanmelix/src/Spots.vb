@@ -804,16 +804,16 @@ Public Class Spots
     End Function
 
     ''' <summary>
-    ''' Every linked object in the parent's input starts at "def". The loop stops at the first
+    ''' Every linked object in the data starts at "def". The loop stops at the first
     ''' link whose object cannot be found.
     ''' </summary>
     Public Sub InitFilters()
         Dim sName As String, sValue As String, xeHObject As XmlElement, xeLink As XmlElement
-        Dim xnlLink As XmlNodeList = m_Parent.InputXml.SelectNodes("//SpotObjLinks/Link")
+        Dim xnlLink As XmlNodeList = m_xeData.SelectNodes("//SpotObjLinks/Link")
         For Each xeLink In xnlLink
             sName = xeLink.SelectSingleNode("DBObject/ObjectAttr/@Name").Value
             sValue = xeLink.SelectSingleNode("DBObject/ObjectAttr/@Value").Value
-            xeHObject = DirectCast(m_Parent.InputXml.SelectSingleNode("//HObject[ObjectAttr/@Name='" & sName & "' and ObjectAttr/@Value='" & Quote4XmlSelect(sValue) & "']"), XmlElement)
+            xeHObject = DirectCast(m_xeData.SelectSingleNode("//HObject[ObjectAttr/@Name='" & sName & "' and ObjectAttr/@Value='" & Quote4XmlSelect(sValue) & "']"), XmlElement)
             If xeHObject Is Nothing Then
                 Exit Sub
             End If
@@ -854,9 +854,9 @@ Public Class Spots
         Else
             sId = xnID.InnerText
         End If
-        ' The object is looked up again by id in the parent's InputXml, which is where the
-        ' filter is written. It must exist there.
-        xeHObject = DirectCast(m_Parent.InputXml.SelectSingleNode("//HObject[ObjectAttr/@Name='" & m_sXMLIDName & "'and ObjectAttr/@Value='" & sId & "']"), XmlElement)
+        ' The object is looked up again by id in the data, which is where the filter is
+        ' written. It must exist there.
+        xeHObject = DirectCast(m_xeData.SelectSingleNode("//HObject[ObjectAttr/@Name='" & m_sXMLIDName & "'and ObjectAttr/@Value='" & sId & "']"), XmlElement)
         sGeometry = xeHObject.GetAttribute("Geometry")
         If sGeometry = "def" Then
             xeHObject.SetAttribute("Geometry", sSolution)
