@@ -15,7 +15,10 @@
 //         <ObjectClass Name Parent><ForeignKey><Field Name/></ForeignKey></ObjectClass>
 //     </Hierarchy></Hierarchies>
 //     <Objects><DBObject Type><ObjectAttr Name Value/></DBObject></Objects>
-//     <LogDocs><LogDoc ID DocType><DocAttr Name Value/><PhysDoc Name><Spots Units><svg:svg/>..</LogDocs>
+//     <LogDocs><LogDoc ID DocType><DocAttr Name Value/>
+//         <PhysDoc Name [File]><Spots Units><svg:svg/></Spots>[<Redlining>..</Redlining>]</PhysDoc>..</LogDocs>
+//       (File: the attached file, relative to the data file's folder when it was copied into
+//       its Documents folder)
 //     <Links><ObjDocLinks><Link><LogDoc ID/><DBObject Type>..</DBObject></Link></ObjDocLinks>
 //       <SpotObjLinks><Link><Spot LogDocID SpotID/><DBObject Type>..</DBObject></Link></SpotObjLinks></Links>
 //   </HDocData>
@@ -98,6 +101,23 @@ namespace HyperDoc
         public DataObject FindObject(ObjType ot, KeyDef kd, IList values)
         {
             return GetObjects(ot).Find(o => o.HasKeyValues(kd, values));
+        }
+
+        /// <summary>A new object of the type, holding no values yet, added to the data file's objects.</summary>
+        public DataObject AddObject(ObjType ot)
+        {
+            XmlElement xe = (XmlElement)GetSection("Objects").AppendChild(m_xd.CreateElement("DBObject"));
+            xe.SetAttribute("Type", ot.GetName());
+            return new DataObject(xe, ot);
+        }
+
+        /// <summary>The element of that path below HDocData (as "Links/ObjDocLinks"), added when the data file has none.</summary>
+        public XmlElement GetSection(string sPath)
+        {
+            XmlElement xeSection = m_xd.DocumentElement;
+            foreach (string sName in sPath.Split('/'))
+                xeSection = xeSection[sName] ?? (XmlElement)xeSection.AppendChild(m_xd.CreateElement(sName));
+            return xeSection;
         }
 
         /// <summary>The logical document of that ID, or null.</summary>

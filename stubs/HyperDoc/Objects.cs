@@ -40,6 +40,20 @@ namespace HyperDoc
             return null;
         }
 
+        /// <summary>Sets the field's value (name without regard to case), adding the field when the object holds none.</summary>
+        public void SetValue(string sName, string sValue)
+        {
+            foreach (XmlElement xe in m_xe.SelectNodes("ObjectAttr"))
+                if (string.Equals(xe.GetAttribute("Name"), sName, StringComparison.OrdinalIgnoreCase))
+                {
+                    xe.SetAttribute("Value", sValue);
+                    return;
+                }
+            XmlElement xeAttr = (XmlElement)m_xe.AppendChild(m_xe.OwnerDocument.CreateElement("ObjectAttr"));
+            xeAttr.SetAttribute("Name", sName);
+            xeAttr.SetAttribute("Value", sValue);
+        }
+
         /// <summary>Whether the type has a field of that name or the object holds a value for it.</summary>
         public bool HasField(string sName)
         {

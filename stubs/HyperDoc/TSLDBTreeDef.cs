@@ -27,6 +27,12 @@ namespace TSLDBTreeDef
             return m_ObjTypes;
         }
 
+        /// <summary>The hierarchies.</summary>
+        public List<TreeDef> GetTreeDefs()
+        {
+            return m_TreeDefs;
+        }
+
         /// <summary>The hierarchy of that name (case ignored), or null.</summary>
         public TreeDef GetTreeDef(string sName)
         {

@@ -1,7 +1,7 @@
 // Stand-in for the XMLConnector Connector component of the HyperDoc host: writes the objects,
 // documents and configuration of the database stand-in (HyperDoc.Database, reached through the
 // session's DBA) into an MSXML document in the HDocDatabase XML format, and imports such XML into
-// the database.
+// the database (XmlImport.cs).
 using System;
 using System.Xml;
 using DalriLio;
@@ -76,10 +76,21 @@ namespace XMLConnector
             return XmlBridge.MakeIn(xmlDoc, GetDatabase(HDBase).TreeDef.ExportCfg(new XmlDocument(), lMask));
         }
 
-        /// <summary>Imports the HDocDatabase element into the database.</summary>
+        /// <summary>
+        /// Imports the HDocDatabase element into the database (see XmlImport) and writes the
+        /// database back into its data file; a part that can't be imported throws before the
+        /// file is written. Documents attached are copied into the database when the session's
+        /// document manager is set to (SetCopyDocsOnAttach).
+        /// </summary>
         public void ImportFromXML(IXMLDOMElement xmlImport, Base HDBase)
         {
-            throw new NotImplementedException();
+            XmlDocument xd = new XmlDocument();
+            xd.LoadXml(xmlImport.xml);
+            if (xd.DocumentElement.Name != "HDocDatabase")
+                throw new ArgumentException("The import is no HDocDatabase element.", "xmlImport");
+            Database db = GetDatabase(HDBase);
+            new XmlImport(db, HDBase.GetDocMan()).Run(xd.DocumentElement);
+            db.Save();
         }
 
         private static Database GetDatabase(Base HDBase)
