@@ -24,7 +24,7 @@ Public Class DrawingsTests
     ' Runs the example configuration over input, in dir as the current folder (where MiscNode puts
     ' the empty raster); only the node named only is kept when it is given.
     Private Shared Function Run(ByVal dir As String, ByVal input As String, Optional ByVal only As String = Nothing) As Integer
-        Dim config As XmlDocument = Load(dir, "TDXMXMLConf.xml")
+        Dim config As XmlDocument = PipelineTests.Load(dir, "TDXMXMLConf.xml")
         If only IsNot Nothing Then
             For Each node As XmlElement In config.SelectNodes("//Node[@Name!='" & only & "']")
                 node.ParentNode.RemoveChild(node)
@@ -41,12 +41,6 @@ Public Class DrawingsTests
             Console.SetOut(previous)
             Environment.CurrentDirectory = previousDir
         End Try
-    End Function
-
-    Private Shared Function Load(ByVal dir As String, ByVal name As String) As XmlDocument
-        Dim doc As New XmlDocument()
-        doc.Load(Path.Combine(dir, name))
-        Return doc
     End Function
 
     Private Shared Function Joined(ByVal doc As XmlDocument, ByVal xpath As String) As String
@@ -69,7 +63,7 @@ Public Class DrawingsTests
             Thread.CurrentThread.CurrentCulture = culture
         End Try
 
-        Dim result As XmlDocument = Load(dir, "result.xml")
+        Dim result As XmlDocument = PipelineTests.Load(dir, "result.xml")
         ' b100-1.dwg is found as a .gif, b100.gif as itself, both in the configured folder.
         Assert.Equal(Path.Combine(dir, "raster", "b100-1.gif") & " b100-1.gif " & Path.Combine(dir, "raster", "b100.gif") & " b100.gif " & _
                      Path.Combine(dir, "b100-2_Empty.GIF") & " b100-2.dwg", Joined(result, "//PhysDoc/@*[name()='AttachFrom' or name()='Name']"))
@@ -79,7 +73,7 @@ Public Class DrawingsTests
         For Each line As String In New String() {"Units=7", "XScale=551.181102362205", "YScale=551.181102362205", "XInsertionPoint=0", "YInsertionPoint=-2.5"}
             Assert.Contains(line, taf)
         Next
-        Assert.Equal("PhysicalDocumentSubstituted", Joined(Load(dir, "log.xml"), "/Log/Node[@NodeName='Misc']/Warning/@ID"))
+        Assert.Equal("PhysicalDocumentSubstituted", Joined(PipelineTests.Load(dir, "log.xml"), "/Log/Node[@NodeName='Misc']/Warning/@ID"))
     End Sub
 
     <Fact>
@@ -88,7 +82,7 @@ Public Class DrawingsTests
 
         Assert.Equal(0, Run(dir, "floor.xml", "Validate"))
 
-        Dim result As XmlDocument = Load(dir, "result.xml")
+        Dim result As XmlDocument = PipelineTests.Load(dir, "result.xml")
         Dim db As String = "/LANMELIXNodeInput/TorvirioDataExchangeFormat/HDocDatabase/"
         ' Spots 101..107 become 1..7 in their order; 105 (no area) is deleted, 102 loses its
         ' repeated point.
@@ -98,7 +92,7 @@ Public Class DrawingsTests
         Assert.Equal("1 5 2 6 4", Joined(result, db & "Links/SpotObjLinks/Link/Spot/@SpotID"))
         Assert.Equal("fix err del err", Joined(result, "//HObject[@Class='ROOM']/@Geometry"))
 
-        Dim log As XmlDocument = Load(dir, "log.xml")
+        Dim log As XmlDocument = PipelineTests.Load(dir, "log.xml")
         Assert.Equal("GeometryProblem GeometryProblem GeometryProblem MissedSpots IncompleteSpots OrphanedSpots", _
                      Joined(log, "/Log/Node[@NodeName='Validate']/Warning/@ID"))
         Dim repaired As XmlNode = log.SelectSingleNode("//Warning[Object/Attrib[@Name='Solution'][@Value='Repaired']]")
@@ -112,8 +106,8 @@ Public Class DrawingsTests
 
         Assert.Equal(0, Run(dir, "nospots.xml"))
 
-        Assert.Null(Load(dir, "result.xml").SelectSingleNode("//PhysDoc"))
-        Dim log As XmlDocument = Load(dir, "log.xml")
+        Assert.Null(PipelineTests.Load(dir, "result.xml").SelectSingleNode("//PhysDoc"))
+        Dim log As XmlDocument = PipelineTests.Load(dir, "log.xml")
         Assert.Equal("PhysicalDocumentRemoved", Joined(log, "/Log/Node[@NodeName='Misc']/Warning/@ID"))
         Assert.Equal("TFMO Validation skipped.", log.SelectSingleNode("/Log/Node[@NodeName='Validate']/Info").InnerText)
     End Sub
@@ -126,7 +120,7 @@ Public Class DrawingsTests
 
         Assert.Equal(0, Run(dir, "floor.xml", "Validate"))
 
-        Dim result As XmlDocument = Load(dir, "result.xml")
+        Dim result As XmlDocument = PipelineTests.Load(dir, "result.xml")
         Assert.Equal("1 2 5 6 7", Joined(result, "//PhysDoc/Spots/*/*/*/@id"))
         Assert.Equal("1 5 2 6", Joined(result, "//SpotObjLinks/Link/Spot/@SpotID"))
         Assert.Equal("del", result.SelectSingleNode("//HObject[ObjectAttr/@Value='x6']/@Geometry").Value)
@@ -149,7 +143,7 @@ Public Class DrawingsTests
         For i As Integer = 0 To cases.GetUpperBound(0)
             StatGenTests.WriteFile(dir, "TDXMXMLConf.xml", If(cases(i, 0) = "", config, config.Replace(cases(i, 0), cases(i, 1))))
             Assert.Equal(1, Run(dir, cases(i, 2)))
-            Assert.Equal(cases(i, 3), Load(dir, "log.xml").SelectSingleNode("/Log//Error[@ID='RunFailed']").InnerText)
+            Assert.Equal(cases(i, 3), PipelineTests.Load(dir, "log.xml").SelectSingleNode("/Log//Error[@ID='RunFailed']").InnerText)
         Next
     End Sub
 

@@ -27,7 +27,7 @@ Public Class PipelineTests
         End Try
     End Function
 
-    Private Shared Function Load(ByVal dir As String, ByVal name As String) As XmlDocument
+    Friend Shared Function Load(ByVal dir As String, ByVal name As String) As XmlDocument
         Dim doc As New XmlDocument()
         doc.Load(Path.Combine(dir, name))
         Return doc
