@@ -755,13 +755,13 @@ Partial Public Class MatchingNode
 
     ''' <summary>
     ''' True when the given class is the direct parent of the tracked class in the conversion tree.
-    ''' The comparison is case-sensitive.
+    ''' The comparison is case-sensitive. A tracked top class has no parent class.
     ''' </summary>
     Private Function AreChildrenToBeDeleted(sParentClass As String) As Boolean
         ' check whether parent is of class of 'parent' of the class for which
         ' we need to 'delete' all other instances
-        Dim dbciToBeDeleted As DBConvertedClassInfo = m_DBConvInfo.GetDBConvertedClassByOutputName(m_sToBeDeletedRootClass)
-        Return m_DBConvInfo.GetParent(dbciToBeDeleted).OutputClassName = sParentClass
+        Dim dbciParent As DBConvertedClassInfo = m_DBConvInfo.GetParent(m_DBConvInfo.GetDBConvertedClassByOutputName(m_sToBeDeletedRootClass))
+        Return dbciParent IsNot Nothing AndAlso dbciParent.OutputClassName = sParentClass
     End Function
 
     ''' <summary>
@@ -926,7 +926,6 @@ Partial Public Class MatchingNode
     <CLSCompliant(False)>
     Public Function CallForEventForMatchedObjects(objectsFoundInHdocDB As ArrayList, className As String, xmlInputHobject As XmlElement, idFieldName As String, alMatch As ArrayList) As HObject
         Dim eaAsk As AskMatchedObjectEventArgs
-        Dim iSelected As Integer = -1
 
         ' Cleared first so that a value left from an earlier call is not returned as this call's
         ' choice.
@@ -936,7 +935,7 @@ Partial Public Class MatchingNode
         Dim sMsg, sXmlId As String
         RaiseEvent AskMatchObj(Me, eaAsk)
 
-        If iSelected = -1 Then
+        If Hobject Is Nothing Then
             sXmlId = xmlInputHobject.SelectSingleNode("ObjectAttr[@Name='" & XmlIdName & "']").Attributes("Value").Value
             sMsg = "Matching by fields other than GUID. Object Class: {0}. Object XMLID: {1}. More than one object found in HyperDoc database."
             ThrowException(String.Format(CultureInfo.CurrentCulture, sMsg, className, sXmlId))
