@@ -509,6 +509,7 @@ Public Class DomainsNode
 
                 ' assume not registered
                 enumStatus = Status.Unknown
+                iErrorNumber = 0
 
                 ' handle global identifier
                 If cls.TobisClassName.Length = 0 Then
@@ -779,10 +780,10 @@ Public Class DomainsNode
                 Me.ClearGUID(ho, cis)
 
             Case ActionDispatcher.Action.FixTobis
-                ThrowInvActionException(EventIds.Ev.evKeyNonUnique)
+                ThrowInvActionException(EventIds.Ev.evGuidNonUnique)
 
             Case Else
-                ThrowInvActionException(EventIds.Ev.evErrGuid)
+                ThrowInvActionException(EventIds.Ev.evGuidNonUnique)
 
         End Select
     End Sub
