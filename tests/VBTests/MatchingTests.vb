@@ -9,7 +9,7 @@ Public Class MatchingTests
 
     ' A fresh folder holding import/ and input/ as examples/ has them, changed by the edits (file
     ' under the folder, text, its replacement, ...).
-    Private Shared Function CopyExamples(ByVal ParamArray edits() As String) As String
+    Friend Shared Function CopyExamples(ByVal ParamArray edits() As String) As String
         Dim dir As String = StatGenTests.NewDir()
         Dim examples As String = Path.Combine(Path.GetDirectoryName(GetType(MatchingTests).Assembly.Location), "..", "examples")
         For Each part As String In New String() {"import", "input"}
@@ -26,32 +26,32 @@ Public Class MatchingTests
         Return dir
     End Function
 
-    Private Shared Function Run(ByVal dir As String) As Integer
+    Friend Shared Function Run(ByVal dir As String, Optional ByVal config As String = "TDXMXMLConf-match.xml", Optional ByVal input As String = "estate.xml") As Integer
         Dim previous As TextWriter = Console.Out
         Console.SetOut(New StringWriter())
         Try
-            Return Main.Run(New StartingArguments(Path.Combine(dir, "import", "TDXMXMLConf-match.xml"), Path.Combine(dir, "input", "estate.xml"), Nothing, Nothing, True))
+            Return Main.Run(New StartingArguments(Path.Combine(dir, "import", config), Path.Combine(dir, "input", input), Nothing, Nothing, True))
         Finally
             Console.SetOut(previous)
         End Try
     End Function
 
-    Private Shared Function Load(ByVal dir As String, ByVal name As String) As XmlDocument
+    Friend Shared Function Load(ByVal dir As String, ByVal name As String) As XmlDocument
         Dim doc As New XmlDocument()
         doc.Load(Path.Combine(dir, "input", name))
         Return doc
     End Function
 
-    Private Shared Function LoggedError(ByVal dir As String) As String
+    Friend Shared Function LoggedError(ByVal dir As String) As String
         Return Load(dir, "log.xml").SelectSingleNode("/Log//Error").InnerText
     End Function
 
     ' The object of the result that has an attribute of that value (a key or GUID).
-    Private Shared Function Find(ByVal result As XmlDocument, ByVal value As String) As XmlElement
+    Friend Shared Function Find(ByVal result As XmlDocument, ByVal value As String) As XmlElement
         Return CType(result.SelectSingleNode("//Hierarchy//HObject[ObjectAttr[@Value='" & value & "']]"), XmlElement)
     End Function
 
-    Private Shared Function Value(ByVal obj As XmlElement, ByVal name As String) As String
+    Friend Shared Function Value(ByVal obj As XmlElement, ByVal name As String) As String
         Return obj.SelectSingleNode("ObjectAttr[@Name='" & name & "']/@Value").Value
     End Function
 
