@@ -363,7 +363,7 @@ Public Class UpdateNode
     'appropiated to regitering objecs in TOBIS
     Private Function TranslateFromHObject(ByVal hobj As XmlElement) As XmlElement
         Dim doc As New System.Xml.XmlDocument
-        Dim xeIDBlock As XmlElement = doc.CreateElement("IDBlock", "http://Torvirio.example/TOBIS")
+        Dim xeIDBlock As XmlElement = doc.CreateElement("IDBlock", "http://Torvirio/TOBIS")
         doc.AppendChild(xeIDBlock)
         Dim clsinf As ClassInfo = OutputClassInfos().Item(hobj.GetAttribute("Class"))
         Dim properties As Collection = Misc.GetKeyValuesCollection(hobj, clsinf).Result
@@ -373,10 +373,8 @@ Public Class UpdateNode
         For Each hashent In clsinf.IdBlockFields
             'Tobis requirements as they are specified on the hashtable 
             Dim sValue As String = CStr(properties.Item(hashent.Key))
-            Dim xeObjAttr As XmlElement = doc.CreateElement(CType(hashent.Key, String), "http://Torvirio.example/TOBIS")
-            ' InnerXml parses the value as markup, so it must be a well-formed fragment. Text
-            ' containing a bare & or < throws.
-            xeObjAttr.InnerXml = sValue
+            Dim xeObjAttr As XmlElement = doc.CreateElement(CType(hashent.Key, String), "http://Torvirio/TOBIS")
+            xeObjAttr.InnerText = sValue
             xeIDBlock.AppendChild(xeObjAttr)
         Next
         ' An empty IdBlockFields table would produce an empty IDBlock, which is rejected.
@@ -391,7 +389,7 @@ Public Class UpdateNode
     'appropiated to regitering objecs in TOBIS
     Private Shared Function TranslateFromTobisAction(ByVal idblock As XmlElement) As XmlElement
         Dim doc As New System.Xml.XmlDocument
-        Dim xeIDBlock As XmlElement = doc.CreateElement("IDBlock", "http://Torvirio.example/TOBIS")
+        Dim xeIDBlock As XmlElement = doc.CreateElement("IDBlock", "http://Torvirio/TOBIS")
         doc.AppendChild(xeIDBlock)
         Dim nlProperties As XmlNodeList = idblock.SelectNodes("Property")
         ' This is an emptiness check on the Property list.
@@ -403,9 +401,8 @@ Public Class UpdateNode
         For Each xeProperty In nlProperties
             Dim sPropertyName As String = xeProperty.GetAttribute("Name")
             Dim sPropertyValue As String = xeProperty.GetAttribute("Value")
-            Dim xeObjAttr As XmlElement = doc.CreateElement(sPropertyName, "http://Torvirio.example/TOBIS")
-            ' The value is parsed as markup, the same as in TranslateFromHObject.
-            xeObjAttr.InnerXml = sPropertyValue
+            Dim xeObjAttr As XmlElement = doc.CreateElement(sPropertyName, "http://Torvirio/TOBIS")
+            xeObjAttr.InnerText = sPropertyValue
             xeIDBlock.AppendChild(xeObjAttr)
         Next
         Return xeIDBlock

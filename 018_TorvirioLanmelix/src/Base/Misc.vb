@@ -1610,10 +1610,11 @@ Finally_1:
             'Then if you'd like to check a singlle eleent against scheme I see
             'no other way then create a separate empty document add needed schema
             'And then import given node into this document
-            xml.OwnerDocument.Schemas.Add(schemaTargetNamespace, xmlrdr)
-            ' As above, the whole owner document is validated against all schemas added so far.
+            Dim xdElement As New XmlDocument
+            xdElement.AppendChild(xdElement.ImportNode(xml, True))
+            xdElement.Schemas.Add(schemaTargetNamespace, xmlrdr)
             g_sValidationError = Nothing
-            xml.OwnerDocument.Validate(validationHandler)
+            xdElement.Validate(validationHandler)
             If g_sValidationError IsNot Nothing Then Return New ValidateReplyData(g_sValidationError, False)
         Catch ex As XmlException
             Console.WriteLine(ex.Message)
