@@ -10,23 +10,28 @@ Public Class DomainsTests
     Private Const EstateGuid As String = "d5d9dc60-010d-41e2-8f94-9f9ce867b2b4"
     Private Const RoomGuid As String = "4a31654f-b158-4150-b01e-33928de6f91c"
 
-    ' Copies the examples with the edits (see MatchingTests.CopyExamples), serves the copy of
-    ' tobis.xml on a free port (or, without serve, leaves that port closed), points the
-    ' configuration at it and runs it, expecting the run's result; returns the copy's folder.
+    ' Copies the examples with the edits (see MatchingTests.CopyExamples) and runs
+    ' TDXMXMLConf-domains.xml there (see RunWithTobis); returns the copy's folder.
     Private Shared Function Run(ByVal expected As Integer, ByVal serve As Boolean, ByVal ParamArray edits() As String) As String
         Dim dir As String = MatchingTests.CopyExamples(edits)
+        RunWithTobis(dir, "TDXMXMLConf-domains.xml", expected, serve)
+        Return dir
+    End Function
+
+    ' Serves the copy's tobis.xml on a free port (or, without serve, leaves that port closed), points
+    ' the configuration at it and runs it, expecting the run's result.
+    Friend Shared Sub RunWithTobis(ByVal dir As String, ByVal config As String, ByVal expected As Integer, ByVal serve As Boolean)
         Dim server As New TobisStandIn.TobisServer()
         server.Start(0, Path.Combine(dir, "import", "tobis.xml"))
         If Not serve Then server.Stop()
         Try
-            Dim config As String = Path.Combine(dir, "import", "TDXMXMLConf-domains.xml")
-            File.WriteAllText(config, File.ReadAllText(config).Replace("127.0.0.1:8089", "127.0.0.1:" & server.Port))
-            Assert.Equal(expected, MatchingTests.Run(dir, "TDXMXMLConf-domains.xml"))
+            Dim file As String = Path.Combine(dir, "import", config)
+            IO.File.WriteAllText(file, Text.RegularExpressions.Regex.Replace(IO.File.ReadAllText(file), "127\.0\.0\.1:\d+", "127.0.0.1:" & server.Port))
+            Assert.Equal(expected, MatchingTests.Run(dir, config))
         Finally
             If serve Then server.Stop()
         End Try
-        Return dir
-    End Function
+    End Sub
 
     ' The edits that add an object to TOBIS: its GUID and one ID block (domain and class ids of
     ' tobis.xml, field, value).
