@@ -137,6 +137,9 @@ Public Class MainTabs
             tabPage.Anchor = ((((AnchorStyles.Top Or AnchorStyles.Bottom) _
                       Or AnchorStyles.Left) _
                       Or AnchorStyles.Right))
+            ' Mono sizes a page only when it is shown; a screen docked in a smaller page loses
+            ' its anchored layout.
+            tabPage.Bounds = tbNodes.DisplayRectangle
             tabPage.Controls.Add(tabInfo.NodeUI.NodeUI)
             tabPage.ToolTipText = tabInfo.TabDescription
             tabPage.Tag = tabInfo.Id
@@ -147,9 +150,8 @@ Public Class MainTabs
             tbNodes.TabPages.Add(tabPage)
             tabInfo.NodeUI.NodeUI.Dock = DockStyle.Fill
         Next
-        ' Takes the accept button from the second entry, so at least two tab infos are required or
-        ' this throws.
-        Me.AcceptButton = m_htTabInfos(1).NodeUI.AcceptButton
+        ' The first tab is the selected one.
+        Me.AcceptButton = m_htTabInfos(0).NodeUI.AcceptButton
     End Sub
 
     Private Sub tbNodes_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tbNodes.SelectedIndexChanged
@@ -231,9 +233,9 @@ Public Class MainTabs
             ' Empty names and ROOT, compared case-insensitively, are left out.
             If (dbcci.OutputClassName <> "") AndAlso _
                (UCase(dbcci.OutputClassName) <> "ROOT") Then
-                ' Keys are one-based strings: CurrentIndex 0 gives "1". Hashtable.Add throws on a
-                ' duplicate key.
-                allClasses.Add(CStr(dbcci.CurrentIndex + 1), dbcci.OutputClassName)
+                ' Keys are the strings "1" to Count over the classes kept, the way
+                ' StatisticsDialog reads them.
+                allClasses.Add(CStr(allClasses.Count + 1), dbcci.OutputClassName)
             End If
         Next
         Return allClasses

@@ -60,7 +60,7 @@ Partial Class LogControl
         'ilLog
         '
         Me.ilLog.ImageSize = New System.Drawing.Size(16, 16)
-        Me.ilLog.ImageStream = CType(resources.GetObject("ilLog.ImageStream"), System.Windows.Forms.ImageListStreamer)
+        Me.ilLog.Images.AddRange(New Image() {SystemIcons.Warning.ToBitmap, SystemIcons.Error.ToBitmap, SystemIcons.Information.ToBitmap})
         Me.ilLog.TransparentColor = System.Drawing.Color.Transparent
         '
         'LogControl

@@ -308,7 +308,7 @@ Public Class LogControl
             Append2DG("Info" & sXPath, "Info")
             dgLog.DataSource = tmpDataView
 
-            dgLog.CurrentRowIndex = 0
+            If tmpDataView.Count > 0 Then dgLog.CurrentRowIndex = 0
         End If
         ResizeMessageColumn()
     End Sub
@@ -324,7 +324,7 @@ Public Class LogControl
             Append2DG("Info", "Info")
             dgLog.DataSource = tmpDataView
 
-            dgLog.CurrentRowIndex = 0
+            If tmpDataView.Count > 0 Then dgLog.CurrentRowIndex = 0
         End If
         ResizeMessageColumn()
     End Sub

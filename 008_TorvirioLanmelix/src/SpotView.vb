@@ -12,7 +12,7 @@ Public Class SpotView
     ''' <summary>
     ''' Raised from both scroll bars' Scroll handlers with the scroll bar as sender.
     ''' </summary>
-    Private Shadows Event Scroll As System.EventHandler(Of ScrollEventArgs)
+    Public Shadows Event Scroll As System.EventHandler(Of ScrollEventArgs)
     Public Event Window As System.EventHandler(Of System.EventArgs)
 
     Private m_sSpotID As String = Nothing
@@ -245,14 +245,14 @@ Public Class SpotView
             ' The vertical position is passed first and the horizontal second.
             m_viewParameters = New ViewParameters((iY + 0.5 * SpotPicture.Height) / (VerticalScrollBar.Maximum - VerticalScrollBar.Minimum) / Math.Sqrt(Zoom), (iX + 0.5 * SpotPicture.Width) / (HorizontalScrollBar.Maximum - HorizontalScrollBar.Minimum) / Math.Sqrt(Zoom), Zoom)
         Else
-            ' The new centre is the box centre in scroll units. The scroll bars are not
-            ' rebuilt here; the new zoom is held only in m_viewParameters.
+            ' The new centre is the box centre in scroll units.
             iX = CInt(HorizontalScrollBar.Value + (m_ZoomRect.Left + m_ZoomRect.Right - SpotPicture.Width) / 2.0)
             iY = CInt(VerticalScrollBar.Value + (m_ZoomRect.Top + m_ZoomRect.Bottom - SpotPicture.Height) / 2.0)
             m_viewParameters = New ViewParameters((iY + 0.5 * SpotPicture.Height) / (VerticalScrollBar.Maximum - VerticalScrollBar.Minimum) / Math.Sqrt(Zoom), (iX + 0.5 * SpotPicture.Width) / (HorizontalScrollBar.Maximum - HorizontalScrollBar.Minimum) / Math.Sqrt(Zoom), dZoom)
         End If
 
-        ' Window carries no data; handlers read View for the new centre and zoom.
+        ' The view takes its new centre and zoom, then Window tells the handlers, which read View.
+        View = m_viewParameters
         RaiseEvent Window(Me, New System.EventArgs)
     End Sub
 
@@ -267,10 +267,10 @@ Public Class SpotView
             ' The target box is the picture scaled by Zoom and shifted by the scroll values.
             ' For example, width 130, Zoom 1 and value 0 give x from -65 to 65. CShort throws
             ' OverflowException once a corner leaves -32768..32767.
-            m_eSpot.Draw(g.ToInt32, CShort(-0.5 * SpotPicture.Width * Zoom - HorizontalScrollBar.Value), CShort(-0.5 * SpotPicture.Height * Zoom - VerticalScrollBar.Value), CShort(0.5 * SpotPicture.Width * Zoom - HorizontalScrollBar.Value), CShort(0.5 * SpotPicture.Height * Zoom - VerticalScrollBar.Value))
+            m_eSpot.Draw(g, CShort(-0.5 * SpotPicture.Width * Zoom - HorizontalScrollBar.Value), CShort(-0.5 * SpotPicture.Height * Zoom - VerticalScrollBar.Value), CShort(0.5 * SpotPicture.Width * Zoom - HorizontalScrollBar.Value), CShort(0.5 * SpotPicture.Height * Zoom - VerticalScrollBar.Value))
         Else
             If (m_bValid AndAlso Not (m_drwSpots Is Nothing)) Then
-                m_drwSpots.DrawView(g.ToInt32, CShort(-0.5 * SpotPicture.Width * Zoom - HorizontalScrollBar.Value), CShort(-0.5 * SpotPicture.Height * Zoom - VerticalScrollBar.Value), CShort(0.5 * SpotPicture.Width * Zoom - HorizontalScrollBar.Value), CShort(0.5 * SpotPicture.Height * Zoom - VerticalScrollBar.Value), m_extents.Xmin, m_extents.Ymin, m_extents.Xmax, m_extents.Ymax)
+                m_drwSpots.DrawView(g, CShort(-0.5 * SpotPicture.Width * Zoom - HorizontalScrollBar.Value), CShort(-0.5 * SpotPicture.Height * Zoom - VerticalScrollBar.Value), CShort(0.5 * SpotPicture.Width * Zoom - HorizontalScrollBar.Value), CShort(0.5 * SpotPicture.Height * Zoom - VerticalScrollBar.Value), m_extents.Xmin, m_extents.Ymin, m_extents.Xmax, m_extents.Ymax)
             End If
         End If
 

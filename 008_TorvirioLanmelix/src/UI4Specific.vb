@@ -292,13 +292,13 @@ Public Class UI4Validate
         ' composite is reopened.
         hRvcApp.CloseDocument(hTDoc)
 
-        System.Runtime.InteropServices.Marshal.ReleaseComObject(hTDoc)
+        If System.Runtime.InteropServices.Marshal.IsComObject(hTDoc) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(hTDoc)
 
         If (replyCloseDoc = 0) Then
             ' The composite is reopened with the sink so that the editor's notification reaches
             ' m_NotificationSink_OnNotified, where the user accepts or rejects the edits.
             hRvcApp.OpenDocumentWithNotification(tcdFileName, m_NotificationSink)
-            Me.CommonUI.ProcessingState = ProcessingNodeUI.StateId.Ready
+            ProcState = ProcessingNodeUI.StateId.Ready
         Else
             AppActivate(Process.GetCurrentProcess.Id)
             MsgBox("Cannot create composite document.", MsgBoxStyle.OkOnly, "TDXMPP - TFMO Validate Node")
@@ -316,7 +316,7 @@ Public Class UI4Validate
         End If
         ' This runs whatever the answer, so the step must always be validated again after an edit
         ' session.
-        Me.ValidateUI.ProcessingState = ProcessingNodeUI.StateId.Invalid
+        ProcState = ProcessingNodeUI.StateId.Invalid
     End Sub
 
     Public Overrides Sub ValidateInput()

@@ -196,7 +196,7 @@ Partial Class ValidateUI
         'ImageList1
         '
         Me.ImageList1.ImageSize = New System.Drawing.Size(16, 16)
-        Me.ImageList1.ImageStream = CType(resources.GetObject("ImageList1.ImageStream"), System.Windows.Forms.ImageListStreamer)
+        Me.ImageList1.Images.AddStrip(New Bitmap(8 * 16, 16))
         Me.ImageList1.TransparentColor = System.Drawing.Color.Transparent
         '
         'ValidateUI

@@ -379,7 +379,7 @@ Public Class ValidateUI
         svOutput.SetBounds(iWidth + 4, svOutput.Top, iWidth, iHeight)
     End Sub
 
-    Private Sub svInput_Scroll(ByVal sender As Object, ByVal e As System.Windows.Forms.ScrollEventArgs)
+    Private Sub svInput_Scroll(ByVal sender As Object, ByVal e As System.Windows.Forms.ScrollEventArgs) Handles svInput.Scroll
         Dim sObjName As String
 
         ' The scroll axis is chosen by the sender's type name. Any other type name is ignored.
@@ -392,7 +392,7 @@ Public Class ValidateUI
         End If
     End Sub
 
-    Private Sub svOutput_Scroll(ByVal sender As Object, ByVal e As System.Windows.Forms.ScrollEventArgs)
+    Private Sub svOutput_Scroll(ByVal sender As Object, ByVal e As System.Windows.Forms.ScrollEventArgs) Handles svOutput.Scroll
         Dim sObjName As String
 
         sObjName = sender.GetType.Name
@@ -404,14 +404,14 @@ Public Class ValidateUI
         End If
     End Sub
 
-    Private Sub svInput_Window(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub svInput_Window(ByVal sender As Object, ByVal e As System.EventArgs) Handles svInput.Window
         ' Keeps m_dZoom equal to the view's zoom so the next zoom button continues from it, and
         ' copies the view so both panes show the same window.
         m_dZoom = svInput.Zoom
         svOutput.View = svInput.View
     End Sub
 
-    Private Sub svOutput_Window(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub svOutput_Window(ByVal sender As Object, ByVal e As System.EventArgs) Handles svOutput.Window
         m_dZoom = svOutput.Zoom
         svInput.View = svOutput.View
     End Sub

@@ -110,10 +110,9 @@ Partial Public Class ActionAsk
         Dim incrHeight As Integer
 
         incrHeight = 0
-        ' Showing once raises Load, which applies the form's scaling, so the heights read below
-        ' are final before they are subtracted.
-        Me.Show()
-        Me.Hide()
+        ' Creating the form raises Load, which applies the form's scaling, so the heights read
+        ' below are final before they are subtracted.
+        Me.CreateControl()
 
         Message.Visible = fMsgVis
         lvObjFlds.Visible = fAttrsVis

@@ -39,6 +39,6 @@ Public Class AskForPassword
   Private Sub btnOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOK.Click
     Me.m_sPassword = Me.txtPassword.Text
     Me.m_sUserName = Me.txtUserName.Text
-    Me.Close()
+    Me.DialogResult = Windows.Forms.DialogResult.OK
   End Sub
 End Class

@@ -1,3 +1,4 @@
+Imports System.Collections.ObjectModel
 Imports System.Globalization
 Imports System.IO
 Imports System.Reflection
@@ -7,7 +8,8 @@ Imports Torvirio.Lanmelix.Base
 ''' <summary>
 ''' The start of the Lanmelix pipeline. It reads the command line (StartingArguments), checks the
 ''' licence, and runs the configured nodes over the input: in batch it pushes the input through
-''' the chain and writes the last node's output and the XML log.
+''' the chain, interactively it shows the nodes' screens in MainTabs; then it writes the last
+''' node's output and the XML log.
 ''' </summary>
 Public Class Main
 
@@ -119,10 +121,14 @@ Public Class Main
         Try
             Dim xdInput As XmlDocument = Misc.SafeLoadXml(args.InputFile)
             Dim xdConfig As XmlDocument = LoadConfiguration(args)
-            Dim alNodes As List(Of MetaNodeDescr) = CreateNodes(args, xdConfig, CreateContext(args, xdConfig), log)
+            Dim xdContext As XmlDocument = CreateContext(args, xdConfig)
+            Dim alNodes As List(Of MetaNodeDescr) = CreateNodes(args, xdConfig, xdContext, log)
             If args.IsBatch Then
                 RunBatch(alNodes, xdInput, args.OutputFile)
                 Console.WriteLine("Output: {0}, log: {1}", args.OutputFile, args.LogFile)
+            Else
+                Dim run As New InteractiveRun(args, alNodes, log)
+                run.Run(xdInput, xdConfig, xdContext, xmlLog.Document)
             End If
             log.Save()
             Return 0
@@ -196,6 +202,9 @@ Public Class Main
             mnd.ProcNode.InitConfig(xeNode)
             If Not args.IsBatch AndAlso xeNode.GetAttribute("Mode") = "WITH_ACTION" Then
                 mnd.ProcNodeUI = CType(CreateInstance("", xeNode.GetAttribute("UIClass")), ProcessingNodeUI)
+                mnd.ProcNodeUI.HostNode = mnd.ProcNode
+                AddHandler mnd.ProcNode.Actions.ActionAsk, AddressOf mnd.ProcNodeUI.AskForAction
+                mnd.ProcNodeUI.SetUIParameters(CType(xeNode.SelectSingleNode("UIConfig"), XmlElement))
             End If
             alNodes.Add(mnd)
         Next
@@ -241,10 +250,132 @@ Public Class Main
         Next
         alNodes(0).ProcNode.SetInput(xdInput.DocumentElement, ProcessingNode.StartMode.Start)
 
+        SaveOutput(alNodes(alNodes.Count - 1).ProcNode.GetOutput(ProcessingNode.StartMode.DoNotStart), outputFile)
+    End Sub
+
+    Private Shared Sub SaveOutput(ByVal xeOutput As XmlElement, ByVal outputFile As String)
         Dim xdOutput As New XmlDocument
-        xdOutput.AppendChild(xdOutput.ImportNode(alNodes(alNodes.Count - 1).ProcNode.GetOutput(ProcessingNode.StartMode.DoNotStart), True))
+        xdOutput.AppendChild(xdOutput.ImportNode(xeOutput, True))
         xdOutput.Save(outputFile)
     End Sub
+
+    ''' <summary>
+    ''' The interactive run: MainTabs with one tab per node screen. Nodes without a screen run on
+    ''' their own between the screens. An approved screen hands its output to the next screen, and
+    ''' the last approval writes the output and the log. Run throws when the user aborts in an
+    ''' error dialog, or closes the window before the last approval.
+    ''' </summary>
+    Private Class InteractiveRun
+        Private m_Args As StartingArguments
+        Private m_alNodes As List(Of MetaNodeDescr)
+        Private m_Log As ILogWriter
+        Private m_alScreens As New List(Of ProcessingNodeUI)
+        Private m_MainTabs As MainTabs
+        Private m_fFinished As Boolean
+        Private m_exAbort As Exception
+
+        Public Sub New(ByVal args As StartingArguments, ByVal alNodes As List(Of MetaNodeDescr), ByVal log As ILogWriter)
+            m_Args = args
+            m_alNodes = alNodes
+            m_Log = log
+        End Sub
+
+        Public Sub Run(ByVal xdInput As XmlDocument, ByVal xdConfig As XmlDocument, ByVal xdContext As XmlDocument, ByVal xdLog As XmlDocument)
+            Dim tabInfos As New Collection(Of TabInfo)
+            Dim xnlNodes As XmlNodeList = xdConfig.SelectNodes("/TDXMPPConfiguration/Nodes/Node")
+            For i As Integer = 0 To m_alNodes.Count - 1
+                Dim ui As ProcessingNodeUI = m_alNodes(i).ProcNodeUI
+                If ui Is Nothing Then Continue For
+                ui.InvalidateInput()
+                Dim ti As New TabInfo
+                ti.TabCaption = CType(xnlNodes(i), XmlElement).GetAttribute("Name")
+                Dim xnCaption As XmlNode = xnlNodes(i).SelectSingleNode("UIConfig/@Caption")
+                If xnCaption IsNot Nothing AndAlso xnCaption.Value <> "" Then ti.TabCaption = xnCaption.Value
+                ti.TabDescription = "Node '" & ui.HostNode.NodeName & "' (" & ui.HostNode.GetType().FullName & ")"
+                ti.Id = i
+                ti.NodeUI = ui
+                ti.StateIcon = ui.NodeStateIcon
+                ti.StateId = ui.ProcState
+                tabInfos.Add(ti)
+                m_alScreens.Add(ui)
+            Next
+            If m_alScreens.Count = 0 Then
+                HandOn(0, xdInput.DocumentElement)
+                Return
+            End If
+
+            m_MainTabs = New MainTabs(tabInfos)
+            m_MainTabs.SetFileNames(m_Args.ConfigFile, m_Args.InputFile, m_Args.OutputFile, m_Args.LogFile)
+            m_MainTabs.SetContextXml(xdContext)
+            m_MainTabs.SetStatInputDocument(xdLog)
+            m_MainTabs.SetProcessingNodeCollection(New ArrayList(m_alNodes))
+            For Each ui As ProcessingNodeUI In m_alScreens
+                AddHandler ui.StateChanged, AddressOf StateChanged
+            Next
+            HandOn(0, xdInput.DocumentElement)
+
+            AddHandler Application.ThreadException, AddressOf ThreadException
+            Try
+                Application.Run(m_MainTabs)
+            Finally
+                RemoveHandler Application.ThreadException, AddressOf ThreadException
+            End Try
+            If m_exAbort IsNot Nothing Then Throw m_exAbort
+            If Not m_fFinished Then Throw New LanmelixException("The window was closed before the last approval.")
+        End Sub
+
+        ''' <summary>
+        ''' Runs the nodes without a screen from node i on over xeInput, then gives the result to
+        ''' the next screen; past the last node it writes the output and the log.
+        ''' </summary>
+        Private Sub HandOn(ByVal i As Integer, ByVal xeInput As XmlElement)
+            While i < m_alNodes.Count AndAlso m_alNodes(i).ProcNodeUI Is Nothing
+                m_alNodes(i).ProcNode.SetInput(xeInput, ProcessingNode.StartMode.Start)
+                xeInput = m_alNodes(i).ProcNode.GetOutput(ProcessingNode.StartMode.DoNotStart)
+                i += 1
+            End While
+            If i < m_alNodes.Count Then
+                Dim ui As ProcessingNodeUI = m_alNodes(i).ProcNodeUI
+                ui.SetInputXml(xeInput)
+                ui.ValidateInput()
+                m_MainTabs.SelectedTabIndex = m_alScreens.IndexOf(ui)
+            Else
+                SaveOutput(xeInput, m_Args.OutputFile)
+                m_Log.Save()
+                m_fFinished = True
+            End If
+        End Sub
+
+        ''' <summary>
+        ''' Shows a screen's state on its tab. A screen whose data was invalidated (the Validate
+        ''' screen after an edit session) is validated again; the screen's own approval hands its
+        ''' output on.
+        ''' </summary>
+        Private Sub StateChanged(ByVal sender As Object, ByVal e As StateChangeEventArgs)
+            Dim ui As ProcessingNodeUI = CType(sender, ProcessingNodeUI)
+            m_MainTabs.SetNodeStateIcon(ui.NodeStateIcon, e.StateId, m_alScreens.IndexOf(ui))
+            If e.StateId = ProcessingNodeUI.StateId.Invalid Then ui.ValidateInput()
+            If e.StateId = ProcessingNodeUI.StateId.Approved AndAlso e.IsInternal Then
+                HandOn(m_alNodes.FindIndex(Function(mnd As MetaNodeDescr) mnd.ProcNodeUI Is ui) + 1, ui.OutputXml())
+            End If
+        End Sub
+
+        ''' <summary>
+        ''' An exception out of a screen's handler ends the run: "ABORT" is the user's choice in
+        ''' the error dialog, any other is shown first in the dialog that only aborts.
+        ''' </summary>
+        Private Sub ThreadException(ByVal sender As Object, ByVal e As Threading.ThreadExceptionEventArgs)
+            If e.Exception.Message <> "ABORT" Then
+                Dim dlg As New ErrorDialog(True)
+                dlg.Message.Text = e.Exception.Message
+                dlg.Details.Text = e.Exception.ToString
+                dlg.ShowDialog()
+            End If
+            m_exAbort = e.Exception
+            m_MainTabs.IsUserAbort = True
+            Application.ExitThread()
+        End Sub
+    End Class
 
     ''' <summary>
     ''' Reports a failed run on the console and in the log, and gives the exit code 1.
