@@ -5,9 +5,9 @@ Imports Torvirio.Lanmelix.Base
 
 ''' <summary>
 ''' The interactive run (Main.Run without /batch) and its node screens, driven as a user drives them,
-''' on copies of examples/interactive, drawings and hdoc: the floor through MiscNode (Drawings,
-''' UI4Generic), ValidateNode (Validation, UI4Validate) and MatchingNode (Matching, UI4Match). The
-''' dialogs the screens open are answered in the order they open.
+''' on copies of examples/interactive, drawings and hdoc: the floor plan through MiscNode (Drawings,
+''' UI4Generic), ValidateNode (Validation, UI4Validate), MatchingNode (Matching, UI4Match) and
+''' UpdateNode (Update, UI4Update). The dialogs the screens open are answered in the order they open.
 ''' </summary>
 Public Class ScreensTests
 
@@ -69,7 +69,7 @@ Public Class ScreensTests
         Dim previous As TextWriter = Console.Out
         Console.SetOut(New StringWriter())
         Try
-            Return Main.Run(New StartingArguments(Path.Combine(dir, "interactive", "TDXMXMLConf.xml"), Path.Combine(dir, "drawings", "floor.xml"), Nothing, Nothing, False))
+            Return Main.Run(New StartingArguments(Path.Combine(dir, "interactive", "TDXMXMLConf.xml"), Path.Combine(dir, "interactive", "floor.xml"), Nothing, Nothing, False))
         Finally
             Console.SetOut(previous)
             watchdog.Dispose()
@@ -91,12 +91,15 @@ Public Class ScreensTests
                                        Dim dialog As Form = Application.OpenForms.OfType(Of Form)().LastOrDefault(Function(f) f.Modal AndAlso f.Visible AndAlso Not m_Answered.Contains(f))
                                        If dialog Is Nothing Then Return
                                        timer.Stop()
+                                       ' A dialog is answered once each time it shows (a save dialog shows again).
                                        m_Answered.Add(dialog)
                                        Try
                                            m_Answers.Dequeue()(dialog)
                                        Catch ex As Exception
                                            m_Unanswered = dialog.Text & ": " & ex.Message
                                            dialog.Close()
+                                       Finally
+                                           m_Answered.Remove(dialog)
                                        End Try
                                    End Sub
             timer.Start()
@@ -169,7 +172,7 @@ Public Class ScreensTests
 
     Private Shared Function Load(ByVal dir As String, ByVal name As String) As XmlDocument
         Dim doc As New XmlDocument()
-        doc.Load(Path.Combine(dir, "drawings", name))
+        doc.Load(Path.Combine(dir, "interactive", name))
         Return doc
     End Function
 
@@ -179,31 +182,33 @@ Public Class ScreensTests
     End Function
 
     <Fact>
-    Public Sub EachApprovedScreenHandsItsOutputToTheNextAndTheLastApprovalWritesTheOutputAndLog()
+    Public Sub EachApprovedScreenHandsItsOutputToTheNextAndTheLastFinishesTheImportAndWritesTheOutput()
         Dim dir As String = CopyExamples()
         Assert.Equal(0, RunInteractive(dir, Sub(tabs)
                                                  Dim pages As TabControl = Named(Of TabControl)(tabs, "tbNodes")
-                                                 Assert.Equal(New String() {"Drawings", "Validation", "Matching"}, pages.TabPages.Cast(Of TabPage)().Select(Function(p) p.Text))
-                                                 For i As Integer = 0 To 2
+                                                 Assert.Equal(New String() {"Drawings", "Validation", "Matching", "Update"}, pages.TabPages.Cast(Of TabPage)().Select(Function(p) p.Text))
+                                                 For i As Integer = 0 To 3
                                                      Assert.Equal(i, pages.SelectedIndex)
                                                      Assert.Equal(ProcessingNodeUI.StateId.InputValid, Screen(tabs, i).ProcessingState)
                                                      Click(Screen(tabs, i), "btProcess")
                                                      Assert.Equal(ProcessingNodeUI.StateId.Ready, Screen(tabs, i).ProcessingState)
-                                                     Assert.False(File.Exists(Path.Combine(dir, "drawings", "result.xml")))
+                                                     Assert.False(File.Exists(Path.Combine(dir, "interactive", "result.xml")))
+                                                     If i = 3 Then Answer(Press("OK"))
                                                      Click(Screen(tabs, i), "btApprove")
                                                      Assert.Equal(ProcessingNodeUI.StateId.Approved, Screen(tabs, i).ProcessingState)
                                                      Assert.True(pages.TabPages(i).ImageIndex >= 0)
                                                  Next
-                                                 Assert.True(File.Exists(Path.Combine(dir, "drawings", "result.xml")))
+                                                 Assert.Equal("Finish", Named(Of Button)(Screen(tabs, 3), "btApprove").Text)
+                                                 Assert.True(File.Exists(Path.Combine(dir, "interactive", "result.xml")))
                                              End Sub))
-        ' The drawings found, the spots renumbered and the objects matched.
+        ' The drawing found, the spots renumbered, the objects matched and imported.
         Dim result As XmlDocument = Load(dir, "result.xml")
-        Assert.Equal("unc", Find(result, "B100-1-101").GetAttribute("Status"))
         Assert.Equal("add", Find(result, "B100-1-104").GetAttribute("Status"))
         Assert.NotNull(result.SelectSingleNode("//LogDoc[@ID='DOC-B100-1']/PhysDoc/Spots//*[@id='1']"))
         Assert.Null(result.SelectSingleNode("//LogDoc[@ID='DOC-B100-1']/PhysDoc/Spots//*[@id='101']"))
+        Assert.Contains("Value=""B100-1-104""", File.ReadAllText(Path.Combine(dir, "hdoc", "hdoc.xml")))
         Dim log As XmlDocument = Load(dir, "log.xml")
-        Assert.Equal(3, log.SelectNodes("/Log/Node[@NodeName='Misc' or @NodeName='Validate' or @NodeName='Match']").Count)
+        Assert.Equal(4, log.SelectNodes("/Log/Node[@NodeName='Misc' or @NodeName='Validate' or @NodeName='Match' or @NodeName='Update']").Count)
     End Sub
 
     <Fact>
@@ -274,7 +279,7 @@ Public Class ScreensTests
                    Named(Of TextBox)(f, "txtPassword").Text = "hdoc"
                    Press("OK")(f)
                End Sub)
-        RunInteractive(dir, Sub(tabs) Assert.Equal(3, Named(Of TabControl)(tabs, "tbNodes").TabCount))
+        RunInteractive(dir, Sub(tabs) Assert.Equal(4, Named(Of TabControl)(tabs, "tbNodes").TabCount))
     End Sub
 
     <Fact>
@@ -298,10 +303,10 @@ Public Class ScreensTests
                                 Assert.Equal("x5", ui.CurrentObjectByXmlId)
 
                                 Dim docs As ListView = Find(Of ListView)(Named(Of Control)(ui, "lvDocs"), Function(l) True)
-                                Assert.Equal(New String() {"DOC-B100", "DOC-B100-1", "DOC-B100-2"}, docs.Items.Cast(Of ListViewItem)().Select(Function(i) i.Text))
+                                Assert.Equal(New String() {"DOC-B100-1"}, docs.Items.Cast(Of ListViewItem)().Select(Function(i) i.Text))
                                 docs.Items(0).Selected = True
                                 Raise(docs, "OnDoubleClick", EventArgs.Empty)
-                                Assert.Equal("x1", ui.CurrentObjectByXmlId)
+                                Assert.Equal("x2", ui.CurrentObjectByXmlId)
                             End Sub)
     End Sub
 
@@ -358,6 +363,167 @@ Public Class ScreensTests
                                 Assert.Equal("B100-0", Find(Screen(tabs, 0).ProcessedXml, "x2").SelectSingleNode("ObjectAttr[@Name='FLOORID']/@Value").Value)
                             End Sub)
         Assert.NotNull(Load(dir, "log.xml").SelectSingleNode("/Log/Node[@NodeName='Misc']//Warning[@ID='ObjectAttributesChangedManually']"))
+    End Sub
+
+    <Fact>
+    Public Sub MatchReadsTheSiblingsFromTheDatabaseAndMatchesAnObjectToOneOfThemOrToANewKey()
+        Dim dir As String = CopyExamples("hdoc/hdoc.xml", "<Objects>", _
+                                         "<Objects><DBObject Type=""ROOM""><ObjectAttr Name=""ROOMID"" Value=""B100-1-105""/><ObjectAttr Name=""FLOORID"" Value=""B100-1""/></DBObject>")
+        RunInteractive(dir, Sub(tabs)
+                                Approve(tabs, 2)
+                                Dim ui As CommonUI = Screen(tabs, 2)
+                                Click(ui, "btProcess")
+                                SelectObject(ui, "x5")
+                                Click(ui, "btSiblings")
+                                Dim siblings As ComboBox = Named(Of ComboBox)(ui, "cbSiblings")
+                                Assert.Equal(New String() {"B100-1-101", "B100-1-102", "B100-1-105"}, siblings.Items.Cast(Of Object)().Select(Function(o) siblings.GetItemText(o)).OrderBy(Function(t) t))
+                                siblings.SelectedItem = siblings.Items.Cast(Of Object)().First(Function(o) siblings.GetItemText(o) = "B100-1-105")
+                                Click(ui, "btMatch")
+                                SelectObject(ui, "x6")
+                                Answer(Sub(f)
+                                           Find(Of TextBox)(f, Function(t) True).Text = "B100-1-150"
+                                           Press("OK")(f)
+                                       End Sub)
+                                Click(ui, "btNew")
+                                Answer(Press("Yes"))
+                                Click(ui, "btApprove")
+                                Assert.Equal("x5", Find(ui.ProcessedXml, "B100-1-105").SelectSingleNode("ObjectAttr[@Name='XMLID']/@Value").Value)
+                                Assert.Equal("x6", Find(ui.ProcessedXml, "B100-1-150").SelectSingleNode("ObjectAttr[@Name='XMLID']/@Value").Value)
+                            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub FieldsChosenForMatchingCanFitSeveralDatabaseObjectsOfWhichTheUserChoosesOne()
+        ' Room 103 is named Office (room 104 Store), and the database's room 201, also Office, moves to
+        ' their floor.
+        Dim dir As String = CopyExamples("interactive/floor.xml", "Value=""x5""/>", "Value=""x5""/><ObjectAttr Name=""NAME"" Value=""Office""/>", _
+                                         "interactive/floor.xml", "Value=""x6""/>", "Value=""x6""/><ObjectAttr Name=""NAME"" Value=""Store""/>", _
+                                         "hdoc/hdoc.xml", "Council chamber", "Office", _
+                                         "hdoc/hdoc.xml", "Value=""B100-2-201""/>" & vbLf & "      <ObjectAttr Name=""FLOORID"" Value=""B100-2""/>", _
+                                         "Value=""B100-2-201""/>" & vbLf & "      <ObjectAttr Name=""FLOORID"" Value=""B100-1""/>")
+        RunInteractive(dir, Sub(tabs)
+                                Approve(tabs, 2)
+                                Dim ui As CommonUI = Screen(tabs, 2)
+                                Click(ui, "btProcess")
+                                Assert.Equal("add", Find(ui.ProcessedXml, "B100-1-103").GetAttribute("Status"))
+                                Answer(Sub(f)
+                                           Named(Of ComboBox)(f, "cbClass").SelectedItem = "ROOM"
+                                           Named(Of ListView)(f, "lvAllFields").Items.Cast(Of ListViewItem)().First(Function(i) i.Text = "NAME").Selected = True
+                                           Press(">")(f)
+                                           Press("OK")(f)
+                                       End Sub)
+                                Click(ui, "btMatchFields")
+                                Answer(Press("Yes"), Sub(f)
+                                                         Dim found As ListView = Named(Of ListView)(f, "lvMatchObject")
+                                                         Assert.Equal(New String() {"B100-1-102", "B100-2-201"}, found.Items.Cast(Of ListViewItem)().Select(Function(i) i.Text).OrderBy(Function(t) t))
+                                                         found.Items.Cast(Of ListViewItem)().First(Function(i) i.Text = "B100-2-201").Selected = True
+                                                         Press("OK")(f)
+                                                     End Sub)
+                                Click(ui, "btProcess")
+                                Assert.Equal("x5", Find(ui.ProcessedXml, "B100-2-201").SelectSingleNode("ObjectAttr[@Name='XMLID']/@Value").Value)
+                            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub TheMatchedDocumentIsImportedOrIgnored()
+        Dim dir As String = CopyExamples()
+        RunInteractive(dir, Sub(tabs)
+                                Approve(tabs, 2)
+                                Dim ui As CommonUI = Screen(tabs, 2)
+                                Click(ui, "btProcess")
+                                Assert.True(Named(Of RadioButton)(ui, "rbDocImport").Checked)
+                                Named(Of RadioButton)(ui, "rbDocIgnore").PerformClick()
+                                Answer(Press("Yes"))
+                                Click(ui, "btApprove")
+                                Assert.Equal("unc", CType(ui.ProcessedXml.SelectSingleNode("//LogDoc[@ID='DOC-B100-1']"), XmlElement).GetAttribute("Status"))
+                            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub TheSpotViewsShowTheObjectsSpotsByLayerAndZoomAndScrollTogether()
+        Dim dir As String = CopyExamples()
+        RunInteractive(dir, Sub(tabs)
+                                Approve(tabs, 1)
+                                Dim ui As CommonUI = Screen(tabs, 1)
+                                Click(ui, "btProcess")
+                                SelectObject(ui, "x3")
+                                Dim input As SpotView = Named(Of SpotView)(ui, "svInput")
+                                Dim output As SpotView = Named(Of SpotView)(ui, "svOutput")
+                                Assert.NotNull(input.SpotList)
+                                Assert.NotNull(output.SpotList)
+                                Dim tools As ToolBar = Named(Of ToolBar)(ui, "VToolBar")
+                                Dim press As Action(Of Integer) = Sub(i) Raise(tools, "OnButtonClick", New ToolBarButtonClickEventArgs(tools.Buttons(i)))
+                                press(3)
+                                Assert.Null(input.SpotList)
+                                Assert.NotNull(input.SpotId)
+                                press(2)
+                                Assert.NotNull(input.SpotList)
+                                press(7)
+                                Assert.Equal(1.1, input.Zoom, 6)
+                                Assert.Equal(1.1, output.Zoom, 6)
+                                press(8)
+                                Assert.Equal(1.0, output.Zoom, 6)
+
+                                ' A zoom box drawn in one view zooms both onto it.
+                                Dim picture As Control = Named(Of Control)(input, "SpotPicture")
+                                Raise(picture, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, 20, 20, 0))
+                                Raise(picture, "OnMouseMove", New MouseEventArgs(MouseButtons.Left, 0, 20 + picture.Width \ 4, 20 + picture.Height \ 4, 0))
+                                Raise(picture, "OnMouseUp", New MouseEventArgs(MouseButtons.Left, 1, 20 + picture.Width \ 4, 20 + picture.Height \ 4, 0))
+                                Assert.Equal(4.0, input.Zoom, 1)
+                                Assert.Equal(input.Zoom, output.Zoom)
+                                Assert.Equal(input.HorizontalPosition, output.HorizontalPosition)
+                                Assert.Equal(input.VerticalPosition, output.VerticalPosition)
+
+                                Dim bar As ScrollBar = Named(Of ScrollBar)(output, "HorizontalScrollBar")
+                                bar.Value += bar.SmallChange
+                                Raise(bar, "OnScroll", New ScrollEventArgs(ScrollEventType.SmallIncrement, bar.Value))
+                                Assert.NotEqual(output.VerticalPosition, output.HorizontalPosition)
+                                Assert.Equal(output.HorizontalPosition, input.HorizontalPosition)
+                            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub SuperEditChangesAreAcceptedIntoTheSpotsAndTheScreenIsValidatedAgain()
+        Dim dir As String = CopyExamples()
+        RunInteractive(dir, Sub(tabs)
+                                Approve(tabs, 1)
+                                Dim ui As CommonUI = Screen(tabs, 1)
+                                Click(ui, "btProcess")
+                                SelectObject(ui, "x3")
+                                Answer(Press("Yes"))
+                                Dim tools As ToolBar = Named(Of ToolBar)(ui, "VToolBar")
+                                Raise(tools, "OnButtonClick", New ToolBarButtonClickEventArgs(tools.Buttons(0)))
+                                AwaitAnswers()
+                                Assert.True(File.Exists(Path.Combine(dir, "drawings", "raster", "b100-1.TCD")))
+                                Assert.Equal(ProcessingNodeUI.StateId.Invalid, ui.ProcessingState)
+                                Answer(Press("Yes"))
+                                Click(ui, "btApprove")
+                                Assert.Equal(ProcessingNodeUI.StateId.InputValid, Screen(tabs, 2).ProcessingState)
+                            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub ShowStatisticsOpensTheStatisticsAndReportsWhichSaveAsXmlHtmlOrCsv()
+        Dim dir As String = CopyExamples()
+        Dim files() As String = {"statistics.html", "added.csv", "deleted.xml"}
+        RunInteractive(dir, Sub(tabs)
+                                Approve(tabs, 2)
+                                Click(Screen(tabs, 2), "btProcess")
+                                Answer(Sub(f)
+                                           Dim pages As TabControl = Named(Of TabControl)(f, "tabStatsAndReports")
+                                           Assert.Equal(3, pages.TabCount)
+                                           Assert.Equal(New String() {"BUILDING", "FLOOR", "ROOM"}, Named(Of ListView)(f, "lvAdded").Columns.Cast(Of ColumnHeader)().Select(Function(c) c.Text))
+                                           For i As Integer = 0 To 2
+                                               pages.SelectedIndex = i
+                                               Press("Save")(f)
+                                           Next
+                                           Press("Close")(f)
+                                       End Sub, SaveAs(Path.Combine(dir, files(0))), SaveAs(Path.Combine(dir, files(1))), SaveAs(Path.Combine(dir, files(2))))
+                                Click(tabs, "btStatGen")
+                            End Sub)
+        Assert.Contains("<html>", File.ReadAllText(Path.Combine(dir, files(0))))
+        Assert.Contains("""BUILDING"",""FLOOR"",""ROOM""", File.ReadAllText(Path.Combine(dir, files(1))))
+        Assert.Equal("DeletedObjects", Load(dir, Path.Combine("..", files(2))).DocumentElement.Name)
     End Sub
 
 End Class
