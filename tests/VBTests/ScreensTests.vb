@@ -163,6 +163,16 @@ Public Class ScreensTests
         Next
     End Sub
 
+    ' Runs the example, approves the screens before the one of that index and processes it; drive
+    ' gets the main window and that screen.
+    Private Shared Sub OnScreen(ByVal dir As String, ByVal index As Integer, ByVal drive As Action(Of MainTabs, CommonUI))
+        RunInteractive(dir, Sub(tabs)
+                                Approve(tabs, index)
+                                Click(Screen(tabs, index), "btProcess")
+                                drive(tabs, Screen(tabs, index))
+                            End Sub)
+    End Sub
+
     ' Shows every object of the screen's tree and selects the one of that XML id.
     Private Shared Sub SelectObject(ByVal ui As CommonUI, ByVal xmlId As String)
         Named(Of TreeView)(ui, "tvHier").ExpandAll()
@@ -209,6 +219,20 @@ Public Class ScreensTests
         Assert.Contains("Value=""B100-1-104""", File.ReadAllText(Path.Combine(dir, "hdoc", "hdoc.xml")))
         Dim log As XmlDocument = Load(dir, "log.xml")
         Assert.Equal(4, log.SelectNodes("/Log/Node[@NodeName='Misc' or @NodeName='Validate' or @NodeName='Match' or @NodeName='Update']").Count)
+    End Sub
+
+    <Fact>
+    Public Sub NodesWithoutAScreenRunOnTheirOwnBeforeAndBetweenTheScreens()
+        Dim dir As String = CopyExamples("interactive/TDXMXMLConf.xml", "UIClass=""Torvirio.Lanmelix.UI4Generic"" Mode=""WITH_ACTION""", "", _
+                                         "interactive/TDXMXMLConf.xml", "UIClass=""Torvirio.Lanmelix.UI4Validate"" Mode=""WITH_ACTION""", "")
+        RunInteractive(dir, Sub(tabs)
+                                Assert.Equal(New String() {"Matching", "Update"}, Named(Of TabControl)(tabs, "tbNodes").TabPages.Cast(Of TabPage)().Select(Function(p) p.Text))
+                                Click(Screen(tabs, 0), "btProcess")
+                                ' The drawing found (MiscNode) and the spots renumbered (ValidateNode).
+                                Dim plan As XmlElement = CType(Screen(tabs, 0).ProcessedXml.SelectSingleNode("//LogDoc[@ID='DOC-B100-1']/PhysDoc"), XmlElement)
+                                Assert.EndsWith("b100-1.gif", plan.GetAttribute("AttachFrom"))
+                                Assert.NotNull(plan.SelectSingleNode("Spots//*[@id='1']"))
+                            End Sub)
     End Sub
 
     <Fact>
@@ -284,10 +308,7 @@ Public Class ScreensTests
 
     <Fact>
     Public Sub TheTreeShowsTheObjectsTheLegendStepsThroughAFiltersObjectsAndTheDocumentListLeadsToTheirObject()
-        Dim dir As String = CopyExamples()
-        RunInteractive(dir, Sub(tabs)
-                                Dim ui As CommonUI = Screen(tabs, 0)
-                                Click(ui, "btProcess")
+        OnScreen(CopyExamples(), 0, Sub(tabs, ui)
                                 Dim tree As TreeView = Named(Of TreeView)(ui, "tvHier")
                                 Assert.Equal("BUILDING : B100", tree.Nodes(0).Text)
                                 Dim legend As ListView = Named(Of ListView)(ui, "LegendView")
@@ -312,11 +333,7 @@ Public Class ScreensTests
 
     <Fact>
     Public Sub TheLogShowsTheCurrentObjectsEntriesOrAllWhereARowSelectsItsObject()
-        Dim dir As String = CopyExamples()
-        RunInteractive(dir, Sub(tabs)
-                                Approve(tabs, 1)
-                                Dim ui As CommonUI = Screen(tabs, 1)
-                                Click(ui, "btProcess")
+        OnScreen(CopyExamples(), 1, Sub(tabs, ui)
                                 SelectObject(ui, "x4")
                                 Dim grid As DataGrid = Find(Of DataGrid)(ui, Function(g) True)
                                 Dim rows As Func(Of IEnumerable(Of String)) = Function() Enumerable.Range(0, grid.BindingContext(grid.DataSource).Count).Select(Function(r) CStr(grid(r, 1)))
@@ -337,9 +354,7 @@ Public Class ScreensTests
     <Fact>
     Public Sub AnAttributeIsEditedInPlaceAndApprovedIntoTheOutputOrReset()
         Dim dir As String = CopyExamples()
-        RunInteractive(dir, Sub(tabs)
-                                Dim ui As CommonUI = Screen(tabs, 0)
-                                Click(ui, "btProcess")
+        OnScreen(dir, 0, Sub(tabs, ui)
                                 SelectObject(ui, "x2")
                                 Dim attributes As Control = Named(Of Control)(ui, "ObjectAttributesList")
                                 Dim list As ListView = Named(Of ListView)(attributes, "lvAttrs")
@@ -369,10 +384,7 @@ Public Class ScreensTests
     Public Sub MatchReadsTheSiblingsFromTheDatabaseAndMatchesAnObjectToOneOfThemOrToANewKey()
         Dim dir As String = CopyExamples("hdoc/hdoc.xml", "<Objects>", _
                                          "<Objects><DBObject Type=""ROOM""><ObjectAttr Name=""ROOMID"" Value=""B100-1-105""/><ObjectAttr Name=""FLOORID"" Value=""B100-1""/></DBObject>")
-        RunInteractive(dir, Sub(tabs)
-                                Approve(tabs, 2)
-                                Dim ui As CommonUI = Screen(tabs, 2)
-                                Click(ui, "btProcess")
+        OnScreen(dir, 2, Sub(tabs, ui)
                                 SelectObject(ui, "x5")
                                 Click(ui, "btSiblings")
                                 Dim siblings As ComboBox = Named(Of ComboBox)(ui, "cbSiblings")
@@ -401,10 +413,7 @@ Public Class ScreensTests
                                          "hdoc/hdoc.xml", "Council chamber", "Office", _
                                          "hdoc/hdoc.xml", "Value=""B100-2-201""/>" & vbLf & "      <ObjectAttr Name=""FLOORID"" Value=""B100-2""/>", _
                                          "Value=""B100-2-201""/>" & vbLf & "      <ObjectAttr Name=""FLOORID"" Value=""B100-1""/>")
-        RunInteractive(dir, Sub(tabs)
-                                Approve(tabs, 2)
-                                Dim ui As CommonUI = Screen(tabs, 2)
-                                Click(ui, "btProcess")
+        OnScreen(dir, 2, Sub(tabs, ui)
                                 Assert.Equal("add", Find(ui.ProcessedXml, "B100-1-103").GetAttribute("Status"))
                                 Answer(Sub(f)
                                            Named(Of ComboBox)(f, "cbClass").SelectedItem = "ROOM"
@@ -426,11 +435,7 @@ Public Class ScreensTests
 
     <Fact>
     Public Sub TheMatchedDocumentIsImportedOrIgnored()
-        Dim dir As String = CopyExamples()
-        RunInteractive(dir, Sub(tabs)
-                                Approve(tabs, 2)
-                                Dim ui As CommonUI = Screen(tabs, 2)
-                                Click(ui, "btProcess")
+        OnScreen(CopyExamples(), 2, Sub(tabs, ui)
                                 Assert.True(Named(Of RadioButton)(ui, "rbDocImport").Checked)
                                 Named(Of RadioButton)(ui, "rbDocIgnore").PerformClick()
                                 Answer(Press("Yes"))
@@ -441,11 +446,7 @@ Public Class ScreensTests
 
     <Fact>
     Public Sub TheSpotViewsShowTheObjectsSpotsByLayerAndZoomAndScrollTogether()
-        Dim dir As String = CopyExamples()
-        RunInteractive(dir, Sub(tabs)
-                                Approve(tabs, 1)
-                                Dim ui As CommonUI = Screen(tabs, 1)
-                                Click(ui, "btProcess")
+        OnScreen(CopyExamples(), 1, Sub(tabs, ui)
                                 SelectObject(ui, "x3")
                                 Dim input As SpotView = Named(Of SpotView)(ui, "svInput")
                                 Dim output As SpotView = Named(Of SpotView)(ui, "svOutput")
@@ -485,10 +486,7 @@ Public Class ScreensTests
     <Fact>
     Public Sub SuperEditChangesAreAcceptedIntoTheSpotsAndTheScreenIsValidatedAgain()
         Dim dir As String = CopyExamples()
-        RunInteractive(dir, Sub(tabs)
-                                Approve(tabs, 1)
-                                Dim ui As CommonUI = Screen(tabs, 1)
-                                Click(ui, "btProcess")
+        OnScreen(dir, 1, Sub(tabs, ui)
                                 SelectObject(ui, "x3")
                                 Answer(Press("Yes"))
                                 Dim tools As ToolBar = Named(Of ToolBar)(ui, "VToolBar")
@@ -506,9 +504,7 @@ Public Class ScreensTests
     Public Sub ShowStatisticsOpensTheStatisticsAndReportsWhichSaveAsXmlHtmlOrCsv()
         Dim dir As String = CopyExamples()
         Dim files() As String = {"statistics.html", "added.csv", "deleted.xml"}
-        RunInteractive(dir, Sub(tabs)
-                                Approve(tabs, 2)
-                                Click(Screen(tabs, 2), "btProcess")
+        OnScreen(dir, 2, Sub(tabs, ui)
                                 Answer(Sub(f)
                                            Dim pages As TabControl = Named(Of TabControl)(f, "tabStatsAndReports")
                                            Assert.Equal(3, pages.TabCount)
