@@ -10,15 +10,7 @@ Public Class DrawingsTests
 
     ' A fresh folder holding drawings/, export/ and hdoc/ as examples/ has them; returns drawings/.
     Private Shared Function CopyExamples() As String
-        Dim dir As String = StatGenTests.NewDir()
-        Dim examples As String = Path.Combine(Path.GetDirectoryName(GetType(DrawingsTests).Assembly.Location), "..", "examples")
-        For Each part As String In New String() {"drawings", "drawings/raster", "export", "hdoc"}
-            Directory.CreateDirectory(Path.Combine(dir, part))
-            For Each file As String In Directory.GetFiles(Path.Combine(examples, part))
-                IO.File.Copy(file, Path.Combine(dir, part, Path.GetFileName(file)))
-            Next
-        Next
-        Return Path.Combine(dir, "drawings")
+        Return Path.Combine(Examples.CopyExamples(New String() {"drawings", "export", "hdoc"}), "drawings")
     End Function
 
     ' Runs the example configuration over input, in dir as the current folder (where MiscNode puts
@@ -32,13 +24,10 @@ Public Class DrawingsTests
             config.Save(Path.Combine(dir, "TDXMXMLConf.xml"))
         End If
         Dim previousDir As String = Environment.CurrentDirectory
-        Dim previous As TextWriter = Console.Out
         Environment.CurrentDirectory = dir
-        Console.SetOut(New StringWriter())
         Try
-            Return Main.Run(New StartingArguments(Path.Combine(dir, "TDXMXMLConf.xml"), Path.Combine(dir, input), Nothing, Nothing, True))
+            Return RunPipeline(Path.Combine(dir, "TDXMXMLConf.xml"), Path.Combine(dir, input), Nothing)
         Finally
-            Console.SetOut(previous)
             Environment.CurrentDirectory = previousDir
         End Try
     End Function

@@ -7,25 +7,11 @@ Public Class ExportTests
 
     ' A fresh folder holding export/ and hdoc/ as examples/ has them; returns the export folder.
     Private Shared Function CopyExamples() As String
-        Dim dir As String = StatGenTests.NewDir()
-        Dim examples As String = Path.Combine(Path.GetDirectoryName(GetType(ExportTests).Assembly.Location), "..", "examples")
-        For Each part As String In New String() {"export", "hdoc"}
-            Directory.CreateDirectory(Path.Combine(dir, part))
-            For Each file As String In Directory.GetFiles(Path.Combine(examples, part))
-                IO.File.Copy(file, Path.Combine(dir, part, Path.GetFileName(file)))
-            Next
-        Next
-        Return Path.Combine(dir, "export")
+        Return Path.Combine(Examples.CopyExamples(New String() {"export", "hdoc"}), "export")
     End Function
 
     Private Shared Function Run(ByVal dir As String, ByVal input As String) As Integer
-        Dim previous As TextWriter = Console.Out
-        Console.SetOut(New StringWriter())
-        Try
-            Return Main.Run(New StartingArguments(Path.Combine(dir, "TDXMXMLConf.xml"), Path.Combine(dir, input), Nothing, Nothing, True))
-        Finally
-            Console.SetOut(previous)
-        End Try
+        Return RunPipeline(Path.Combine(dir, "TDXMXMLConf.xml"), Path.Combine(dir, input), Nothing)
     End Function
 
     Private Shared Function LoggedError(ByVal dir As String) As String

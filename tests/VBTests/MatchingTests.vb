@@ -10,30 +10,11 @@ Public Class MatchingTests
     ' A fresh folder holding import/ and input/ as examples/ has them, changed by the edits (file
     ' under the folder, text, its replacement, ...).
     Friend Shared Function CopyExamples(ByVal ParamArray edits() As String) As String
-        Dim dir As String = StatGenTests.NewDir()
-        Dim examples As String = Path.Combine(Path.GetDirectoryName(GetType(MatchingTests).Assembly.Location), "..", "examples")
-        For Each part As String In New String() {"import", "input"}
-            Directory.CreateDirectory(Path.Combine(dir, part))
-            For Each file As String In Directory.GetFiles(Path.Combine(examples, part))
-                IO.File.Copy(file, Path.Combine(dir, part, Path.GetFileName(file)))
-            Next
-        Next
-        For i As Integer = 0 To edits.Length - 1 Step 3
-            Dim text As String = File.ReadAllText(Path.Combine(dir, edits(i)))
-            Assert.Contains(edits(i + 1), text)
-            File.WriteAllText(Path.Combine(dir, edits(i)), text.Replace(edits(i + 1), edits(i + 2)))
-        Next
-        Return dir
+        Return Examples.CopyExamples(New String() {"import", "input"}, edits)
     End Function
 
     Friend Shared Function Run(ByVal dir As String, Optional ByVal config As String = "TDXMXMLConf-match.xml", Optional ByVal input As String = "estate.xml") As Integer
-        Dim previous As TextWriter = Console.Out
-        Console.SetOut(New StringWriter())
-        Try
-            Return Main.Run(New StartingArguments(Path.Combine(dir, "import", config), Path.Combine(dir, "input", input), Nothing, Nothing, True))
-        Finally
-            Console.SetOut(previous)
-        End Try
+        Return RunPipeline(Path.Combine(dir, "import", config), Path.Combine(dir, "input", input), Nothing)
     End Function
 
     Friend Shared Function Load(ByVal dir As String, ByVal name As String) As XmlDocument

@@ -7,24 +7,11 @@ Public Class PipelineTests
 
     ' A fresh folder holding the example configuration, stylesheet and inputs.
     Private Shared Function CopyExamples() As String
-        Dim dir As String = StatGenTests.NewDir()
-        Dim examples As String = Path.Combine(Path.GetDirectoryName(GetType(PipelineTests).Assembly.Location), "..", "examples", "input")
-        For Each file As String In Directory.GetFiles(examples)
-            IO.File.Copy(file, Path.Combine(dir, Path.GetFileName(file)))
-        Next
-        Return dir
+        Return Path.Combine(Examples.CopyExamples(New String() {"input"}), "input")
     End Function
 
     Private Shared Function Run(ByVal dir As String, ByVal config As String, ByVal input As String, ByRef output As String) As Integer
-        Dim writer As New StringWriter()
-        Dim previous As TextWriter = Console.Out
-        Console.SetOut(writer)
-        Try
-            Return Main.Run(New StartingArguments(Path.Combine(dir, config), Path.Combine(dir, input), Nothing, Nothing, True))
-        Finally
-            Console.SetOut(previous)
-            output = writer.ToString()
-        End Try
+        Return RunPipeline(Path.Combine(dir, config), Path.Combine(dir, input), output)
     End Function
 
     Friend Shared Function Load(ByVal dir As String, ByVal name As String) As XmlDocument

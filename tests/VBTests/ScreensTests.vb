@@ -18,21 +18,7 @@ Public Class ScreensTests
     ' A fresh folder holding interactive/, drawings/ and hdoc/ as examples/ has them, changed by the
     ' edits (file under the folder, text, its replacement, ...).
     Private Shared Function CopyExamples(ByVal ParamArray edits() As String) As String
-        Dim dir As String = StatGenTests.NewDir()
-        Dim examples As String = Path.Combine(Path.GetDirectoryName(GetType(ScreensTests).Assembly.Location), "..", "examples")
-        For Each part As String In New String() {"interactive", "drawings", "hdoc"}
-            For Each file As String In Directory.GetFiles(Path.Combine(examples, part), "*", SearchOption.AllDirectories)
-                Dim copy As String = Path.Combine(dir, part, file.Substring(Path.Combine(examples, part).Length + 1))
-                Directory.CreateDirectory(Path.GetDirectoryName(copy))
-                IO.File.Copy(file, copy)
-            Next
-        Next
-        For i As Integer = 0 To edits.Length - 1 Step 3
-            Dim text As String = File.ReadAllText(Path.Combine(dir, edits(i)))
-            Assert.Contains(edits(i + 1), text)
-            File.WriteAllText(Path.Combine(dir, edits(i)), text.Replace(edits(i + 1), edits(i + 2)))
-        Next
-        Return dir
+        Return Examples.CopyExamples(New String() {"interactive", "drawings", "hdoc"}, edits)
     End Function
 
     ' Starts the example interactively; drive gets the main window once it shows, and the run is
@@ -66,12 +52,9 @@ Public Class ScreensTests
         m_Unanswered = Nothing
         AddHandler Application.Idle, idle
         watchdog.Start()
-        Dim previous As TextWriter = Console.Out
-        Console.SetOut(New StringWriter())
         Try
-            Return Main.Run(New StartingArguments(Path.Combine(dir, "interactive", "TDXMXMLConf.xml"), Path.Combine(dir, "interactive", "floor.xml"), Nothing, Nothing, False))
+            Return RunPipeline(Path.Combine(dir, "interactive", "TDXMXMLConf.xml"), Path.Combine(dir, "interactive", "floor.xml"), Nothing, False)
         Finally
-            Console.SetOut(previous)
             watchdog.Dispose()
             RemoveHandler Application.Idle, idle
             Dim pending As Integer = m_Answers.Count
