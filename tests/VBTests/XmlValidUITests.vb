@@ -6,12 +6,6 @@ Public Class XmlValidUITests
 
     Private Const TargetNs As String = "urn:lanmelix-test"
 
-    Private Shared Function WriteFile(ByVal dir As String, ByVal name As String, ByVal text As String) As String
-        Dim path As String = IO.Path.Combine(dir, name)
-        File.WriteAllText(path, text)
-        Return path
-    End Function
-
     Private Shared Function Field(Of T)(ByVal form As XmlValidUI, ByVal name As String) As T
         Return CType(GetType(XmlValidUI).GetField(name, BindingFlags.NonPublic Or BindingFlags.Instance Or BindingFlags.Public).GetValue(form), T)
     End Function
@@ -31,13 +25,12 @@ Public Class XmlValidUITests
 
     <Fact>
     Public Sub WindowReportsValidAndInvalidFilesAndReadsTheTargetNamespace()
-        Dim dir As String = IO.Path.Combine(IO.Path.GetTempPath(), "lanmelix-test-" & IO.Path.GetRandomFileName())
-        Directory.CreateDirectory(dir)
-        Dim xsd As String = WriteFile(dir, "room.xsd", _
+        Dim dir As String = StatGenTests.NewDir()
+        Dim xsd As String = StatGenTests.WriteFile(dir, "room.xsd", _
             "<xs:schema xmlns:xs='http://www.w3.org/2001/XMLSchema' targetNamespace='" & TargetNs & "' elementFormDefault='qualified'>" & _
             "<xs:element name='Room'><xs:complexType><xs:attribute name='Area' type='xs:decimal' use='required'/></xs:complexType></xs:element></xs:schema>")
-        Dim good As String = WriteFile(dir, "good.xml", "<Room xmlns='" & TargetNs & "' Area='12.5'/>")
-        Dim bad As String = WriteFile(dir, "bad.xml", "<Room xmlns='" & TargetNs & "' Area='large'/>")
+        Dim good As String = StatGenTests.WriteFile(dir, "good.xml", "<Room xmlns='" & TargetNs & "' Area='12.5'/>")
+        Dim bad As String = StatGenTests.WriteFile(dir, "bad.xml", "<Room xmlns='" & TargetNs & "' Area='large'/>")
 
         Using form As New XmlValidUI()
             form.Show()
