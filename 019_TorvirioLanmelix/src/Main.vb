@@ -76,17 +76,19 @@ Public Class Main
     ''' every run succeeded, else 1.
     ''' </summary>
     Public Shared Function Run(ByVal args As StartingArguments) As Integer
+        Dim xdInput As XmlDocument
         Dim alParts As ArrayList
         Try
-            alParts = SplitInput(args)
+            xdInput = Misc.SafeLoadXml(args.InputFile)
+            alParts = SplitInput(args, xdInput)
         Catch ex As Exception
             Return Fail(args, New XmlLog, ex)
         End Try
-        If alParts.Count < 2 Then Return RunOne(args)
+        If alParts.Count < 2 Then Return RunOne(args, xdInput)
 
         Dim iResult As Integer = 0
         For i As Integer = 1 To alParts.Count
-            iResult = Math.Max(iResult, RunOne(args.ForPart(CStr(alParts(i - 1)), PartName(args.OutputFile, i), PartName(args.LogFile, i))))
+            iResult = Math.Max(iResult, RunOne(args.ForPart(CStr(alParts(i - 1)), PartName(args.OutputFile, i), PartName(args.LogFile, i)), Nothing))
         Next
         Return iResult
     End Function
@@ -94,8 +96,7 @@ Public Class Main
     ''' <summary>
     ''' The files of the split input, or fewer than two when the input is run whole.
     ''' </summary>
-    Private Shared Function SplitInput(ByVal args As StartingArguments) As ArrayList
-        Dim xdInput As XmlDocument = Misc.SafeLoadXml(args.InputFile)
+    Private Shared Function SplitInput(ByVal args As StartingArguments, ByVal xdInput As XmlDocument) As ArrayList
         Dim version As StartingArguments.XmlVersion = StartingArguments.GetXmlVersion(xdInput)
         If version = StartingArguments.XmlVersion.Other Then Return New ArrayList
 
@@ -111,7 +112,10 @@ Public Class Main
                             Path.GetFileNameWithoutExtension(fileName), part, Path.GetExtension(fileName)))
     End Function
 
-    Private Shared Function RunOne(ByVal args As StartingArguments) As Integer
+    ''' <summary>
+    ''' One run over the input file; xdInput is its document when the caller has loaded it already.
+    ''' </summary>
+    Private Shared Function RunOne(ByVal args As StartingArguments, ByVal xdInput As XmlDocument) As Integer
         Dim xmlLog As New XmlLog
         Dim log As New CombinedLog
         log.LogName = args.LogFile
@@ -119,7 +123,7 @@ Public Class Main
         If args.IsBatch Then log.Add(New ConsoleLog)
 
         Try
-            Dim xdInput As XmlDocument = Misc.SafeLoadXml(args.InputFile)
+            If xdInput Is Nothing Then xdInput = Misc.SafeLoadXml(args.InputFile)
             Dim xdConfig As XmlDocument = LoadConfiguration(args)
             Dim xdContext As XmlDocument = CreateContext(args, xdConfig)
             Dim alNodes As List(Of MetaNodeDescr) = CreateNodes(args, xdConfig, xdContext, log)
