@@ -15,9 +15,7 @@ Public Class ExportTests
     End Function
 
     Private Shared Function LoggedError(ByVal dir As String) As String
-        Dim log As New XmlDocument()
-        log.Load(Path.Combine(dir, "log.xml"))
-        Return log.SelectSingleNode("/Log//Error").InnerText
+        Return PipelineTests.Load(dir, "log.xml").SelectSingleNode("/Log//Error").InnerText
     End Function
 
     <Fact>
@@ -26,8 +24,7 @@ Public Class ExportTests
 
         Assert.Equal(0, Run(dir, "floor.xml"))
 
-        Dim result As New XmlDocument()
-        result.Load(Path.Combine(dir, "result.xml"))
+        Dim result As XmlDocument = PipelineTests.Load(dir, "result.xml")
         Dim db As XmlNode = result.SelectSingleNode("/LANMELIXNodeInput/TorvirioDataExchangeFormat/HDocDatabase")
         Dim floor As XmlNode = db.SelectSingleNode("Hierarchies/Hierarchy[@Name='Buildings']/HObject[@Class='Root']/HObject[@Class='BUILDING']/HObject[@Class='FLOOR']")
         Assert.Equal("B100-1", floor.SelectSingleNode("ObjectAttr[@Name='FLOORID']/@Value").Value)

@@ -18,9 +18,7 @@ Public Class MatchingTests
     End Function
 
     Friend Shared Function Load(ByVal dir As String, ByVal name As String) As XmlDocument
-        Dim doc As New XmlDocument()
-        doc.Load(Path.Combine(dir, "input", name))
-        Return doc
+        Return PipelineTests.Load(Path.Combine(dir, "input"), name)
     End Function
 
     Friend Shared Function LoggedError(ByVal dir As String) As String

@@ -164,9 +164,7 @@ Public Class ScreensTests
     End Sub
 
     Private Shared Function Load(ByVal dir As String, ByVal name As String) As XmlDocument
-        Dim doc As New XmlDocument()
-        doc.Load(Path.Combine(dir, "interactive", name))
-        Return doc
+        Return PipelineTests.Load(Path.Combine(dir, "interactive"), name)
     End Function
 
     ' The object of the document that has an attribute of that value.
