@@ -25,8 +25,8 @@ Public Class MatchingTests
         Return Load(dir, "log.xml").SelectSingleNode("/Log//Error").InnerText
     End Function
 
-    ' The object of the result that has an attribute of that value (a key or GUID).
-    Friend Shared Function Find(ByVal result As XmlDocument, ByVal value As String) As XmlElement
+    ' The object of the result (or a node of it) that has an attribute of that value (a key or GUID).
+    Friend Shared Function Find(ByVal result As XmlNode, ByVal value As String) As XmlElement
         Return CType(result.SelectSingleNode("//Hierarchy//HObject[ObjectAttr[@Value='" & value & "']]"), XmlElement)
     End Function
 

@@ -167,11 +167,6 @@ Public Class ScreensTests
         Return PipelineTests.Load(Path.Combine(dir, "interactive"), name)
     End Function
 
-    ' The object of the document that has an attribute of that value.
-    Private Shared Function Find(ByVal xml As XmlNode, ByVal value As String) As XmlElement
-        Return CType(xml.SelectSingleNode("//Hierarchy//HObject[ObjectAttr[@Value='" & value & "']]"), XmlElement)
-    End Function
-
     <Fact>
     Public Sub EachApprovedScreenHandsItsOutputToTheNextAndTheLastFinishesTheImportAndWritesTheOutput()
         Dim dir As String = CopyExamples()
@@ -194,7 +189,7 @@ Public Class ScreensTests
                                              End Sub))
         ' The drawing found, the spots renumbered, the objects matched and imported.
         Dim result As XmlDocument = Load(dir, "result.xml")
-        Assert.Equal("add", Find(result, "B100-1-104").GetAttribute("Status"))
+        Assert.Equal("add", MatchingTests.Find(result, "B100-1-104").GetAttribute("Status"))
         Assert.NotNull(result.SelectSingleNode("//LogDoc[@ID='DOC-B100-1']/PhysDoc/Spots//*[@id='1']"))
         Assert.Null(result.SelectSingleNode("//LogDoc[@ID='DOC-B100-1']/PhysDoc/Spots//*[@id='101']"))
         Assert.Contains("Value=""B100-1-104""", File.ReadAllText(Path.Combine(dir, "hdoc", "hdoc.xml")))
@@ -272,7 +267,7 @@ Public Class ScreensTests
                                        End Sub)
                                 Click(Screen(tabs, 2), "btProcess")
                                 Assert.Equal(ProcessingNodeUI.StateId.Ready, Screen(tabs, 2).ProcessingState)
-                                Assert.Null(Find(Screen(tabs, 2).ProcessedXml, "B100-1-101"))
+                                Assert.Null(MatchingTests.Find(Screen(tabs, 2).ProcessedXml, "B100-1-101"))
                             End Sub)
     End Sub
 
@@ -356,7 +351,7 @@ Public Class ScreensTests
                                 edit("B100-0")
                                 Answer(Press("Yes"))
                                 Click(ui, "btApprove")
-                                Assert.Equal("B100-0", Find(Screen(tabs, 0).ProcessedXml, "x2").SelectSingleNode("ObjectAttr[@Name='FLOORID']/@Value").Value)
+                                Assert.Equal("B100-0", MatchingTests.Value(MatchingTests.Find(Screen(tabs, 0).ProcessedXml, "x2"), "FLOORID"))
                             End Sub)
         Assert.NotNull(Load(dir, "log.xml").SelectSingleNode("/Log/Node[@NodeName='Misc']//Warning[@ID='ObjectAttributesChangedManually']"))
     End Sub
@@ -380,8 +375,8 @@ Public Class ScreensTests
                                 Click(ui, "btNew")
                                 Answer(Press("Yes"))
                                 Click(ui, "btApprove")
-                                Assert.Equal("x5", Find(ui.ProcessedXml, "B100-1-105").SelectSingleNode("ObjectAttr[@Name='XMLID']/@Value").Value)
-                                Assert.Equal("x6", Find(ui.ProcessedXml, "B100-1-150").SelectSingleNode("ObjectAttr[@Name='XMLID']/@Value").Value)
+                                Assert.Equal("x5", MatchingTests.Value(MatchingTests.Find(ui.ProcessedXml, "B100-1-105"), "XMLID"))
+                                Assert.Equal("x6", MatchingTests.Value(MatchingTests.Find(ui.ProcessedXml, "B100-1-150"), "XMLID"))
                             End Sub)
     End Sub
 
@@ -395,7 +390,7 @@ Public Class ScreensTests
                                          "hdoc/hdoc.xml", "Value=""B100-2-201""/>" & vbLf & "      <ObjectAttr Name=""FLOORID"" Value=""B100-2""/>", _
                                          "Value=""B100-2-201""/>" & vbLf & "      <ObjectAttr Name=""FLOORID"" Value=""B100-1""/>")
         OnScreen(dir, 2, Sub(tabs, ui)
-                                Assert.Equal("add", Find(ui.ProcessedXml, "B100-1-103").GetAttribute("Status"))
+                                Assert.Equal("add", MatchingTests.Find(ui.ProcessedXml, "B100-1-103").GetAttribute("Status"))
                                 Answer(Sub(f)
                                            Named(Of ComboBox)(f, "cbClass").SelectedItem = "ROOM"
                                            Named(Of ListView)(f, "lvAllFields").Items.Cast(Of ListViewItem)().First(Function(i) i.Text = "NAME").Selected = True
@@ -410,7 +405,7 @@ Public Class ScreensTests
                                                          Press("OK")(f)
                                                      End Sub)
                                 Click(ui, "btProcess")
-                                Assert.Equal("x5", Find(ui.ProcessedXml, "B100-2-201").SelectSingleNode("ObjectAttr[@Name='XMLID']/@Value").Value)
+                                Assert.Equal("x5", MatchingTests.Value(MatchingTests.Find(ui.ProcessedXml, "B100-2-201"), "XMLID"))
                             End Sub)
     End Sub
 
