@@ -32,14 +32,6 @@ Public Class DrawingsTests
         End Try
     End Function
 
-    Private Shared Function Joined(ByVal doc As XmlDocument, ByVal xpath As String) As String
-        Dim values As New List(Of String)
-        For Each node As XmlNode In doc.SelectNodes(xpath)
-            values.Add(node.Value)
-        Next
-        Return String.Join(" ", values)
-    End Function
-
     <Fact>
     Public Sub MiscNodeFindsTheDrawingsAndCopiesTheEmptyRasterWithItsTafValuesForTheMissingOne()
         Dim dir As String = CopyExamples()

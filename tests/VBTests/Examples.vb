@@ -1,7 +1,8 @@
 Imports Torvirio.Lanmelix
 
 ''' <summary>
-''' Copies of examples/ for the tests that run the pipeline behind its licence check (Main.Run).
+''' Copies of examples/ for the tests that run the pipeline behind its licence check (Main.Run),
+''' the run, and the values of its result.
 ''' </summary>
 Friend Module Examples
 
@@ -38,6 +39,15 @@ Friend Module Examples
             Console.SetOut(previous)
             output = writer.ToString()
         End Try
+    End Function
+
+    ' The values of the nodes the XPath selects, joined by spaces.
+    Friend Function Joined(ByVal doc As XmlNode, ByVal xpath As String) As String
+        Dim values As New List(Of String)
+        For Each node As XmlNode In doc.SelectNodes(xpath)
+            values.Add(node.Value)
+        Next
+        Return String.Join(" ", values)
     End Function
 
 End Module

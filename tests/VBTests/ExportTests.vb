@@ -28,12 +28,8 @@ Public Class ExportTests
         Dim db As XmlNode = result.SelectSingleNode("/LANMELIXNodeInput/TorvirioDataExchangeFormat/HDocDatabase")
         Dim floor As XmlNode = db.SelectSingleNode("Hierarchies/Hierarchy[@Name='Buildings']/HObject[@Class='Root']/HObject[@Class='BUILDING']/HObject[@Class='FLOOR']")
         Assert.Equal("B100-1", floor.SelectSingleNode("ObjectAttr[@Name='FLOORID']/@Value").Value)
-        Dim keys As New List(Of String)
-        For Each key As XmlAttribute In db.SelectNodes("//HObject/ObjectAttr[@Name='BNR' or @Name='FLOORID' or @Name='ROOMID'][1]/@Value")
-            keys.Add(key.Value)
-        Next
         ' The subtree below the floor, and the branch above it: no other floor or building.
-        Assert.Equal("B100 B100-1 B100-1-101 B100-1-102", String.Join(" ", keys))
+        Assert.Equal("B100 B100-1 B100-1-101 B100-1-102", Joined(db, "//HObject/ObjectAttr[@Name='BNR' or @Name='FLOORID' or @Name='ROOMID'][1]/@Value"))
         Dim ids As New Hashtable()
         For Each obj As XmlElement In db.SelectNodes("//HObject")
             ids.Add(obj.SelectSingleNode("ObjectAttr[1][@Name='XMLID']/@Value").Value, obj)

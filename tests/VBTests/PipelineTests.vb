@@ -111,11 +111,7 @@ Public Class PipelineTests
         Assert.Equal(Path.Combine(dir, "msg_0002.xml"), files(1))
         Dim second As New XmlDocument()
         second.Load(CStr(files(1)))
-        Dim ids As New List(Of String)
-        For Each id As XmlAttribute In second.SelectNodes("//@id")
-            ids.Add(id.Value)
-        Next
-        Assert.Equal("P2 S2 F2 R2 D A2", String.Join(" ", ids))
+        Assert.Equal("P2 S2 F2 R2 D A2", Joined(second, "//@id"))
         Assert.Equal(1, second.GetElementsByTagName("fi2propertyitem", "http://www.fi2.se/schemas/1.22").Count)
     End Sub
 
