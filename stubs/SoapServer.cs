@@ -69,6 +69,20 @@ namespace SoapStandIn
                 m_Data.Save(m_DataFile);
         }
 
+        /// <summary>The call's parameter element of that name, in any namespace; null when the call has none.</summary>
+        protected static XmlNode Param(XmlElement xeCall, string sName)
+        {
+            return xeCall.SelectSingleNode("*[local-name()='" + sName + "']");
+        }
+
+        /// <summary>Appends the wrapped reply to the Body, element opResponse holding opResult in the namespace; returns opResult.</summary>
+        protected static XmlElement AppendResult(XmlElement xeCall, XmlElement xeBody, string sNamespace)
+        {
+            XmlDocument xdResp = xeBody.OwnerDocument;
+            return (XmlElement)xeBody.AppendChild(xdResp.CreateElement(xeCall.LocalName + "Response", sNamespace))
+                .AppendChild(xdResp.CreateElement(xeCall.LocalName + "Result", sNamespace));
+        }
+
         /// <summary>The console start: [--port N] [--data file.xml]; serves until the process is ended.</summary>
         public static void Run(SoapServer server, string[] args, int defaultPort, string path)
         {

@@ -45,8 +45,7 @@ namespace LacStandIn
             string sResult = Call(xeCall.LocalName, xeCall);
             if (sResult == null)
                 return false;
-            xeBody.AppendChild(xeBody.OwnerDocument.CreateElement(xeCall.LocalName + "Response", NamespaceLac))
-                .AppendChild(xeBody.OwnerDocument.CreateElement(xeCall.LocalName + "Result", NamespaceLac)).InnerText = sResult;
+            AppendResult(xeCall, xeBody, NamespaceLac).InnerText = sResult;
             return true;
         }
 
@@ -205,7 +204,7 @@ namespace LacStandIn
         // A missing parameter is read as empty, as the service reads a nil string.
         private static string Text(XmlElement args, string sName)
         {
-            XmlNode xn = args.SelectSingleNode("*[local-name()='" + sName + "']");
+            XmlNode xn = Param(args, sName);
             return xn == null ? "" : xn.InnerText;
         }
     }

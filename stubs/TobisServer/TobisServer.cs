@@ -44,9 +44,7 @@ namespace TobisStandIn
             if (reply == null)
                 return false;
             XmlDocument xdResp = xeBody.OwnerDocument;
-            string sOp = xeCall.LocalName;
-            XmlElement xeResult = (XmlElement)xeBody.AppendChild(xdResp.CreateElement(sOp + "Response", NamespaceTobis))
-                .AppendChild(xdResp.CreateElement(sOp + "Result", NamespaceTobis));
+            XmlElement xeResult = AppendResult(xeCall, xeBody, NamespaceTobis);
             xeResult.AppendChild(xdResp.CreateElement("ResultCode", NamespaceTobis)).InnerText = reply.Code.ToString();
             xeResult.AppendChild(xdResp.CreateElement("ErrorMessage", NamespaceTobis)).InnerText = reply.Message;
             if (reply.Id != null)
@@ -328,7 +326,7 @@ namespace TobisStandIn
 
         private static string Text(XmlElement args, string sName)
         {
-            XmlNode xn = args.SelectSingleNode("*[local-name()='" + sName + "']");
+            XmlNode xn = Param(args, sName);
             if (xn == null) throw new FormatException("Parameter '" + sName + "' is missing.");
             return xn.InnerText;
         }
@@ -342,7 +340,7 @@ namespace TobisStandIn
         // as a stored <IDBlock Domain Class><Property Name Value/>...</IDBlock> of the data.
         private XmlElement Block(XmlElement args, string sName, string sClassParam, string sDomainParam)
         {
-            XmlNode xnParam = args.SelectSingleNode("*[local-name()='" + sName + "']");
+            XmlNode xnParam = Param(args, sName);
             XmlElement xeSent = xnParam == null ? null : xnParam.SelectSingleNode("*") as XmlElement;
             if (xeSent == null) throw new FormatException("Parameter '" + sName + "' holds no ID block.");
             XmlElement xeBlock = m_Data.CreateElement("IDBlock");
