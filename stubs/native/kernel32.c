@@ -125,12 +125,9 @@ int WritePrivateProfileStringA(const char *section, const char *key, const char 
         if ((name = section_of(copy)) != NULL) {
             in_section = strcasecmp(name, section) == 0;
             found_section |= in_section;
-        } else if (in_section && !replaced) {
-            strcpy(copy, line);
-            if (value_of(copy, key) != NULL) {
-                out = entry;
-                replaced = 1;
-            }
+        } else if (in_section && !replaced && value_of(copy, key) != NULL) {
+            out = entry;
+            replaced = 1;
         }
         n = strlen(out);
         if (used + n + 1 > cap) {
