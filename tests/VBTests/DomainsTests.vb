@@ -41,7 +41,7 @@ Public Class DomainsTests
 
     ' The edits that configure the action of an event instead of the example's.
     Private Shared Function Configured(ByVal eventId As String, ByVal act As String, ByVal ParamArray edits() As String) As String()
-        Dim config As String = File.ReadAllText(Path.Combine(Path.GetDirectoryName(GetType(DomainsTests).Assembly.Location), "..", "examples", "import", "TDXMXMLConf-domains.xml"))
+        Dim config As String = File.ReadAllText(Path.Combine(Examples.Folder, "import", "TDXMXMLConf-domains.xml"))
         Dim example As String = Text.RegularExpressions.Regex.Match(config, "Id=""" & eventId & """ Action=""\w+""").Value
         Return edits.Concat(New String() {"import/TDXMXMLConf-domains.xml", example, "Id=""" & eventId & """ Action=""" & act & """"}).ToArray()
     End Function

@@ -10,7 +10,7 @@ Public Class EPFDataSrcTests
     Implements IDisposable
 
     Private Shared ReadOnly s_sBinDir As String = Path.GetDirectoryName(GetType(EPFDataSrcTests).Assembly.Location)
-    Private Shared ReadOnly s_sExampleDir As String = Path.Combine(s_sBinDir, "..", "examples", "epf")
+    Private Shared ReadOnly s_sExampleDir As String = Path.Combine(Examples.Folder, "epf")
     Private Shared ReadOnly s_sConfigFile As String = Path.Combine(s_sBinDir, "..", "TXHIT", "EPF", "FiveDEPFDataSrc", "FiveDEPFDataSrcConfig.xml")
     Private ReadOnly m_sConfig As String = File.ReadAllText(s_sConfigFile)
     Private ReadOnly m_Lac As New LacServer()

@@ -6,14 +6,17 @@ Imports Torvirio.Lanmelix
 ''' </summary>
 Friend Module Examples
 
+    ' examples/, beside bin/.
+    Friend ReadOnly Folder As String = Path.Combine(Path.GetDirectoryName(GetType(Examples).Assembly.Location), "..", "examples")
+
     ' A fresh folder holding the given parts of examples/ with their subfolders, changed by the
     ' edits (file under the folder, text, its replacement, ...).
     Friend Function CopyExamples(ByVal parts() As String, ByVal ParamArray edits() As String) As String
         Dim dir As String = StatGenTests.NewDir()
-        Dim examples As String = Path.Combine(Path.GetDirectoryName(GetType(Examples).Assembly.Location), "..", "examples")
         For Each part As String In parts
-            For Each file As String In Directory.GetFiles(Path.Combine(examples, part), "*", SearchOption.AllDirectories)
-                Dim copy As String = Path.Combine(dir, part, file.Substring(Path.Combine(examples, part).Length + 1))
+            Dim source As String = Path.Combine(Folder, part)
+            For Each file As String In Directory.GetFiles(source, "*", SearchOption.AllDirectories)
+                Dim copy As String = Path.Combine(dir, part, file.Substring(source.Length + 1))
                 Directory.CreateDirectory(Path.GetDirectoryName(copy))
                 IO.File.Copy(file, copy)
             Next
