@@ -182,9 +182,10 @@ namespace HyperDoc
         public List<TreeNode> GetChildren()
         {
             List<TreeNode> children = new List<TreeNode>();
+            List<string> key = IsRoot ? null : m_Object.GetKeyValues(m_Class.GetObjType().GetKeyDef());
             foreach (ObjCls oc in m_Tree.GetChildClasses(m_Class))
                 foreach (DataObject o in m_Tree.Database.GetObjects(oc.GetObjType()))
-                    if (IsRoot || o.HasKeyValues(oc.GetForeignKeyDef(), m_Object.GetKeyValues(m_Class.GetObjType().GetKeyDef())))
+                    if (IsRoot || o.HasKeyValues(oc.GetForeignKeyDef(), key))
                         children.Add(new TreeNode(m_Tree, oc, o));
             return children;
         }
