@@ -34,9 +34,10 @@ namespace XMLConnector
             bool fExportNulls = (lMask & (int)HObjectExportXMLMasks.hobjxmlExportNulls) != 0;
             TreeNode node = ((HObjectStandIn)ho).Node;
             XmlElement xeBranch = node.Export(xd, lDownLevels, fExportNulls);
-            for (int i = 0; (lUpLevels < 0 || i < lUpLevels) && node.GetParent() != null; i++)
+            TreeNode parent;
+            for (int i = 0; (lUpLevels < 0 || i < lUpLevels) && (parent = node.GetParent()) != null; i++)
             {
-                node = node.GetParent();
+                node = parent;
                 XmlElement xeAncestor = node.Export(xd, 0, fExportNulls);
                 xeAncestor.AppendChild(xeBranch);
                 xeBranch = xeAncestor;
