@@ -103,6 +103,13 @@ namespace HyperDoc
             return GetObjects(ot).Find(o => o.HasKeyValues(kd, values));
         }
 
+        /// <summary>The object of the type whose key fields hold the values of the element's ObjectAttr (as a DBObject element holds them), or null.</summary>
+        public DataObject FindObject(ObjType ot, XmlElement xeObj)
+        {
+            KeyDef kd = ot.GetKeyDef();
+            return FindObject(ot, kd, new DataObject(xeObj, ot).GetKeyValues(kd));
+        }
+
         /// <summary>A new object of the type, holding no values yet, added to the data file's objects.</summary>
         public DataObject AddObject(ObjType ot)
         {

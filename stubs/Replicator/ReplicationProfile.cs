@@ -56,7 +56,7 @@ namespace Replicator
                         return false;
                     foreach (XmlElement xeObj in xeType.SelectNodes("DBObject"))
                     {
-                        DataObject o = Find(db, ot, xeObj);
+                        DataObject o = db.FindObject(ot, xeObj);
                         HyperDoc.TreeNode node = o == null ? null : HyperDoc.TreeNode.Find(td, o);
                         if (node != null)
                             starts.Add(node);
@@ -80,25 +80,12 @@ namespace Replicator
                     AddBranch(child, fSubTree, objects);
         }
 
-        /// <summary>The object of type ot whose key fields hold the values of xeObj's ObjectAttr, or null.</summary>
-        private static DataObject Find(Database db, ObjType ot, XmlElement xeObj)
-        {
-            KeyDef kd = ot.GetKeyDef();
-            List<string> values = new List<string>();
-            for (int i = 1; i <= kd.Count; i++)
-            {
-                XmlElement xeAttr = (XmlElement)xeObj.SelectSingleNode("ObjectAttr[@Name='" + kd.Item(i).GetName() + "']");
-                values.Add(xeAttr == null ? "" : xeAttr.GetAttribute("Value"));
-            }
-            return db.FindObject(ot, kd, values);
-        }
-
         /// <summary>Whether the link's DBObject is one of the objects exported.</summary>
         private static bool IsExported(Database db, XmlElement xeLink, List<XmlElement> objects)
         {
             XmlElement xeObj = (XmlElement)xeLink.SelectSingleNode("DBObject");
             ObjType ot = db.TreeDef.GetObjTypes().Item(xeObj.GetAttribute("Type"));
-            DataObject o = ot == null ? null : Find(db, ot, xeObj);
+            DataObject o = ot == null ? null : db.FindObject(ot, xeObj);
             return o != null && objects.Contains(o.Element);
         }
 
