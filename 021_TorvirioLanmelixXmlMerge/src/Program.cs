@@ -45,6 +45,11 @@ namespace Torvirio.Lanmelix.XmlMerge
             // Only files with the .xml extension directly in this folder are merged, not those in
             // subfolders.
             FileInfo[] rgFiles = di.GetFiles("*.xml");
+            if (rgFiles.Length == 0)
+            {
+                Console.WriteLine("No xml files found in: " + path);
+                return;
+            }
 
             XDocument result = new XDocument(); 
 

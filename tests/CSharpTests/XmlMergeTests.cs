@@ -28,5 +28,15 @@ namespace CSharpTests
                 .Elements(ns + "UTRYMME").Select(r => (string)r.Attribute("XMLID")).OrderBy(id => id);
             Assert.Equal(new[] { "R0", "R1", "R2", "R3" }, rooms);
         }
+
+        [Fact]
+        public void AFolderWithoutXmlFilesWritesNoOutput()
+        {
+            string output = Path.Combine(TestFolder.Create(), "merged.xml");
+
+            typeof(Torvirio.Lanmelix.XmlMerge.MainForm).Assembly.EntryPoint.Invoke(null, new object[] { new[] { TestFolder.Create(), output } });
+
+            Assert.False(File.Exists(output));
+        }
     }
 }
