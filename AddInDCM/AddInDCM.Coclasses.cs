@@ -55,14 +55,14 @@ namespace AddInDCM
     }
 
     [ComEventInterface(typeof(__Application), typeof(__Application_EventProvider))]
-    [TypeLibType((short)16), ComVisible(false)]
+    [TypeLibType(TypeLibTypeFlags.FHidden), ComVisible(false)]
     public interface __Application_Event
     {
     }
 
     /// <summary>The edit container's outgoing events, as its sink helper receives them.</summary>
     [ComImport, Guid("90E8456B-21CA-45FD-B2E1-427DE0E98801")]
-    [TypeLibType((short)4240), InterfaceType((short)2)]
+    [TypeLibType((short)4240), InterfaceType(ComInterfaceType.InterfaceIsIDispatch)]
     public interface __EditObjContainer
     {
         [DispId(1), MethodImpl(MethodImplOptions.InternalCall | MethodImplOptions.PreserveSig)]
@@ -73,7 +73,7 @@ namespace AddInDCM
     }
 
     [ComEventInterface(typeof(__EditObjContainer), typeof(__EditObjContainer_EventProvider))]
-    [TypeLibType((short)16), ComVisible(false)]
+    [TypeLibType(TypeLibTypeFlags.FHidden), ComVisible(false)]
     public interface __EditObjContainer_Event
     {
     }

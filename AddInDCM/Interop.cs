@@ -173,7 +173,7 @@ namespace AddInDCM
     /// BeforeSavingNewDoc through IDispatch by DispId 1, not by vtable slot. Keep DispId 1 and the
     /// parameter list unchanged, or managed sinks stop receiving the event.
     /// </summary>
-    [ComImport, Guid("DEC1583E-68D2-4CAA-B122-B5EE9020E793"), InterfaceType((short) 2), TypeLibType((short) 4240)]
+    [ComImport, Guid("DEC1583E-68D2-4CAA-B122-B5EE9020E793"), InterfaceType(ComInterfaceType.InterfaceIsIDispatch), TypeLibType((short) 4240)]
     public interface __Application
     {
         /// <summary>

@@ -24,7 +24,7 @@ namespace DalriLio
             System.Guid g;
             g = new System.Guid(0xD2236853, 0x2ADA, 0x4106, 0x90, 0x8E, 0xAD, 0x50, 0xFD, 0x0D, 0x74, 0x73);
             m_ConnectionPointContainer.FindConnectionPoint( ref g, out connectionPoint);
-            m_ConnectionPoint = (System.Runtime.InteropServices.ComTypes.IConnectionPoint)connectionPoint;
+            m_ConnectionPoint = connectionPoint;
             // The list is created only together with the connection point, and remove clears both
             // together, so a non-null list always comes with a non-null connection point.
             m_aEventSinkHelpers = new System.Collections.ArrayList();
@@ -147,7 +147,7 @@ namespace DalriLio
             System.Guid g;
             g = new System.Guid(0x5A68C9BA, 0x64DE, 0x485B, 0x8B, 0x79, 0x40, 0xAC, 0x90, 0xF5, 0xC3, 0x16);
             m_ConnectionPointContainer.FindConnectionPoint( ref g, out connectionPoint);
-            m_ConnectionPoint = (System.Runtime.InteropServices.ComTypes.IConnectionPoint)connectionPoint;
+            m_ConnectionPoint = connectionPoint;
             m_aEventSinkHelpers = new System.Collections.ArrayList();
             return;
         }
@@ -509,7 +509,7 @@ namespace DalriLio
             System.Guid g;
             g = new System.Guid(0x77FE9F53, 0x429C, 0x4246, 0xB7, 0x63, 0x25, 0x41, 0x6B, 0xD2, 0x74, 0x5B);
             m_ConnectionPointContainer.FindConnectionPoint( ref g, out connectionPoint);
-            m_ConnectionPoint = (System.Runtime.InteropServices.ComTypes.IConnectionPoint)connectionPoint;
+            m_ConnectionPoint = connectionPoint;
             m_aEventSinkHelpers = new System.Collections.ArrayList();
             return;
         }
@@ -679,7 +679,7 @@ namespace DalriLio
             System.Guid g;
             g = new System.Guid(0x544F1A83, 0x411B, 0x4BE7, 0xBB, 0x0B, 0x3C, 0xC7, 0x9F, 0x84, 0x55, 0xEA);
             m_ConnectionPointContainer.FindConnectionPoint( ref g, out connectionPoint);
-            m_ConnectionPoint = (System.Runtime.InteropServices.ComTypes.IConnectionPoint)connectionPoint;
+            m_ConnectionPoint = connectionPoint;
             m_aEventSinkHelpers = new System.Collections.ArrayList();
             return;
         }

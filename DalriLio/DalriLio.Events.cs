@@ -6,25 +6,25 @@ using System.Runtime.InteropServices;
 namespace DalriLio
 {
     [ComEventInterface(typeof(__DBObject), typeof(__DBObject_EventProvider))]
-    [TypeLibType((short)16), ComVisible(false)]
+    [TypeLibType(TypeLibTypeFlags.FHidden), ComVisible(false)]
     public interface __DBObject_Event
     {
     }
 
     [ComEventInterface(typeof(__DBTree), typeof(__DBTree_EventProvider))]
-    [TypeLibType((short)16), ComVisible(false)]
+    [TypeLibType(TypeLibTypeFlags.FHidden), ComVisible(false)]
     public interface __DBTree_Event
     {
     }
 
     [ComEventInterface(typeof(__HObjSet), typeof(__HObjSet_EventProvider))]
-    [TypeLibType((short)16), ComVisible(false)]
+    [TypeLibType(TypeLibTypeFlags.FHidden), ComVisible(false)]
     public interface __HObjSet_Event
     {
     }
 
     [ComEventInterface(typeof(__InfoScopeHF), typeof(__InfoScopeHF_EventProvider))]
-    [TypeLibType((short)16), ComVisible(false)]
+    [TypeLibType(TypeLibTypeFlags.FHidden), ComVisible(false)]
     public interface __InfoScopeHF_Event
     {
     }

@@ -7,12 +7,12 @@ namespace DalriLio
 
     /// <summary>
     /// TypeLibType 4240 marks the interface hidden, non-extensible and dispatchable, and
-    /// InterfaceType 2 makes it a pure IDispatch interface. Calls from the source object therefore
+    /// InterfaceIsIDispatch makes it a pure IDispatch interface. Calls from the source object therefore
     /// arrive by DispId, not by vtable slot.
     /// </summary>
     [TypeLibType((short) 4240)]
     [Guid("5A68C9BA-64DE-485B-8B79-40AC90F5C316")]
-    [InterfaceType((short) 2)]
+    [InterfaceType(ComInterfaceType.InterfaceIsIDispatch)]
     [ComImport]
     public interface __DBObject
     {
@@ -57,7 +57,7 @@ namespace DalriLio
     [ComVisible(false)]
     public delegate void __DBObject_ObjDeletedEventHandler();
 
-    [InterfaceType((short) 2), TypeLibType((short) 4240), Guid("544F1A83-411B-4BE7-BB0B-3CC79F8455EA")]
+    [InterfaceType(ComInterfaceType.InterfaceIsIDispatch), TypeLibType((short) 4240), Guid("544F1A83-411B-4BE7-BB0B-3CC79F8455EA")]
     [ComImport]
     public interface __DBTree
     {
@@ -66,7 +66,7 @@ namespace DalriLio
         void Refresh([MarshalAs(UnmanagedType.Interface), In, Out] ref HObject hObj);
     }
 
-    [TypeLibType((short) 4240), InterfaceType((short) 2), Guid("77FE9F53-429C-4246-B763-25416BD2745B")]
+    [TypeLibType((short) 4240), InterfaceType(ComInterfaceType.InterfaceIsIDispatch), Guid("77FE9F53-429C-4246-B763-25416BD2745B")]
     [ComImport]
     public interface __HObjSet
     {
@@ -78,7 +78,7 @@ namespace DalriLio
         void ObjectRemoved([MarshalAs(UnmanagedType.Interface), In, Out] ref DBObject dbo);
     }
 
-    [TypeLibType((short) 4240), Guid("D2236853-2ADA-4106-908E-AD50FD0D7473"), InterfaceType((short) 2)]
+    [TypeLibType((short) 4240), Guid("D2236853-2ADA-4106-908E-AD50FD0D7473"), InterfaceType(ComInterfaceType.InterfaceIsIDispatch)]
     [ComImport]
     public interface __InfoScopeHF
     {

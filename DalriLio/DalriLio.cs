@@ -167,7 +167,7 @@ namespace DalriLio
     /// is an extern call dispatched by DispId, so those ids must match the component's type
     /// library.
     /// </summary>
-    [ComImport, ClassInterface((short) 0), Guid("9B4E3C23-9980-11D2-9156-0000C07565EF"), TypeLibType(2)]
+    [ComImport, ClassInterface(ClassInterfaceType.None), Guid("9B4E3C23-9980-11D2-9156-0000C07565EF"), TypeLibType(TypeLibTypeFlags.FCanCreate)]
     public class AttribValClass : _AttribVal, AttribVal
     {
         [MethodImpl(MethodImplOptions.InternalCall), DispId(0x60030000)]

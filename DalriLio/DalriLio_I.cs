@@ -13,7 +13,7 @@ namespace DalriLio {
 	/// </summary>
 	[Guid("0C0F4877-E0D5-405E-80B9-ED8760FBF7D6")]
 	[ComImport()]
-	[TypeLibType((short)16)]
+	[TypeLibType(TypeLibTypeFlags.FHidden)]
 	public interface HObjSet___v0
 	{
 		/// <summary>
@@ -168,8 +168,8 @@ namespace DalriLio {
     /// </summary>
     [Guid("9B4E3C35-9980-11D2-9156-0000C07565EF")]
     [ComImport()]
-    [TypeLibType((short)2)]
-    [ClassInterface((short)0)]
+    [TypeLibType(TypeLibTypeFlags.FCanCreate)]
+    [ClassInterface(ClassInterfaceType.None)]
     public class HObjectClass : _HObject, HObject {
         /// <summary>
         /// Returns a VARIANT, which is why it is marshalled as Struct. The recordset argument is

@@ -18,7 +18,7 @@ namespace HDocBase
     }
 
     [ComEventInterface(typeof(__Base), typeof(__Base_EventProvider))]
-    [TypeLibType((short)16), ComVisible(false)]
+    [TypeLibType(TypeLibTypeFlags.FHidden), ComVisible(false)]
     public interface __Base_Event
     {
     }

@@ -20,7 +20,7 @@ namespace HDocBase
                 0xa8, 0x16, 0xd6, 0xc9, 0x4c, 0xd3
              });
             this.m_ConnectionPointContainer.FindConnectionPoint(ref g, out ppCP);
-            this.m_ConnectionPoint = (IConnectionPoint) ppCP;
+            this.m_ConnectionPoint = ppCP;
             this.m_aEventSinkHelpers = new ArrayList();
         }
 

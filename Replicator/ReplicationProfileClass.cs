@@ -12,9 +12,9 @@ namespace Replicator;
 /// ReplicationProfile.
 /// </summary>
 [ComImport]
-[ClassInterface((short)0)]
+[ClassInterface(ClassInterfaceType.None)]
 [Guid("220D3D70-4C75-4F63-A276-A5A764393AFD")]
-[TypeLibType((short)2)]
+[TypeLibType(TypeLibTypeFlags.FCanCreate)]
 [ComSourceInterfaces("Replicator.__ReplicationProfile\0\0")]
 public class ReplicationProfileClass : _ReplicationProfile, ReplicationProfile, __ReplicationProfile_Event
 {

@@ -41,7 +41,7 @@ namespace Replicator
 
     /// <summary>The profile's outgoing events, as its sink helper receives them.</summary>
     [ComImport, Guid("8978D010-913C-478A-A491-F6F424882E1B")]
-    [TypeLibType((short)4240), InterfaceType((short)2)]
+    [TypeLibType((short)4240), InterfaceType(ComInterfaceType.InterfaceIsIDispatch)]
     public interface __ReplicationProfile
     {
         [PreserveSig, DispId(1)]
@@ -64,19 +64,19 @@ namespace Replicator
     }
 
     [ComEventInterface(typeof(__ReplicationProfile), typeof(__ReplicationProfile_EventProvider))]
-    [TypeLibType((short)16), ComVisible(false)]
+    [TypeLibType(TypeLibTypeFlags.FHidden), ComVisible(false)]
     public interface __ReplicationProfile_Event
     {
     }
 
     [ComEventInterface(typeof(__ProfilesContainer), typeof(__ProfilesContainer_EventProvider))]
-    [TypeLibType((short)16), ComVisible(false)]
+    [TypeLibType(TypeLibTypeFlags.FHidden), ComVisible(false)]
     public interface __ProfilesContainer_Event
     {
     }
 
     [ComEventInterface(typeof(__ReplicationManager), typeof(__ReplicationManager_EventProvider))]
-    [TypeLibType((short)16), ComVisible(false)]
+    [TypeLibType(TypeLibTypeFlags.FHidden), ComVisible(false)]
     public interface __ReplicationManager_Event
     {
     }

@@ -36,7 +36,7 @@ namespace Replicator {
             // If the source does not expose this interface, the call throws before
             // m_ConnectionPoint is set, so the next add tries the lookup again.
             m_ConnectionPointContainer.FindConnectionPoint(ref g, out pCP);
-            m_ConnectionPoint = ((System.Runtime.InteropServices.ComTypes.IConnectionPoint)(pCP));
+            m_ConnectionPoint = pCP;
             // A fresh list is made with each lookup. It becomes null again after the last handler
             // is removed.
             m_aEventSinkHelpers = new System.Collections.ArrayList();
@@ -160,7 +160,7 @@ namespace Replicator {
             System.Runtime.InteropServices.ComTypes.IConnectionPoint pCP = null;
             System.Guid g = new System.Guid(new byte[] {235, 157, 8, 182, 197, 45, 176, 72, 171, 218, 21, 78, 142, 4, 72, 220});
             m_ConnectionPointContainer.FindConnectionPoint(ref g, out pCP);
-            m_ConnectionPoint = ((System.Runtime.InteropServices.ComTypes.IConnectionPoint)(pCP));
+            m_ConnectionPoint = pCP;
             m_aEventSinkHelpers = new System.Collections.ArrayList();
         }
         
@@ -317,7 +317,7 @@ namespace Replicator {
             System.Runtime.InteropServices.ComTypes.IConnectionPoint pCP = null;
             System.Guid g = new System.Guid(new byte[] {16, 208, 120, 137, 60, 145, 138, 71, 164, 145, 246, 244, 36, 136, 46, 27});
             m_ConnectionPointContainer.FindConnectionPoint(ref g, out pCP);
-            m_ConnectionPoint = ((System.Runtime.InteropServices.ComTypes.IConnectionPoint)(pCP));
+            m_ConnectionPoint = pCP;
             m_aEventSinkHelpers = new System.Collections.ArrayList();
         }
 

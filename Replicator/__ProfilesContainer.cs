@@ -16,7 +16,7 @@ namespace Replicator
 	/// </summary>
 	[ComImport]
 	[TypeLibType(4240)]
-	[InterfaceType(2)]
+	[InterfaceType(ComInterfaceType.InterfaceIsIDispatch)]
 	[Guid("B6089DEB-2DC5-48B0-ABDA-154E8E0448DC")]
 	public interface __ProfilesContainer
 	{

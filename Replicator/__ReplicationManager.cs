@@ -20,7 +20,7 @@ namespace Replicator
 	[ComImport]
 	[Guid("C86D6FD3-61A9-4118-8A83-A7D82DA5AAE9")]
 	[TypeLibType(4240)]
-	[InterfaceType(2)]
+	[InterfaceType(ComInterfaceType.InterfaceIsIDispatch)]
 	public interface __ReplicationManager
 	{
 		/// <summary>

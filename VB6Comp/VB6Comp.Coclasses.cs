@@ -20,7 +20,7 @@ namespace VB6Comp
     }
 
     [ComEventInterface(typeof(__NotificationSink), typeof(__NotificationSink_EventProvider))]
-    [TypeLibType((short)16)]
+    [TypeLibType(TypeLibTypeFlags.FHidden)]
     [ComVisible(false)]
     public interface __NotificationSink_Event
     {
