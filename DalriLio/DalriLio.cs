@@ -75,22 +75,22 @@ namespace DalriLio
         /// The keys are passed by ref, so a handler that replaces either argument changes what the
         /// COM caller sees afterwards.
         /// </summary>
-        public void ObjKeyModified(ref KeyValue a, ref KeyValue b)
+        public void ObjKeyModified(ref KeyValue PrevKeyValue, ref KeyValue NewKeyValue)
         {
             if (this.m_ObjKeyModifiedDelegate != null)
             {
-                this.m_ObjKeyModifiedDelegate(ref a, ref b);
+                this.m_ObjKeyModifiedDelegate(ref PrevKeyValue, ref NewKeyValue);
             }
         }
         /// <summary>
-        /// Both arguments are by ref; a handler can set b or replace the collection, and the COM
+        /// Both arguments are by ref; a handler can set fSave or replace the collection, and the COM
         /// caller reads them back after the call.
         /// </summary>
-        public void OriginalChanged(ref VBA.Collection a, ref bool b)
+        public void OriginalChanged(ref VBA.Collection colFields, ref bool fSave)
         {
             if (this.m_OriginalChangedDelegate != null)
             {
-                this.m_OriginalChangedDelegate(ref a, ref b);
+                this.m_OriginalChangedDelegate(ref colFields, ref fSave);
             }
         }
         /// <summary>
@@ -117,18 +117,18 @@ namespace DalriLio
         public int m_dwCookie;
         public __HObjSet_ObjectAddedEventHandler m_ObjectAddedDelegate;
         public __HObjSet_ObjectRemovedEventHandler m_ObjectRemovedDelegate;
-        public void ObjectAdded(ref DalriLio.DBObject a)
+        public void ObjectAdded(ref DalriLio.DBObject dbo)
         {
             if (this.m_ObjectAddedDelegate != null)
             {
-                this.m_ObjectAddedDelegate(ref a);
+                this.m_ObjectAddedDelegate(ref dbo);
             }
         }
-        public void ObjectRemoved(ref DalriLio.DBObject a)
+        public void ObjectRemoved(ref DalriLio.DBObject dbo)
         {
             if (this.m_ObjectRemovedDelegate != null)
             {
-                this.m_ObjectRemovedDelegate(ref a);
+                this.m_ObjectRemovedDelegate(ref dbo);
             }
         }
         internal __HObjSet_SinkHelper()
@@ -146,11 +146,11 @@ namespace DalriLio
     {
         public int m_dwCookie;
         public __DBTree_RefreshEventHandler m_RefreshDelegate;
-        public void Refresh(ref DalriLio.HObject a)
+        public void Refresh(ref DalriLio.HObject hObj)
         {
             if (this.m_RefreshDelegate != null)
             {
-                this.m_RefreshDelegate(ref a);
+                this.m_RefreshDelegate(ref hObj);
             }
         }
         internal __DBTree_SinkHelper()

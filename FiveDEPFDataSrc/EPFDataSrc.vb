@@ -295,13 +295,13 @@ Public Class EPFDataSrc
                 ParentClass = GetParentClass(HDBase, ObjCls, objID.ToString, HierarchyName)
                 GrandParentID = GetParentID(HDBase, ParentClass, ParentID, HierarchyName)
                 GrandParentClass = GetParentClass(HDBase, ParentClass, ParentID, HierarchyName)
-                Dim regexpObjID1, regexpObjID2 As String
+                Dim popularName1, popularName2 As String
                 ' The submitted form must hold both POPNAMN attribs, or selectSingleNode returns
                 ' Nothing and reading .text fails.
-                regexpObjID1 = xmlDoc.selectSingleNode(String.Format("/object/attrib[@name='tslepf_hd_{0}']", "POPNAMN1")).text
-                regexpObjID2 = xmlDoc.selectSingleNode(String.Format("/object/attrib[@name='tslepf_hd_{0}']", "POPNAMN2")).text
+                popularName1 = xmlDoc.selectSingleNode(String.Format("/object/attrib[@name='tslepf_hd_{0}']", "POPNAMN1")).text
+                popularName2 = xmlDoc.selectSingleNode(String.Format("/object/attrib[@name='tslepf_hd_{0}']", "POPNAMN2")).text
                 ' The update ID adds the two names to the room path, e.g. "B1|P2|R3|n1|n2".
-                IDForWS = String.Format("{0}|{1}|{2}|{3}|{4}", GetObjectID(HDBase, GrandParentID, GrandParentClass), GetObjectID(HDBase, ParentID, ParentClass), objRelelationID, regexpObjID1, regexpObjID2)
+                IDForWS = String.Format("{0}|{1}|{2}|{3}|{4}", GetObjectID(HDBase, GrandParentID, GrandParentClass), GetObjectID(HDBase, ParentID, ParentClass), objRelelationID, popularName1, popularName2)
                 WSCommand = "update-rum"
                 LACSystem = "NaviAPI"
                 Param = "0"
@@ -355,7 +355,6 @@ Public Class EPFDataSrc
     ''' through a single-column key.
     ''' </summary>
     Private Function GetParentID(ByVal HDBase As HDocBase.Base, ByVal ChildClass As String, ByVal ChildObjectID As String, ByVal HierarchyName As String) As String
-        Dim ParentID As String
         Dim HChildObj, HParentObj As DalriLio.HObject
         Dim ParentDBObj As DalriLio.DBObject
         Dim VbColl As VBA.Collection
@@ -366,21 +365,17 @@ Public Class EPFDataSrc
         HParentObj = HChildObj.GetParent
         ParentDBObj = HParentObj.GetDBObject
         VbColl = ParentDBObj.GetKeyVal(, True).GetRow
-        ParentID = CStr(VbColl.Item(1))
-        Return ParentID
+        Return CStr(VbColl.Item(1))
     End Function
 
     Private Function GetParentClass(ByVal HDBase As HDocBase.Base, ByVal ChildClass As String, ByVal ChildObjectID As String, ByVal HierarchyName As String) As String
-        Dim ParentClass As String
         Dim HChildObj, HParentObj As DalriLio.HObject
         HChildObj = GetHObject(HDBase, ChildClass, ChildObjectID, HierarchyName)
         HParentObj = HChildObj.GetParent
-        ParentClass = HParentObj.GetClass.GetName
-        Return ParentClass
+        Return HParentObj.GetClass.GetName
     End Function
 
     Private Function GetHObject(ByVal HDBase As HDocBase.Base, ByVal ObjClass As String, ByVal ObjectID As String, ByVal HierarchyName As String) As DalriLio.HObject
-        Dim HObj As DalriLio.HObject
         Dim DBTree As DalriLio.DBTree
         Dim DBObj As DalriLio.DBObject
         Dim DBRunTime As DalriLio.DBTreeRun
@@ -388,14 +383,12 @@ Public Class EPFDataSrc
         DBRunTime = HDBase.GetDBTreeRun
         DBTree = DBRunTime.GetDBTree(HierarchyName)
         DBObj = GetDBObject(DBRunTime, ObjClass, ObjectID)
-        HObj = DBTree.FindObject(DBObj)
-        Return HObj
+        Return DBTree.FindObject(DBObj)
     End Function
 
     Private Function GetDBObject(ByVal DBTreeRun As DalriLio.DBTreeRun, ByVal ObjClass As String, ByVal ObjectID As String) As DalriLio.DBObject
         Dim ObjTypes As TSLDBTreeDef.ObjTypes
         Dim ObjT As TSLDBTreeDef.ObjType
-        Dim DBObj As DalriLio.DBObject
         Dim KeyD As TSLDBTreeDef.KeyDef
         Dim KeyV As DalriLio.KeyValue
         Dim VbColl As VB6Comp.VB6Coll
@@ -410,8 +403,7 @@ Public Class EPFDataSrc
         VbColl.AddStrKeyInt(ObjectID, 1)
         KeyV.Init(KeyD, VbColl.GetColl)
 
-        DBObj = DBTreeRun.GetExistingObjectWithCache(ObjT, KeyV)
-        Return DBObj
+        Return DBTreeRun.GetExistingObjectWithCache(ObjT, KeyV)
 
     End Function
 
@@ -420,12 +412,12 @@ Public Class EPFDataSrc
     ''' "Rum"; an empty class or prefix returns the class unchanged.
     ''' </summary>
     Private Function StripPrefix(ByVal HDBase As HDocBase.Base, ByVal ObjClass As String) As String
-        Dim str1 As String
+        Dim dbPrefix As String
 
-        str1 = HDBase.GetDBA.DBPrefix
-        If ObjClass <> "" And str1 <> "" And StrComp(Left(ObjClass, Len(str1)), str1, vbTextCompare) = 0 Then
+        dbPrefix = HDBase.GetDBA.DBPrefix
+        If ObjClass <> "" And dbPrefix <> "" And StrComp(Left(ObjClass, Len(dbPrefix)), dbPrefix, vbTextCompare) = 0 Then
             ' prefix is present, strip it
-            StripPrefix = Mid(ObjClass, Len(str1) + 1)
+            StripPrefix = Mid(ObjClass, Len(dbPrefix) + 1)
         Else
             StripPrefix = ObjClass
         End If
@@ -491,13 +483,12 @@ Public Class EPFDataSrc
     ''' gives C:\App\TXHIT\EPF\FiveDEPFDataSrc.
     ''' </summary>
     Private Function getConfigDirectory() As String
-        Dim ConfigFileLocation, wsCommandsPath As String
+        Dim assemblyParentDir As String
 
-        wsCommandsPath = System.IO.Directory.GetParent(System.IO.Path.GetDirectoryName(Reflection.Assembly.GetExecutingAssembly.Location)).FullName
+        assemblyParentDir = System.IO.Directory.GetParent(System.IO.Path.GetDirectoryName(Reflection.Assembly.GetExecutingAssembly.Location)).FullName
         ' When the EPFDataSrc component is installed thru the TLSClientSetup,
         ' the file FiveDEPFDataSrcConfig.xml is always in the TXHIT folder, so always
         ' search in the folder one level up.
-        ConfigFileLocation = System.IO.Path.Combine(wsCommandsPath, "TXHIT\EPF\FiveDEPFDataSrc")
-        Return ConfigFileLocation
+        Return System.IO.Path.Combine(assemblyParentDir, "TXHIT\EPF\FiveDEPFDataSrc")
     End Function
 End Class

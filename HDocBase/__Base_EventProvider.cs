@@ -35,11 +35,11 @@ namespace HDocBase
                     this.Init();
                 }
                 __Base_SinkHelper item = new __Base_SinkHelper();
-                int num2 = 0;
-                this.m_ConnectionPoint.Advise(item, out num2);
+                int cookie = 0;
+                this.m_ConnectionPoint.Advise(item, out cookie);
                 // The cookie from Advise is what Unadvise later needs to detach this particular
                 // sink.
-                item.m_dwCookie = num2;
+                item.m_dwCookie = cookie;
                 item.m_BackgroundProcessingDelegate = handler;
                 this.m_aEventSinkHelpers.Add(item);
             }

@@ -105,8 +105,8 @@ namespace Torvirio.Lanmelix.XmlMerge
             }
 
             // The output is written even if some input files could not be loaded.
-            result.Save(resultPath.ToString());
-            Console.WriteLine("Operation done. Result file: " + resultPath.ToString());
+            result.Save(resultPath);
+            Console.WriteLine("Operation done. Result file: " + resultPath);
         }
     }
 }

@@ -149,7 +149,7 @@ namespace XMLConnector
                 if (xa.Name != "Status" && !xa.Name.StartsWith("xmlns"))
                     xeDoc.SetAttribute(xa.Name, xa.Value);
             foreach (XmlElement xeAttr in xeIn.SelectNodes("DocAttr"))
-                SetNamedChild(xeDoc, "DocAttr", xeAttr.GetAttribute("Name")).SetAttribute("Value", xeAttr.GetAttribute("Value"));
+                GetNamedChild(xeDoc, "DocAttr", xeAttr.GetAttribute("Name")).SetAttribute("Value", xeAttr.GetAttribute("Value"));
             bool fSpotsReplaced = false;
             foreach (XmlElement xePhysIn in xeIn.SelectNodes("PhysDoc"))
             {
@@ -157,7 +157,7 @@ namespace XMLConnector
                 string sName = xePhysIn.GetAttribute("Name");
                 if (sName.Length == 0)
                     sName = Path.GetFileName(sFrom.Replace('\\', '/'));
-                XmlElement xePhys = SetNamedChild(xeDoc, "PhysDoc", sName);
+                XmlElement xePhys = GetNamedChild(xeDoc, "PhysDoc", sName);
                 if (sFrom.Length > 0)
                     xePhys.SetAttribute("File", Attach(sId, sName, sFrom));
                 XmlElement xeSpots = xePhysIn["Spots"];
@@ -424,7 +424,7 @@ namespace XMLConnector
             KeyDef kd = ot.GetKeyDef();
             for (int i = 1; i <= kd.Count; i++)
             {
-                XmlElement xeAttr = SetNamedChild(xe, "ObjectAttr", kd.Item(i).GetName(), false);
+                XmlElement xeAttr = GetNamedChild(xe, "ObjectAttr", kd.Item(i).GetName(), false);
                 if (fRequired && (xeAttr == null || xeAttr.GetAttribute("Value").Length == 0))
                     throw new InvalidDataException("An object of type '" + ot.GetName() + "' holds no value of its key field '" + kd.Item(i).GetName() + "'.");
                 values.Add(xeAttr == null ? "" : xeAttr.GetAttribute("Value"));
@@ -433,7 +433,7 @@ namespace XMLConnector
         }
 
         /// <summary>The child sElement whose Name is sName (case ignored), added when there is none and fAdd.</summary>
-        private static XmlElement SetNamedChild(XmlElement xeParent, string sElement, string sName, bool fAdd = true)
+        private static XmlElement GetNamedChild(XmlElement xeParent, string sElement, string sName, bool fAdd = true)
         {
             XmlElement xe = Children(xeParent, null, sElement).Find(x => string.Equals(x.GetAttribute("Name"), sName, StringComparison.OrdinalIgnoreCase));
             if (xe == null && fAdd)
