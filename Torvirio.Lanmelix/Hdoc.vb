@@ -142,9 +142,9 @@ Public Class Hdoc
       ' Create a new extra 'Hierarchies' element, so that we can plop 
       ' in the object stuff, and add it to the header 
       Dim iDownLevels As Long = -1
-      ' Both values go to ExportObjectsToXML unchanged unless the lookup below falls back,
-      ' which resets iDownLevels to 0.
-      Dim iUpLevels As Long = 2
+      ' The down-level count and the export mask go to ExportObjectsToXML unchanged, except
+      ' that the down-level count becomes 0 when the lookup below falls back to another object.
+      Dim lExportMask As Long = 2
       Dim ho As HObject
 
       If typeName = "Root" Then
@@ -165,7 +165,7 @@ Public Class Hdoc
                               ho, _
                               iDownLevels, _
                               -1, _
-                              iUpLevels)
+                              lExportMask)
       oParent.appendChild(e)
       ' If objects were exported only, then append the exported Hierarchy 
       ' xml directly to the header, otherwise (if replication was also 

@@ -184,7 +184,7 @@ Namespace Base
             Dim clsInfo As ClassInfo
             Dim clsInfoConfDoc As XmlDocument
             Dim idBlockNode As XmlElement
-            Dim xmlElForIdBlocks As XmlElement
+            Dim xmlClassDescription As XmlElement
             Dim idBlockFieldSource As String
 
             'Analyze XML and construct ClassInfoCollection
@@ -238,13 +238,13 @@ Namespace Base
 
                     .DescriptionFieldName = xmlElem.SelectSingleNode("DescrFieldName").InnerText
 
-                    xmlElForIdBlocks = DirectCast( _
+                    xmlClassDescription = DirectCast( _
                         xmlElem.SelectSingleNode("ClassDescription"), XmlElement)
 
-                    If xmlElForIdBlocks Is Nothing Then
+                    If xmlClassDescription Is Nothing Then
                         .ClassDescription = .ClassName
                     Else
-                        .ClassDescription = xmlElForIdBlocks.InnerText
+                        .ClassDescription = xmlClassDescription.InnerText
                     End If
 
                     ' build IdBlockFields hashtable.

@@ -46,7 +46,7 @@ Public Module ConfigMacros
             Dim sStartMacro As String = "\$\("
             Dim sWord As String = "\w+"
             Dim sMacro As String = sStartMacro & sWord & "\)"
-            regEx0 = New Regex(sMacro, RegexOptions.Compiled)
+            regExMacro = New Regex(sMacro, RegexOptions.Compiled)
 
             ' The lookback consumes one non-backslash character before the run. Only an even run
             ' of backslashes may come before "$(", so "\\$(A)" expands while "\$(A)" does not.
@@ -59,7 +59,7 @@ Public Module ConfigMacros
             ' Matches runs of escaped "\$(" as well as real macro calls, so one pass handles both
             ' expansion and unescaping.
             Dim sComplex As String = sLookBack & "(" & sEscSlashes & "(" & sEscMacroBegin & "|" & sMacro & "))+"
-            regEx2 = New Regex(sComplex, RegexOptions.Compiled)
+            regExMacroOrEscape = New Regex(sComplex, RegexOptions.Compiled)
         End Sub
 
         Public ReadOnly Property ExpandedMacros() As Hashtable
@@ -100,9 +100,9 @@ Public Module ConfigMacros
 #Region "macros expanding & unescaping"
 
         Private regExDoubleEsc As Regex
-        Private regEx0 As Regex
+        Private regExMacro As Regex
         Private regExReplace As Regex
-        Private regEx2 As Regex
+        Private regExMacroOrEscape As Regex
 
         Private regExEscMacroBegin As Regex
 
@@ -153,7 +153,7 @@ Public Module ConfigMacros
             For i = 0 To patterns.Count - 1
                 Dim pat As String = patterns(i)
                 pat = regExDoubleEsc.Replace(pat, "\")
-                pat = regEx0.Replace(pat, AddressOf MatchReplacer0)
+                pat = regExMacro.Replace(pat, AddressOf MacroValueReplacer)
                 patterns(i) = pat
             Next
         End Sub
@@ -185,11 +185,11 @@ Public Module ConfigMacros
         End Function
 
         Public Sub ExpandAllAndUnEscape(ByRef txt As String)
-            txt = regEx2.Replace(txt, AddressOf MacroExpanderAndUnescaper)
+            txt = regExMacroOrEscape.Replace(txt, AddressOf MacroExpanderAndUnescaper)
         End Sub
 
 
-        Public Function MatchReplacer0(ByVal match As Match) As String
+        Public Function MacroValueReplacer(ByVal match As Match) As String
             Dim macroname As String = match.Value
             ' Strips "$(" and ")", so "$(ROOT)" yields "ROOT".
             Dim name As String = macroname.Substring(2, macroname.Length - 3)

@@ -288,18 +288,18 @@ Namespace Base
             Dim xmlNsMgr As New XmlNamespaceManager(nt)
 
             Dim sDocType As String
-            Dim SignificantNote1 As String = ""
-            Dim SignificantNote2 As String
-            Dim SignificantNote3 As String = ""
-            Dim SignificantNote4 As String
+            Dim sInpClsName As String = ""
+            Dim sInpAtrName As String
+            Dim sOutClsName As String = ""
+            Dim sOutAtrName As String
             Dim sErrClassesMsg As String
             Dim sErrDocsMsg As String
             Dim ci As DBConvertedClassInfo
             Dim di As DBConvertedDocumentInfo
 
             ' Init members.
-            SignificantNote2 = ""
-            SignificantNote4 = ""
+            sInpAtrName = ""
+            sOutAtrName = ""
             sDocType = ""
 
             ' Format message strings.
@@ -342,8 +342,8 @@ Namespace Base
 
                     ' The attribute names are reset for each object, so a failure message never
                     ' shows an attribute of the previous object.
-                    SignificantNote2 = ""
-                    SignificantNote4 = ""
+                    sInpAtrName = ""
+                    sOutAtrName = ""
                     ' In export mode the FI2 names are uppercased, and ROOT is left as it is.
                     ' Otherwise the DB names are uppercased. The uppercased value is written back
                     ' into the passed XmlElement, so the caller's document is changed.
@@ -355,25 +355,25 @@ Namespace Base
 
                         ' Lookups by input name must use the same case: uppercase in export mode,
                         ' as written otherwise.
-                        SignificantNote1 = UCase(myXEList.GetAttribute("FI2Object"))
+                        sInpClsName = UCase(myXEList.GetAttribute("FI2Object"))
                         If myXEList.HasAttribute("FI2Object") Then
-                            myXEList.SetAttribute("FI2Object", SignificantNote1)
+                            myXEList.SetAttribute("FI2Object", sInpClsName)
                         End If
 
-                        SignificantNote3 = myXEList.GetAttribute("DBObject")
+                        sOutClsName = myXEList.GetAttribute("DBObject")
                     Else
                         If String.Compare(myXEList.GetAttribute("DBObject"), _
                                           "ROOT", True, CultureInfo.CurrentCulture) <> 0 Then
-                            SignificantNote1 = myXEList.GetAttribute("FI2Object")
+                            sInpClsName = myXEList.GetAttribute("FI2Object")
                             ' Lookups by output name must be in uppercase in import mode.
                             ' m_DBConvOut keys and the later HDocDB checks depend on this.
-                            SignificantNote3 = UCase(myXEList.GetAttribute("DBObject"))
+                            sOutClsName = UCase(myXEList.GetAttribute("DBObject"))
                             If myXEList.HasAttribute("DBObject") Then
-                                myXEList.SetAttribute("DBObject", SignificantNote3)
+                                myXEList.SetAttribute("DBObject", sOutClsName)
                             End If
                         Else
-                            SignificantNote1 = myXEList.GetAttribute("FI2Object")
-                            SignificantNote3 = myXEList.GetAttribute("DBObject")
+                            sInpClsName = myXEList.GetAttribute("FI2Object")
+                            sOutClsName = myXEList.GetAttribute("DBObject")
                         End If
                     End If
 
@@ -385,23 +385,23 @@ Namespace Base
                     ' element is skipped. A class that appears several times (e.g. USER as owner
                     ' and as last changer) gets one entry, and the attributes of its later
                     ' occurrences are not collected.
-                    If (Not SignificantNote1 = "") Then
-                        If (GetDBConvertedClassByInputName(SignificantNote1) Is Nothing) Then
+                    If (Not sInpClsName = "") Then
+                        If (GetDBConvertedClassByInputName(sInpClsName) Is Nothing) Then
                             mustCreateNewEntry = True
                         End If
-                    ElseIf (Not SignificantNote3 = "") Then
-                        If (GetDBConvertedClassByOutputName(SignificantNote3) Is Nothing) Then
+                    ElseIf (Not sOutClsName = "") Then
+                        If (GetDBConvertedClassByOutputName(sOutClsName) Is Nothing) Then
                             mustCreateNewEntry = True
                         End If
                     End If
 
                     If (mustCreateNewEntry = True) Then
                         ci = New DBConvertedClassInfo
-                        ci.InputClassName = SignificantNote1
-                        ci.OutputClassName = SignificantNote3
+                        ci.InputClassName = sInpClsName
+                        ci.OutputClassName = sOutClsName
 
                         ' Collect the attribute names and add keywords to lists.
-                        CollectObjAttrs(myXEList, ci, xmlNsMgr, SignificantNote2, SignificantNote4, fIsExport)
+                        CollectObjAttrs(myXEList, ci, xmlNsMgr, sInpAtrName, sOutAtrName, fIsExport)
 
                         ' Add new class info entry to collection.
                         m_DBClassInfo.Add(ci)
@@ -412,21 +412,22 @@ Namespace Base
                         m_DBClassInfo.Item(ciPos).CurrentIndex = ciPos
 
                         ' Add conversion information to the hash tables.
-                        If SignificantNote1.Length > 0 AndAlso Not m_DBConvInp.Contains(ci.InputClassName) Then
+                        If sInpClsName.Length > 0 AndAlso Not m_DBConvInp.Contains(ci.InputClassName) Then
                             m_DBConvInp.Add(ci.InputClassName, ciPos)
 
                         End If
-                        If SignificantNote3.Length > 0 AndAlso Not m_DBConvOut.Contains(ci.OutputClassName) Then
+                        If sOutClsName.Length > 0 AndAlso Not m_DBConvOut.Contains(ci.OutputClassName) Then
                             m_DBConvOut.Add(ci.OutputClassName, ciPos)
                         End If
                     End If
 
                 Next
             Catch ex As Exception
-                ' SignificantNote1 and 3 hold the class names, and SignificantNote2 and 4 hold the
-                ' attribute names, of the element being processed when the failure happened.
+                ' sInpClsName and sOutClsName hold the class names, and sInpAtrName and
+                ' sOutAtrName the attribute names, of the element being processed when the failure
+                ' happened.
                 Throw New LanmelixException(String.Format(CultureInfo.CurrentCulture, _
-                    sErrClassesMsg, SignificantNote1, SignificantNote3, SignificantNote2, SignificantNote4), ex)
+                    sErrClassesMsg, sInpClsName, sOutClsName, sInpAtrName, sOutAtrName), ex)
             End Try
 
             Try
@@ -486,8 +487,8 @@ Namespace Base
                 For Each myDocXE In xe.SelectNodes("t:Documents/t:Document", xmlNsMgr)
 
                     ' Reset members
-                    SignificantNote2 = ""
-                    SignificantNote4 = ""
+                    sInpAtrName = ""
+                    sOutAtrName = ""
 
                     ' Add the names and keywords to lists.
                     di = New DBConvertedDocumentInfo
@@ -501,7 +502,7 @@ Namespace Base
                     di.DocType = sDocType
 
                     ' Collect the attribute names and add keywords to lists.
-                    CollectDocAttrs(myDocXE, di, xmlNsMgr, SignificantNote2, SignificantNote4)
+                    CollectDocAttrs(myDocXE, di, xmlNsMgr, sInpAtrName, sOutAtrName)
 
                     ' Add new class info entry to collection.
                     m_DBDocInfo.Add(di)
@@ -512,7 +513,7 @@ Namespace Base
                 Next
             Catch ex As Exception
                 Throw New LanmelixException(String.Format(CultureInfo.CurrentCulture, _
-                    sErrDocsMsg, sDocType, SignificantNote2, SignificantNote4), ex)
+                    sErrDocsMsg, sDocType, sInpAtrName, sOutAtrName), ex)
             End Try
         End Sub
 
