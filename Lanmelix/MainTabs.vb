@@ -206,8 +206,7 @@ Public Class MainTabs
         'change the cursors
         Me.Cursor = New System.Windows.Forms.Cursor(Cursors.WaitCursor.Handle)
         'get statistics
-        Dim xdStats As XmlDocument = CType(StatisticsMaker.GenerateStatistics(CType( _
-            m_xdStatInputDoc, IXPathNavigable)), XmlDocument)
+        Dim xdStats As XmlDocument = CType(StatisticsMaker.GenerateStatistics(m_xdStatInputDoc), XmlDocument)
         'get reports
         Dim xdRep As XmlDocument
         ' Reports exist only when the matching node ran; otherwise the dialog gets Nothing for

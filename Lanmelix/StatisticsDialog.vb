@@ -107,7 +107,7 @@ Public Class StatisticsDialog
     ''' Fill statistics for nodes from statistics XmlDocument
     ''' </summary>
     Public Sub FillStatisticsGrid()
-        Dim xnr As New XmlNodeReader(CType(m_xdStatistics, XmlNode))
+        Dim xnr As New XmlNodeReader(m_xdStatistics)
         ' ReadXml infers the schema from the document. The statistics XML must contain Node
         ' elements, or Tables("Node") is Nothing and the binding and formatting steps fail.
         m_DataSet.ReadXml(xnr)
@@ -440,7 +440,7 @@ Public Class StatisticsDialog
     ''' <param name="xslFile">XSL file which is stylesheet (must exists in location and match XML)</param>
     Private Shared Sub GenerateHtml(outputName As String, xd As XmlDocument, xslFile As String)
         Dim htmlDoc As New XmlDocument
-        Dim xnrMy As New XmlNodeReader(CType(xd, XmlNode))
+        Dim xnrMy As New XmlNodeReader(xd)
         Dim xpndMy As New XPathDocument(xnrMy)
         Dim sbMy As New StringBuilder()
         Dim xwMy As XmlWriter = XmlWriter.Create(sbMy)
@@ -463,7 +463,7 @@ Public Class StatisticsDialog
     ''' </summary>
     Private Shared Sub GenerateCsv(outputName As String, xd As XmlDocument, xslFile As String)
         Dim xws As New XmlWriterSettings
-        Dim xnrMy As New XmlNodeReader(CType(xd, XmlNode))
+        Dim xnrMy As New XmlNodeReader(xd)
         Dim xpndMy As New XPathDocument(xnrMy)
 
         Dim xslt As XslCompiledTransform = Misc.SafeLoadXsl(xslFile)

@@ -23,15 +23,13 @@ namespace Torvirio.Lanmelix.Statistics
     // Returns the description field name of the given class, or an empty string if the class is unknown.
     public string GetDescriptionField(string className)
     {
-      string descrFldName = "";
-
       // The collection must not be null here; the generator only registers this object when a
       // collection is given.
       if (m_ci.Contains(className))
         return m_ci[className].DescriptionFieldName;
       else
       {
-        return descrFldName;
+        return "";
       }
     }
   }

@@ -563,7 +563,7 @@ Public Class Hdoc
          hdr = xdHDoc.appendChild(m_Conn.GetHDocHeader(xdHDoc))
       End If
 
-      Return DirectCast(hdr, MSXML2.IXMLDOMElement)
+      Return hdr
 
    End Function
 
@@ -642,14 +642,14 @@ Public Class Hdoc
          End If
 
          Dim sFKeyValue As String
-         Dim sParentType As String = CStr(xe.GetAttribute("Class"))
+         Dim sParentType As String = xe.GetAttribute("Class")
          If sParentType <> "Root" Then
             Dim sKeyFieldName As String = GetKeyFieldName(sParentType)
             ' Config attribute names are matched in upper case, so the parent element must
             ' carry an ObjectAttr whose Name is the uppercased key field name.
             xe = DirectCast(xe.SelectSingleNode("ObjectAttr[@Name='" + UCase(sKeyFieldName) + "']"), _
             Xml.XmlElement)
-            sFKeyValue = CStr(xe.GetAttribute("Value"))
+            sFKeyValue = xe.GetAttribute("Value")
             Return GetHobjectFromParams(sHierName, sParentType, sFKeyValue, lDownLevels)
          Else
             Return dbt.GetDBTree(sHierName).GetRoot()
@@ -907,10 +907,10 @@ Public Class Hdoc
 
          hosi.Init(hos)
          hosi.SetDBTree(dbtr.GetDBTree(sHierName))
-         ho = DirectCast(hosi.GetFirst(), HObject)
+         ho = hosi.GetFirst()
          Do While Not ho Is Nothing
             .Add(ho)
-            ho = DirectCast(hosi.GetNext(), HObject)
+            ho = hosi.GetNext()
          Loop
 
       End With
@@ -922,8 +922,8 @@ Public Class Hdoc
    Public Function GetForeignKeyFieldName(ByVal hierarchyName As String, ByVal className As String) As String
 
       Dim kd As KeyDef = _
-      DirectCast(m_HDBase.GetDBTreeRun().GetDBTree(hierarchyName) _
-      .GetTreeDef().GetAllClasses().Item(className).GetForeignKeyDef(), TSLDBTreeDef.KeyDef)
+      m_HDBase.GetDBTreeRun().GetDBTree(hierarchyName) _
+      .GetTreeDef().GetAllClasses().Item(className).GetForeignKeyDef()
 
       ' The first field of the class's foreign key definition is used; className must exist in
       ' that hierarchy's tree definition.

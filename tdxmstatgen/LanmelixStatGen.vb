@@ -108,22 +108,18 @@ Module LanmelixStatGen
         ' fetched.
         xdStatInput.XmlResolver = Nothing
         xdStatInput.Load(sInputName)
-        Dim xdStatOutput As XmlDocument
 
         If xdStatInput Is Nothing Then Return Nothing
-        xdStatOutput = CType(StatisticsGenerator.GenerateStat(xdStatInput, "LanmelixStatistics.xsl"), XmlDocument)
-        Return xdStatOutput
+        Return CType(StatisticsGenerator.GenerateStat(xdStatInput, "LanmelixStatistics.xsl"), XmlDocument)
     End Function
 
     Public Function GenerateReports(ByVal sInputName As String, ByVal ci As ClassInfoCollection) As XmlDocument
         Dim xdReportInput As XmlDocument = New XmlDocument
         xdReportInput.XmlResolver = Nothing
         xdReportInput.Load(sInputName)
-        Dim xdReportOutput As XmlDocument
 
         If xdReportInput Is Nothing Then Return Nothing
-        xdReportOutput = CType(StatisticsGenerator.GenerateStat(xdReportInput, "LanmelixReports.xsl", ci), XmlDocument)
-        Return xdReportOutput
+        Return CType(StatisticsGenerator.GenerateStat(xdReportInput, "LanmelixReports.xsl", ci), XmlDocument)
     End Function
 
     ''' <summary>
@@ -528,15 +524,13 @@ Module LanmelixStatGen
 
     Private Function GetDBConvInfo(ByVal xdConf As XmlDocument) As DBConvertedInfo
         Dim xeCrossDomainInfo As XmlElement = Misc.GetXmlFromFileInConfig(xdConf.DocumentElement, "//CrossDomainInfo", "Name")
-        Dim dbConv As DBConvertedInfo = New DBConvertedInfo(xeCrossDomainInfo)
-        Return dbConv
+        Return New DBConvertedInfo(xeCrossDomainInfo)
     End Function
 
     Private Function GetClassInfos(ByVal xdConf As XmlDocument) As ClassInfoCollection
         ' The file loaded is named by the Name attribute of the first ClassInfo element that has
         ' an Output attribute.
-        Dim ci As ClassInfoCollection = New ClassInfoCollection(Misc.SafeLoadXml(xdConf.SelectSingleNode("//ClassInfo[@Output]").Attributes("Name").Value).DocumentElement)
-        Return ci
+        Return New ClassInfoCollection(Misc.SafeLoadXml(xdConf.SelectSingleNode("//ClassInfo[@Output]").Attributes("Name").Value).DocumentElement)
     End Function
 
     Private Function GetAllClasses(ByVal dbConv As DBConvertedInfo) As Hashtable

@@ -1190,14 +1190,11 @@ Namespace Base
             ByVal cis As Lanmelix.Base.ClassInfoCollection, _
             ByVal sXMLIDName As String, ByRef sMsg As String) As Boolean
 
-            Dim sMsg2 As String
-
             ' The XML ID field is exempt. Every other key attribute must be listed in the
             ' IdBlockFields of its class, and that class must exist in cis.
             If IsKey And Not sAttribName = sXMLIDName Then
                 If Not cis.Item(sClassName).IdBlockFields.Contains(sAttribName) Then
-                    sMsg2 = "Key field '{0}' in ObjectClass '{1}' from DBConfig does not exist in IDBlock in ClassInfo."
-                    sMsg = String.Format(CultureInfo.CurrentCulture, sMsg2, sAttribName, sClassName)
+                    sMsg = String.Format(CultureInfo.CurrentCulture, "Key field '{0}' in ObjectClass '{1}' from DBConfig does not exist in IDBlock in ClassInfo.", sAttribName, sClassName)
                     Return False
                 End If
             End If

@@ -556,7 +556,7 @@ Public Module Misc
 
         If xmlHobject Is Nothing Then
             'Config import logger
-            logger.Write(nodeName, messageType, messageId.ToString, message)
+            logger.Write(nodeName, messageType, messageId, message)
         Else
             ' An HObject passed without classInfos is refused, since its keys cannot be read.
             If classInfos Is Nothing Then
@@ -1280,12 +1280,10 @@ Public Module Misc
     ''' <returns>If attribute exists then returns as xmlElement otherwice returns an empty xml object</returns>
     ''' <remarks></remarks>
     Public Function GetObjectAttribute(ByVal xmlHObj As XmlElement, ByVal attributeName As String) As XmlElement
-        Dim xmlResult As XmlElement
         If xmlHObj Is Nothing Then
             Return Nothing
         End If
-        xmlResult = CType(xmlHObj.SelectSingleNode("ObjectAttr[@Name='" & attributeName & "']"), XmlElement)
-        Return xmlResult
+        Return CType(xmlHObj.SelectSingleNode("ObjectAttr[@Name='" & attributeName & "']"), XmlElement)
     End Function
 
     ''' <summary>
@@ -1324,7 +1322,7 @@ Public Module Misc
         If xmlIdNameAttribute Is Nothing Then
             Return String.Empty
         End If
-        Return xmlIdNameAttribute.GetAttribute("Value").ToString
+        Return xmlIdNameAttribute.GetAttribute("Value")
     End Function
 
     Public Function GetGuidValue(ByVal xmlHObj As XmlElement, ByVal classInfo As ClassInfo) As String
@@ -1386,8 +1384,8 @@ Public Module Misc
         xmlIdBlock.SetAttribute("ObjectClassName", classInfos.Item(className).TobisClassName)
         xmlIdBlock.SetAttribute("DomainName", domain)
         'The new attributes of IDBlock like Output and Fix are below
-        If isOut Then xmlIdBlock.SetAttribute("Output", CType(1, String))
-        If isFixInTobis Then xmlIdBlock.SetAttribute("Fix", CType(1, String))
+        If isOut Then xmlIdBlock.SetAttribute("Output", "1")
+        If isFixInTobis Then xmlIdBlock.SetAttribute("Fix", "1")
 
         'The second part - to create SubNodes for IDBlock using the standard way for subnodes
         For Each idKeyName In classInfos.Item(className).IdBlockFields.Keys
@@ -1410,7 +1408,6 @@ Public Module Misc
         Dim xmlMergeRootDoc As XmlDocument
         Dim xmlMergeRoot As XmlElement
         Dim xmlTransform As XslCompiledTransform
-        Dim merge As XmlDocument
 
         xmlStyleSheet = New XmlDocument
         xmlStyleSheet.Load(System.IO.Path.Combine(System.IO.Path.GetDirectoryName(GetType(Misc).Assembly.Location), "MergeXml.xsl"))
@@ -1439,9 +1436,7 @@ Public Module Misc
 
         ' The edited stylesheet text is what gets applied. XMLID_name is also passed in as an
         ' ordinary parameter.
-        merge = FastTransform(xmlMergeRootDoc, xmlStyleSheet, xmlIdName)
-
-        Return merge
+        Return FastTransform(xmlMergeRootDoc, xmlStyleSheet, xmlIdName)
 
     End Function
 
@@ -1487,9 +1482,7 @@ Public Module Misc
     End Function
 
     Public Function ValidateXmlConfigFile(ByVal configFileName As String) As ValidateReplyData
-        Dim result As ValidateReplyData
-        result = ValidateConfigFile(System.IO.Path.Combine(System.IO.Path.GetDirectoryName(GetType(Misc).Assembly.Location), "TDXMXMLConf.xsd"), configFileName)
-        Return result
+        Return ValidateConfigFile(System.IO.Path.Combine(System.IO.Path.GetDirectoryName(GetType(Misc).Assembly.Location), "TDXMXMLConf.xsd"), configFileName)
     End Function
 
     Public Function ValidateConfigFiles(ByVal xmlConfigFile As XmlNode) As ValidateConfigFilesReplyData
@@ -1739,10 +1732,8 @@ Finally_1:
 #End Region
 
     Public Function Quote4XmlSelect(ByVal selectText As String) As String
-        Dim result As String
         ' Each apostrophe gets a backslash in front of it, so it's becomes it\'s.
-        result = selectText.Replace("'", "\'")
-        Return result
+        Return selectText.Replace("'", "\'")
     End Function
 
 #Region "Password functionality"
