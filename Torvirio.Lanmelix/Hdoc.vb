@@ -144,7 +144,7 @@ Public Class Hdoc
       Dim iDownLevels As Long = -1
       ' The down-level count and the export mask go to ExportObjectsToXML unchanged, except
       ' that the down-level count becomes 0 when the lookup below falls back to another object.
-      Dim lExportMask As Long = 2
+      Dim lExportMask As Long = HObjectExportXMLMasks.hobjxmlExportNulls
       Dim ho As HObject
 
       If typeName = "Root" Then
@@ -267,7 +267,7 @@ Public Class Hdoc
       ' If Execute returns False, xdPkg keeps the value it came in with and Nothing is
       ' returned.
       If profile.Execute(m_HDBase, _
-                         CType(1, Replicator.ParamsSide)) = True Then
+                         Replicator.ParamsSide.psClientSide) = True Then
 
          xdPkg = New MSXML2.DOMDocument30Class()
          xdPkg.load(sPkgFile)
@@ -396,9 +396,7 @@ Public Class Hdoc
          ' ExportObjectsToXml.
          Dim ho As HObject = GetHobject(downLevels)
 
-         Dim ftExportFlags As Long = 2
-
-         Dim e As IXMLDOMElement = ExportObjectsToXml(xdHDoc, ho, CType(downLevels, Integer), CType(upLevels, Integer), ftExportFlags)
+         Dim e As IXMLDOMElement = ExportObjectsToXml(xdHDoc, ho, CType(downLevels, Integer), CType(upLevels, Integer), HObjectExportXMLMasks.hobjxmlExportNulls)
          If e Is Nothing Then
             Throw New LanmelixException("Export from HyperDoc has failed.")
          End If
