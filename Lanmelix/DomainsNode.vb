@@ -139,13 +139,13 @@ Public Class DomainsNode
     Public Overrides Sub InitConfig(ByVal xmlConfig As XmlElement)
         Dim fTobisAvailable As Boolean = False
         Dim xn As XmlNode
-        Dim xmldocKeys As New XmlDocument
+        Dim xdTransformed As New XmlDocument
         Dim xnrConfig As XmlNodeReader
         Dim xpathdocConfig As XPathDocument
         Dim sbResultXML As StringBuilder
         Dim xwrtrResult As XmlWriter
 
-        Dim xslParamsPrep As Xsl.XslCompiledTransform
+        Dim xslConfig As Xsl.XslCompiledTransform
 
         Dim xelTobis As XmlElement
 
@@ -170,15 +170,15 @@ Public Class DomainsNode
         Me.m_xeConvDBConfig = Misc.GetXmlFromFileInConfig(xmlConfig, "CrossDomainInfo", "Name")
         If Me.m_fIsExport Then
             ' do transformation 
-            xslParamsPrep = Misc.SafeLoadXsl("MirrorDBConfig.xsl")
+            xslConfig = Misc.SafeLoadXsl("MirrorDBConfig.xsl")
             xnrConfig = New XmlNodeReader(Me.m_xeConvDBConfig)
             xpathdocConfig = New XPathDocument(xnrConfig)
             sbResultXML = New StringBuilder
             xwrtrResult = XmlWriter.Create(sbResultXML)
-            xslParamsPrep.Transform(xpathdocConfig, xwrtrResult)
+            xslConfig.Transform(xpathdocConfig, xwrtrResult)
             ' create new db conv config
-            xmldocKeys.LoadXml(sbResultXML.ToString)
-            Me.m_xeConvDBConfig = xmldocKeys.DocumentElement
+            xdTransformed.LoadXml(sbResultXML.ToString)
+            Me.m_xeConvDBConfig = xdTransformed.DocumentElement
         End If
 
         Me.m_DBConvInfo = New DBConvertedInfo(Me.m_xeConvDBConfig, Me.m_fIsExport)
@@ -245,18 +245,18 @@ Public Class DomainsNode
         End If
 
         ' load and prepare XSL transform
-        xslParamsPrep = Misc.SafeLoadXsl("GenExpXSL.xsl")
+        xslConfig = Misc.SafeLoadXsl("GenExpXSL.xsl")
 
         ' create new db conv config
-        xmldocKeys = New XmlDocument
+        xdTransformed = New XmlDocument
         xnrConfig = New XmlNodeReader(Me.m_xeConvDBConfig)
         xpathdocConfig = New XPathDocument(xnrConfig)
         sbResultXML = New StringBuilder
         xwrtrResult = XmlWriter.Create(sbResultXML)
-        xslParamsPrep.Transform(xpathdocConfig, xwrtrResult)
-        xmldocKeys.LoadXml(sbResultXML.ToString)
+        xslConfig.Transform(xpathdocConfig, xwrtrResult)
+        xdTransformed.LoadXml(sbResultXML.ToString)
 
-        Me.m_xsltDest.Load(xmldocKeys)
+        Me.m_xsltDest.Load(xdTransformed)
 
         ' get info if object should be updated
         Me.m_fUpdateObjects = Misc.GetAttributeInConfig(xmlConfig, "Channel", "UpdateObjects") = "1"
@@ -1105,17 +1105,17 @@ Public Class DomainsNode
     Private Function PrepareSpecClassInfos(ByVal cisOrig As ClassInfoCollection) As ClassInfoCollection
         ' Works on a copy, so the node's configured class infos keep their real id blocks. Every
         ' class gets the single field XmlIdName with value ".".
-        Dim iBlockFields As New Hashtable
+        Dim htIdBlockFields As New Hashtable
         Dim cis As ClassInfoCollection
         Dim ci As ClassInfo
 
         cis = New ClassInfoCollection(cisOrig)
 
         ' prepare new id block fields
-        iBlockFields.Add(Me.XmlIdName, ".")
+        htIdBlockFields.Add(Me.XmlIdName, ".")
 
         For Each ci In cis
-            ci.SetIdBlockFieldsCollection(iBlockFields)
+            ci.SetIdBlockFieldsCollection(htIdBlockFields)
         Next
 
         Return cis
@@ -1389,7 +1389,7 @@ Public Class DomainsNode
         Dim xelRet As XmlElement
 
         Dim fFixInTobisIn, fFixInTobisOut As Boolean
-        Dim fIsNotReged4Cls, fIsNotReged4In As Boolean
+        Dim fIsNotReged4Out, fIsNotReged4In As Boolean
         Dim sGuid As String
 
         ' create XmlDocument
@@ -1404,17 +1404,17 @@ Public Class DomainsNode
             If choiOut.htIds.Contains(hoiIn.XmlId) Then
                 ' get ho from output
                 hoiOut = CType(choiOut.alObjs.Item(CType(choiOut.htIds.Item(hoiIn.XmlId), Int32)), HobjectInfo)
-                fIsNotReged4Cls = hoiOut.Status = Status.NotRegistered
+                fIsNotReged4Out = hoiOut.Status = Status.NotRegistered
                 fFixInTobisOut = hoiOut.FixInTobis
             Else
                 ' no ho info in output
                 hoiOut = Nothing
-                fIsNotReged4Cls = False
+                fIsNotReged4Out = False
                 fFixInTobisOut = False
             End If
 
             ' if there is something to action with create XML
-            If fIsNotReged4In Or fIsNotReged4Cls Or _
+            If fIsNotReged4In Or fIsNotReged4Out Or _
                fFixInTobisIn Or fFixInTobisOut Then
                 ' create Object element
                 xelRet = xdocMain.CreateElement("Object")
@@ -1449,7 +1449,7 @@ Public Class DomainsNode
 
                 ' if object is not registered in the domain create Action
                 ' in his id block
-                If fIsNotReged4Cls Or fFixInTobisOut Then
+                If fIsNotReged4Out Or fFixInTobisOut Then
                     Me.BuildPostponedRegistListIdBlock(xelRet, hoiOut, cisOut, Me.m_sOutputDomain, True, fFixInTobisOut)
                 End If
                 xelTo.AppendChild(xelRet)

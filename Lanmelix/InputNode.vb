@@ -73,9 +73,9 @@ Public Class InputNode
         xmlDocument.LoadXml(sb.ToString())
 
         If Not m_fIsExport Then
-            Dim induced As XmlElement = xmlResult.AppendChild(xmlResult.CreateElement("LANMELIXNodeInput"))
-            induced = induced.AppendChild(xmlResult.CreateElement("TorvirioDataExchangeFormat"))
-            induced.AppendChild(xmlResult.ImportNode(xmlDocument.DocumentElement, True))
+            Dim xeParent As XmlElement = xmlResult.AppendChild(xmlResult.CreateElement("LANMELIXNodeInput"))
+            xeParent = xeParent.AppendChild(xmlResult.CreateElement("TorvirioDataExchangeFormat"))
+            xeParent.AppendChild(xmlResult.ImportNode(xmlDocument.DocumentElement, True))
             Return xmlResult.DocumentElement
         End If
 

@@ -373,7 +373,7 @@ Partial Public Class MatchingNode
     ''' exposed through ExportedXml.
     ''' </summary>
     Protected Overrides Function ProcessRaw(ByVal xmlInput As System.Xml.XmlElement) As System.Xml.XmlElement
-        Dim m_xdOutput As New XmlDocument
+        Dim xdOutput As New XmlDocument
         Dim CmpObj As XmlComparer
         Dim htTopSiblings As Hashtable = Nothing
         Dim rHDocImp, xeHL As XmlElement
@@ -406,11 +406,11 @@ Partial Public Class MatchingNode
 
         ' The name goes into the markup unescaped, so a quote, '<' or '&' in it makes LoadXml
         ' fail.
-        m_xdOutput.LoadXml("<HDocDatabase version=""1.0""><Hierarchies><Hierarchy Name=""" & sHName & """ /></Hierarchies></HDocDatabase>")
-        m_xeHDocXML = m_xdOutput.DocumentElement
+        xdOutput.LoadXml("<HDocDatabase version=""1.0""><Hierarchies><Hierarchy Name=""" & sHName & """ /></Hierarchies></HDocDatabase>")
+        m_xeHDocXML = xdOutput.DocumentElement
 
         'read topSibling from HyperDoc and mark them at matched
-        rHDocImp = m_xdOutput.SelectSingleNode("//Hierarchy")
+        rHDocImp = xdOutput.SelectSingleNode("//Hierarchy")
 
         'prepare configurated comparer instance
         CmpObj = New XmlComparer(XmlIdName, m_sDocDateField, m_DBConvInfo)
@@ -462,8 +462,8 @@ Partial Public Class MatchingNode
             ' The exported document is moved into the output and narrowed to its LogDoc child. If
             ' the export found nothing, MatchDoc treats the document as new.
             If Not rDocTmp Is Nothing Then
-                rDocTmp = CType(m_xdOutput.SelectSingleNode("//HDocDatabase").AppendChild( _
-                                m_xdOutput.ImportNode(rDocTmp, True)), XmlElement)
+                rDocTmp = CType(xdOutput.SelectSingleNode("//HDocDatabase").AppendChild( _
+                                xdOutput.ImportNode(rDocTmp, True)), XmlElement)
                 rDocTmp = CType(rDocTmp.SelectSingleNode("LogDoc"), XmlElement)
             End If
             MatchDoc(CmpObj, xeLog, rDocTmp)
@@ -529,11 +529,11 @@ Partial Public Class MatchingNode
             If Not IsNothing(htHDocSiblings) Then
                 ' The XML id of the first HObject in the input that carries one; it prefixes every
                 ' generated id.
-                Dim health As String = GetXmlIdValue(CType(xeInput.SelectSingleNode(".//HObject[ObjectAttr[@Name='" & XmlIdName & "']]"), XmlElement))
+                Dim sIdPrefix As String = GetXmlIdValue(CType(xeInput.SelectSingleNode(".//HObject[ObjectAttr[@Name='" & XmlIdName & "']]"), XmlElement))
                 For Each hoHDocChild As HObject In htHDocSiblings.Values
                     Dim hoTopSib As HObject = hoHDocChild
                     Dim xeParent As XmlElement = Nothing
-                    Dim xeUnc As XmlElement = CreateElemFromHO(xmldoc, hoHDocChild, health & "_" & Misc.CanonicalForm(hoHDocChild.GetClass.GetName) & "_del_" & CStr(count), True)
+                    Dim xeUnc As XmlElement = CreateElemFromHO(xmldoc, hoHDocChild, sIdPrefix & "_" & Misc.CanonicalForm(hoHDocChild.GetClass.GetName) & "_del_" & CStr(count), True)
                     ' The chain grows bottom-up: each missing ancestor wraps the chain built so
                     ' far.
                     Do
@@ -545,7 +545,7 @@ Partial Public Class MatchingNode
                             count += 1
                             xeParent.AppendChild(xeUnc)
                         Else
-                            xeTemp = CreateElemFromHO(xmldoc, hoTopSib, health & "_" & Misc.CanonicalForm(hoTopSib.GetClass.GetName) & "_unc_" & CStr(count), False)
+                            xeTemp = CreateElemFromHO(xmldoc, hoTopSib, sIdPrefix & "_" & Misc.CanonicalForm(hoTopSib.GetClass.GetName) & "_unc_" & CStr(count), False)
                             count += 1
                             xeTemp.AppendChild(xeUnc)
                             xeUnc = xeTemp
@@ -862,7 +862,7 @@ Partial Public Class MatchingNode
         Dim xdTmpObj As MSXML2.IXMLDOMDocument2 = New MSXML2.DOMDocument30()
         Dim xeRootElem As MSXML2.IXMLDOMElement
 
-        Dim xdXSD As XmlDocument
+        Dim xdExported As XmlDocument
         'prepare wrapper doc
 
         xeRootElem = xdTmpObj.createElement("RootElem")
@@ -870,9 +870,9 @@ Partial Public Class MatchingNode
 
         'export object as root
         hoHObjectFromHDoc.ExportToXMLEx(xeRootElem, CInt(IIf(fForDel, HObjectExportXMLMasks.husags_Unknown, HObjectExportXMLMasks.husufresh_NoConstraints)))
-        xdXSD = Misc.ConvertMSXmlToNet(xdTmpObj)
+        xdExported = Misc.ConvertMSXmlToNet(xdTmpObj)
         'return obect element
-        Return CType(xdXSD.SelectSingleNode("//HObject"), XmlElement)
+        Return CType(xdExported.SelectSingleNode("//HObject"), XmlElement)
     End Function
 
     Private Function MatchByFields(hierarchyName As String, className As String, inputHobjectFields As Hashtable, xmlInputHobject As XmlElement, idFieldName As String, alMatch As ArrayList, isParentMatched As Boolean, hobjectHdocParent As HObject) As HObject
@@ -1301,27 +1301,27 @@ Partial Public Class MatchingNode
     ''' </summary>
     Private Function MoveObjectInDBToDifferentParent(xeInputHObj As XmlElement, ByRef hoHDocFound As HObject) As Boolean
         Dim sKey, sMsg As String
-        Dim xdXSD As XmlElement
+        Dim xeExported As XmlElement
         Dim xdTmpHObjectFromHdoc As XmlElement
-        Dim xeHLKeyFromXml, xeHLTemp, xeHOTempImp, xdHDBCfg As XmlElement
+        Dim xeHLKeyFromXml, xeHLTemp, xeHOTempImp, xeHDocDatabase As XmlElement
 
         Dim xnAttr As XmlNode
 
         Try
             'export data from HyperDoc which will be imported later
-            xdHDBCfg = CType(xeInputHObj.SelectSingleNode("//HDocDatabase"), XmlElement)
+            xeHDocDatabase = CType(xeInputHObj.SelectSingleNode("//HDocDatabase"), XmlElement)
 
-            xdXSD = Misc.ConvertMSXmlToNet(hoHDocFound.GetDBObject().ExportToXML(Misc.ConvertNetToMSXml(xdHDBCfg), 1))
-            xdXSD.SetAttribute("Status", "upd")
+            xeExported = Misc.ConvertMSXmlToNet(hoHDocFound.GetDBObject().ExportToXML(Misc.ConvertNetToMSXml(xeHDocDatabase), 1))
+            xeExported.SetAttribute("Status", "upd")
 
-            xeHOTempImp = CType(xdHDBCfg.OwnerDocument.CreateNode(XmlNodeType.Element, "", "ObjectTypes", ""), XmlElement)
-            xdHDBCfg.AppendChild(xeHOTempImp)
+            xeHOTempImp = CType(xeHDocDatabase.OwnerDocument.CreateNode(XmlNodeType.Element, "", "ObjectTypes", ""), XmlElement)
+            xeHDocDatabase.AppendChild(xeHOTempImp)
 
-            xeHLTemp = CType(xdHDBCfg.OwnerDocument.CreateNode(XmlNodeType.Element, "", "ObjectType", ""), XmlElement)
-            xdHDBCfg.SelectSingleNode("ObjectTypes").AppendChild(xeHLTemp)
+            xeHLTemp = CType(xeHDocDatabase.OwnerDocument.CreateNode(XmlNodeType.Element, "", "ObjectType", ""), XmlElement)
+            xeHDocDatabase.SelectSingleNode("ObjectTypes").AppendChild(xeHLTemp)
             xeHLTemp.SetAttribute("Name", Misc.CanonicalForm(hoHDocFound.GetClass.GetName))
 
-            xdTmpHObjectFromHdoc = CType(xdHDBCfg.OwnerDocument.ImportNode(xdXSD, True), XmlElement)
+            xdTmpHObjectFromHdoc = CType(xeHDocDatabase.OwnerDocument.ImportNode(xeExported, True), XmlElement)
             xeHLTemp.AppendChild(xdTmpHObjectFromHdoc)
 
             ' get the name of the foreign key field and its value within the mail document
@@ -1553,7 +1553,7 @@ Partial Public Class MatchingNode
     ''' </summary>
     Private Sub Append2HDocTreeXMLAndFixParents(CmpObj As XmlComparer, ByRef xeHDocParent As XmlElement, ByRef xeHDocHObj As XmlElement, hObj As HObject, xeInputHObj As XmlElement)
         Dim lExpXMLMask As Long
-        Dim xdXSD As MSXML2.IXMLDOMElement
+        Dim xeExported As MSXML2.IXMLDOMElement
         Dim rTmp As XmlElement
         Dim xdToImp As New MSXML2.DOMDocument30
 
@@ -1561,9 +1561,9 @@ Partial Public Class MatchingNode
         If xeHDocParent.Name = "Hierarchy" Then
             lExpXMLMask = HObjectExportXMLMasks.husufresh_NoConstraints
 
-            xdXSD = m_HDocObj.ExportObjectsToXml(xdToImp, hObj, 0, -1, lExpXMLMask)
+            xeExported = m_HDocObj.ExportObjectsToXml(xdToImp, hObj, 0, -1, lExpXMLMask)
 
-            rTmp = CType(Misc.ConvertMSXmlToNet(xdXSD).SelectSingleNode("//Hierarchy/HObject"), XmlElement)
+            rTmp = CType(Misc.ConvertMSXmlToNet(xeExported).SelectSingleNode("//Hierarchy/HObject"), XmlElement)
 
             'append into Tree
             Dim xeParent As XmlElement = xeHDocParent

@@ -181,9 +181,9 @@ Public Class Spots
     Public Sub WriteSpotsToLogDoc()
         Dim sVdbId As String
         Dim xeSpot As System.Xml.XmlElement
-        Dim xeStdLogLayer As System.Xml.XmlElement
+        Dim xeIdItem As System.Xml.XmlElement
         Dim xdQueryDoc As System.Xml.XmlDocument
-        Dim xeNewPhysDoc As System.Xml.XmlElement
+        Dim xeNewSpots As System.Xml.XmlElement
         Dim xnlGroups As System.Xml.XmlNodeList
         Dim xeGroup As System.Xml.XmlElement
         Dim xnlLinks As System.Xml.XmlNodeList
@@ -199,11 +199,11 @@ Public Class Spots
         ' here below.
         xdQueryDoc.LoadXml(m_xe2LogDoc.xml)
         'query instead node enable contained nodes to be accessible
-        xeNewPhysDoc = DirectCast(m_xeLogDoc.OwnerDocument.ImportNode(xdQueryDoc.SelectSingleNode("//Spots"), True), System.Xml.XmlElement)
+        xeNewSpots = DirectCast(m_xeLogDoc.OwnerDocument.ImportNode(xdQueryDoc.SelectSingleNode("//Spots"), True), System.Xml.XmlElement)
 
         ' Strips the "vdb" prefix from second-level group ids, so "vdb17" becomes "17". Later
         ' lookups by SpotID, and the CInt conversions, rely on these bare numeric ids.
-        xnlGroups = xeNewPhysDoc.SelectNodes("svg:svg/svg:g/svg:g[@id!='']", Me.NamespaceManager)
+        xnlGroups = xeNewSpots.SelectNodes("svg:svg/svg:g/svg:g[@id!='']", Me.NamespaceManager)
         For Each xeGroup In xnlGroups
             sVdbId = xeGroup.GetAttribute("id")
             If sVdbId.StartsWith("vdb", StringComparison.CurrentCulture) Then
@@ -212,16 +212,16 @@ Public Class Spots
         Next
         ' The imported Spots element replaces the input's Spots. The old m_xeInpSpots is now
         ' detached, so it is looked up again before RemoveOrphanedLinks queries it.
-        m_xePhysDoc.ReplaceChild(xeNewPhysDoc, m_xeInpSpots)
+        m_xePhysDoc.ReplaceChild(xeNewSpots, m_xeInpSpots)
         m_xeInpSpots = DirectCast(m_xePhysDoc.SelectSingleNode("Spots"), XmlElement)
 
         xnlLinks = m_xeSpotObjLinks.SelectNodes("Link/Spot")
         For Each xeSpot In xnlLinks
             ' Each link's SpotID is mapped through the IdItem table. Links without a matching
             ' oldItem keep their id, and RemoveOrphanedLinks may drop them later.
-            xeStdLogLayer = DirectCast(xdQueryDoc.SelectSingleNode("//IdItem[@oldItem='" & xeSpot.GetAttribute("SpotID") & "']"), XmlElement)
-            If xeStdLogLayer IsNot Nothing Then
-                sVdbId = xeStdLogLayer.GetAttribute("newItem")
+            xeIdItem = DirectCast(xdQueryDoc.SelectSingleNode("//IdItem[@oldItem='" & xeSpot.GetAttribute("SpotID") & "']"), XmlElement)
+            If xeIdItem IsNot Nothing Then
+                sVdbId = xeIdItem.GetAttribute("newItem")
                 xeSpot.SetAttribute("SpotID", sVdbId)
             End If
         Next
@@ -351,17 +351,17 @@ Public Class Spots
 
 
     Public Sub ReportValidation(ByVal xmlProblems As XmlElement, ByVal xmlSolutions As XmlElement)
-        Dim sDotFound As Char
+        Dim cFirstLetter As Char
         Dim vdbProblemsDictionary As IDictionary
         Dim lintPos1 As Integer, lintPos2 As Integer, lintIndex As Integer
         Dim sMsg As String, sProblemData As String
-        Dim sAttr As String, sClassName As String, sHobjAttrVal As String
-        Dim xeS As XmlElement, xeHobject As XmlElement, xeSpotObjLink As XmlElement, xeObjDocLink As XmlElement
-        Dim xnMismatchedAttrVal As XmlNode
-        Dim xeLogDoc As XmlElement, xeG As XmlElement
-        Const sDots As String = "ABCDEFGHIJKLMNOPQRSTUVWXYZ"
-        Dim Dots() As Char = sDots.ToCharArray()
-        Dim xnlDesc As IXMLDOMNodeList, xnDate As IXMLDOMElement
+        Dim sAttr As String, sAttrValue As String, sHobjAttrVal As String
+        Dim xeS As XmlElement, xeHobject As XmlElement, xeSpotObjLink As XmlElement, xeObjectAttr As XmlElement
+        Dim xnXmlIdValue As XmlNode
+        Dim xeSvg As XmlElement, xeG As XmlElement
+        Const sCapitals As String = "ABCDEFGHIJKLMNOPQRSTUVWXYZ"
+        Dim acCapitals() As Char = sCapitals.ToCharArray()
+        Dim xnlDesc As IXMLDOMNodeList, xeIntData As IXMLDOMElement
         Dim xeDesc As IXMLDOMElement
         Dim sItem As String, sProblem As String, sSolution As String, sVdbSpotId As String
         Dim sGroup As String
@@ -369,30 +369,30 @@ Public Class Spots
 
         ' The path is absolute, so it resolves from the document root rather than from
         ' m_xeLogDoc. InitData allows only one LogDoc with spot groups.
-        xeLogDoc = DirectCast(m_xeLogDoc.SelectSingleNode("/LANMELIXNodeInput/TorvirioDataExchangeFormat/HDocDatabase/LogDocs/LogDoc/PhysDoc/Spots/svg:svg", Me.NamespaceManager), XmlElement)
+        xeSvg = DirectCast(m_xeLogDoc.SelectSingleNode("/LANMELIXNodeInput/TorvirioDataExchangeFormat/HDocDatabase/LogDocs/LogDoc/PhysDoc/Spots/svg:svg", Me.NamespaceManager), XmlElement)
         xnlDesc = m_xe2Errors.selectNodes("//svg:desc")
         For lintIndex = 0 To xnlDesc.length - 1
             xeDesc = DirectCast(xnlDesc.nextNode, IXMLDOMElement)
-            xnDate = DirectCast(xeDesc.selectSingleNode("vdb:intdata[@vdb:datakey='Source']"), IXMLDOMElement)
-            sVdbSpotId = CStr(xnDate.getAttribute("vdb:datavalue"))
+            xeIntData = DirectCast(xeDesc.selectSingleNode("vdb:intdata[@vdb:datakey='Source']"), IXMLDOMElement)
+            sVdbSpotId = CStr(xeIntData.getAttribute("vdb:datavalue"))
             vdbProblemsDictionary = New Hashtable
 
             xeHobject = Nothing
             ' A spot's link is identified by both LogDocID and SpotID.
             xeSpotObjLink = DirectCast(m_xeSpotObjLinks.SelectSingleNode("Link[Spot/@LogDocID='" & m_sLogDocID & "' and Spot/@SpotID='" & sVdbSpotId & "']/DBObject"), XmlElement)
             If xeSpotObjLink IsNot Nothing Then
-                xeObjDocLink = DirectCast(xeSpotObjLink.SelectSingleNode("ObjectAttr"), XmlElement)
-                sAttr = xeObjDocLink.GetAttribute("Name")
-                sClassName = xeObjDocLink.GetAttribute("Value")
-                xeHobject = DirectCast(m_xeData.SelectSingleNode("//HObject[ObjectAttr/@Name='" & sAttr & "' and ObjectAttr/@Value='" & Quote4XmlSelect(sClassName) & "']"), XmlElement)
+                xeObjectAttr = DirectCast(xeSpotObjLink.SelectSingleNode("ObjectAttr"), XmlElement)
+                sAttr = xeObjectAttr.GetAttribute("Name")
+                sAttrValue = xeObjectAttr.GetAttribute("Value")
+                xeHobject = DirectCast(m_xeData.SelectSingleNode("//HObject[ObjectAttr/@Name='" & sAttr & "' and ObjectAttr/@Value='" & Quote4XmlSelect(sAttrValue) & "']"), XmlElement)
 
-                vdbProblemsDictionary.Add(sAttr, sClassName)
+                vdbProblemsDictionary.Add(sAttr, sAttrValue)
                 sItem = xeSpotObjLink.GetAttribute("Type")
 
                 ' When a link exists, its HObject must be present in the input.
-                xnMismatchedAttrVal = xeHobject.SelectSingleNode("ObjectAttr[@Name='" & m_sXMLIDName & "']/@Value")
-                If xnMismatchedAttrVal IsNot Nothing Then
-                    sHobjAttrVal = xnMismatchedAttrVal.Value
+                xnXmlIdValue = xeHobject.SelectSingleNode("ObjectAttr[@Name='" & m_sXMLIDName & "']/@Value")
+                If xnXmlIdValue IsNot Nothing Then
+                    sHobjAttrVal = xnXmlIdValue.Value
                     vdbProblemsDictionary.Add(m_sXMLIDName, sHobjAttrVal)
                 End If
 
@@ -402,7 +402,7 @@ Public Class Spots
                 sItem = "Unknown"
             End If
 
-            xeG = DirectCast(xeLogDoc.SelectSingleNode("svg:g/svg:g[@id='" & sVdbSpotId & "']", Me.NamespaceManager), XmlElement)
+            xeG = DirectCast(xeSvg.SelectSingleNode("svg:g/svg:g[@id='" & sVdbSpotId & "']", Me.NamespaceManager), XmlElement)
             If xeG IsNot Nothing Then
                 ' The enclosing first-level group is the layer, and its title is the layer
                 ' name.
@@ -426,15 +426,15 @@ Public Class Spots
                 End If
             End If
 
-            xnDate = DirectCast(xeDesc.selectSingleNode("vdb:intdata[@vdb:datakey='Problem']"), IXMLDOMElement)
-            sProblem = CStr(xnDate.getAttribute("vdb:datavalue"))
+            xeIntData = DirectCast(xeDesc.selectSingleNode("vdb:intdata[@vdb:datakey='Problem']"), IXMLDOMElement)
+            sProblem = CStr(xeIntData.getAttribute("vdb:datavalue"))
             ' Maps the numeric problem code to its name through xmlProblems. A matching
             ' Problem entry must exist; solutions are mapped the same way below.
             sProblem = DirectCast(xmlProblems.SelectSingleNode("Problem[@Value='" & Quote4XmlSelect(sProblem) & "']"), XmlElement).GetAttribute("Name")
             vdbProblemsDictionary.Add("Problem", sProblem)
 
-            xnDate = DirectCast(xeDesc.selectSingleNode("vdb:intdata[@vdb:datakey='Solution']"), IXMLDOMElement)
-            sSolution = CStr(xnDate.getAttribute("vdb:datavalue"))
+            xeIntData = DirectCast(xeDesc.selectSingleNode("vdb:intdata[@vdb:datakey='Solution']"), IXMLDOMElement)
+            sSolution = CStr(xeIntData.getAttribute("vdb:datavalue"))
             sSolution = DirectCast(xmlSolutions.SelectSingleNode("Solution[@Value='" & Quote4XmlSelect(sSolution) & "']"), XmlElement).GetAttribute("Name")
 
             SetFilters(xeHobject, sSolution)
@@ -452,21 +452,21 @@ Public Class Spots
                 ' The search starts at 1, so the leading capital opens the first word.
                 ' IndexOfAny returns -1 after the last capital, and the Else branch then ends
                 ' the loop.
-                lintPos1 = sProblem.IndexOfAny(Dots, lintPos1)
+                lintPos1 = sProblem.IndexOfAny(acCapitals, lintPos1)
                 If lintPos1 > 0 Then
                     sProblemData = sProblem.Substring(lintPos2, lintPos1 - lintPos2)
-                    sDotFound = Char.ToLower(sProblemData.Chars(0), Globalization.CultureInfo.CurrentCulture)
+                    cFirstLetter = Char.ToLower(sProblemData.Chars(0), Globalization.CultureInfo.CurrentCulture)
                     sProblemData = sProblemData.Remove(0, 1)
-                    sProblemData = String.Format(System.Globalization.CultureInfo.CurrentCulture, "{0}{1}", sDotFound, sProblemData)
+                    sProblemData = String.Format(System.Globalization.CultureInfo.CurrentCulture, "{0}{1}", cFirstLetter, sProblemData)
                     lintPos2 = lintPos1
                     sTmpPolText = String.Format(Globalization.CultureInfo.CurrentCulture, "{0} {1}", sTmpPolText, sProblemData)
                     lintPos1 = lintPos1 + 1
                 Else
                     sProblemData = sProblem.Substring(lintPos2)
-                    sDotFound = Char.ToLower(sProblemData.Chars(0), Globalization.CultureInfo.CurrentCulture)
+                    cFirstLetter = Char.ToLower(sProblemData.Chars(0), Globalization.CultureInfo.CurrentCulture)
                     sProblemData = sProblemData.Remove(0, 1)
                     sTmpPolText = sTmpPolText.Remove(0, 1)
-                    sTmpPolText = String.Format(Globalization.CultureInfo.CurrentCulture, "'{0} {1}{2}'", sTmpPolText, sDotFound, sProblemData)
+                    sTmpPolText = String.Format(Globalization.CultureInfo.CurrentCulture, "'{0} {1}{2}'", sTmpPolText, cFirstLetter, sProblemData)
                 End If
             End While
 
@@ -490,7 +490,7 @@ Public Class Spots
         Dim sClassIdVal2 As String
         Dim xeHObject As XmlElement, xnlHobject As XmlNodeList, xnlLink As XmlNodeList, xeLink As XmlElement
         Dim xeObjAttrId As XmlElement, xnID As XmlNode
-        Dim xeDBObject As XmlElement, xeSpot As XmlElement
+        Dim xeLinkSpot As XmlElement, xeSpot As XmlElement
         Dim xeG As XmlElement, xeS As XmlElement
         Dim sVDB2HDOCAttrMap As String
         Dim lintLayersCount As Integer
@@ -538,8 +538,8 @@ Public Class Spots
                     sClassSpot = ""
                     sGroup = ""
                     For Each xeLink In xnlLink
-                        xeDBObject = DirectCast(xeLink.SelectSingleNode("Spot"), XmlElement)
-                        sSpotId = xeDBObject.GetAttribute("SpotID")
+                        xeLinkSpot = DirectCast(xeLink.SelectSingleNode("Spot"), XmlElement)
+                        sSpotId = xeLinkSpot.GetAttribute("SpotID")
                         xeSpot = DirectCast(xeG.SelectSingleNode("svg:g/svg:g[@id='" & sSpotId & "']", Me.NamespaceManager), XmlElement)
                         xeS = DirectCast(xeSpot.ParentNode, XmlElement)
                         ' Ids and layer titles are joined without a separator. For links on

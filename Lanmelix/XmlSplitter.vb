@@ -106,48 +106,48 @@ Public Class XmlSplitter
         Return listOfFilePaths
     End Function
 
-    Private Sub ProcessFI2ver122(ByRef inputDocument As XmlDocument, rootElement As XmlElement, propertyXml As XmlElement)
+    Private Sub ProcessFI2ver122(ByRef newDocument As XmlDocument, rootElement As XmlElement, propertyXml As XmlElement)
         '	Element i det gamla dokumentet.
         Dim appareaElement As XmlElement
         Dim appareaId As String
 
         ' The new container elements use the fi2 namespace URI, so they share a namespace with the
         ' imported nodes beneath them.
-        Dim fi2messagedata As XmlElement = inputDocument.CreateElement("fi2messagedata", m_namespaceManager.LookupNamespace("fi2"))
+        Dim fi2messagedata As XmlElement = newDocument.CreateElement("fi2messagedata", m_namespaceManager.LookupNamespace("fi2"))
         rootElement.AppendChild(fi2messagedata)
-        Dim fi2viewlist As XmlElement = inputDocument.CreateElement("fi2viewlist", m_namespaceManager.LookupNamespace("fi2"))
+        Dim fi2viewlist As XmlElement = newDocument.CreateElement("fi2viewlist", m_namespaceManager.LookupNamespace("fi2"))
         fi2messagedata.AppendChild(fi2viewlist)
 
-        Dim fi2propertyview_006 As XmlElement = inputDocument.CreateElement("fi2propertyview_006", m_namespaceManager.LookupNamespace("fi2"))
+        Dim fi2propertyview_006 As XmlElement = newDocument.CreateElement("fi2propertyview_006", m_namespaceManager.LookupNamespace("fi2"))
         fi2viewlist.AppendChild(fi2propertyview_006)
-        fi2propertyview_006.AppendChild(inputDocument.ImportNode(propertyXml, True))
+        fi2propertyview_006.AppendChild(newDocument.ImportNode(propertyXml, True))
 
-        Dim fi2datalist As XmlElement = inputDocument.CreateElement("fi2datalist", m_namespaceManager.LookupNamespace("fi2"))
+        Dim fi2datalist As XmlElement = newDocument.CreateElement("fi2datalist", m_namespaceManager.LookupNamespace("fi2"))
         fi2messagedata.AppendChild(fi2datalist)
 
         '	Create new element for the current property in the new fi2-file being created.
-        Dim fi2propertylist As XmlElement
+        Dim fi2property As XmlElement
         Dim fi2propertyid As String = propertyXml.SelectSingleNode("fi2:fi2propertyid/fi2:fi2itemid", m_namespaceManager).InnerText
         ' A path starting with "//" searches the whole source document, not just below
         ' propertyXml. The property's data-list entry is found wherever it sits.
-        fi2propertylist = DirectCast(propertyXml.SelectSingleNode("//fi2:fi2datalist/fi2:fi2propertylist/fi2:fi2property[@id='" & fi2propertyid & "']", m_namespaceManager), XmlElement)
+        fi2property = DirectCast(propertyXml.SelectSingleNode("//fi2:fi2datalist/fi2:fi2propertylist/fi2:fi2property[@id='" & fi2propertyid & "']", m_namespaceManager), XmlElement)
         ' The parent is imported shallow, keeping its name and attributes but not its other
         ' properties. Only the matching property is then added beneath it.
-        fi2datalist.AppendChild(inputDocument.ImportNode(fi2propertylist.ParentNode, False)).AppendChild(inputDocument.ImportNode(fi2propertylist, True))
+        fi2datalist.AppendChild(newDocument.ImportNode(fi2property.ParentNode, False)).AppendChild(newDocument.ImportNode(fi2property, True))
 
-        Dim fi2structurelist As XmlElement = inputDocument.CreateElement("fi2structurelist", m_namespaceManager.LookupNamespace("fi2"))
+        Dim fi2structurelist As XmlElement = newDocument.CreateElement("fi2structurelist", m_namespaceManager.LookupNamespace("fi2"))
         fi2datalist.AppendChild(fi2structurelist)
 
-        Dim fi2floorlist As XmlElement = inputDocument.CreateElement("fi2floorlist", m_namespaceManager.LookupNamespace("fi2"))
+        Dim fi2floorlist As XmlElement = newDocument.CreateElement("fi2floorlist", m_namespaceManager.LookupNamespace("fi2"))
         fi2datalist.AppendChild(fi2floorlist)
 
-        Dim fi2spacelist As XmlElement = inputDocument.CreateElement("fi2spacelist", m_namespaceManager.LookupNamespace("fi2"))
+        Dim fi2spacelist As XmlElement = newDocument.CreateElement("fi2spacelist", m_namespaceManager.LookupNamespace("fi2"))
         fi2datalist.AppendChild(fi2spacelist)
 
-        Dim fi2apparealist As XmlElement = inputDocument.CreateElement("fi2apparealist", m_namespaceManager.LookupNamespace("fi2"))
+        Dim fi2apparealist As XmlElement = newDocument.CreateElement("fi2apparealist", m_namespaceManager.LookupNamespace("fi2"))
         fi2messagedata.AppendChild(fi2apparealist)
 
-        If m_dokumentElement IsNot Nothing Then fi2apparealist.AppendChild(inputDocument.ImportNode(m_dokumentElement, True))
+        If m_dokumentElement IsNot Nothing Then fi2apparealist.AppendChild(newDocument.ImportNode(m_dokumentElement, True))
 
         '	Store the current structureId from the current property to be written to file.
         Dim fi2structureid As String
@@ -157,7 +157,7 @@ Public Class XmlSplitter
         For Each structureitem As XmlElement In propertyXml.SelectNodes("fi2:fi2structureitem", m_namespaceManager)
             fi2structureid = structureitem.SelectSingleNode("fi2:fi2structureid/fi2:fi2itemid", m_namespaceManager).InnerText
             structureElement = DirectCast(propertyXml.SelectSingleNode("//fi2:fi2datalist/fi2:fi2structurelist/fi2:fi2structure[@id='" & fi2structureid & "']", m_namespaceManager), XmlElement)
-            fi2structurelist.AppendChild(inputDocument.ImportNode(structureElement, True))
+            fi2structurelist.AppendChild(newDocument.ImportNode(structureElement, True))
 
             '	Store the current floorId from the current property to be written to file.
             Dim fi2floorid As String
@@ -165,7 +165,7 @@ Public Class XmlSplitter
             For Each flooritem As XmlElement In structureitem.SelectNodes("fi2:fi2flooritem", m_namespaceManager)
                 fi2floorid = flooritem.SelectSingleNode("fi2:fi2floorid/fi2:fi2itemid", m_namespaceManager).InnerText
                 floorElement = DirectCast(propertyXml.SelectSingleNode("//fi2:fi2datalist/fi2:fi2floorlist/fi2:fi2floor[@id='" & fi2floorid & "']", m_namespaceManager), XmlElement)
-                fi2floorlist.AppendChild(inputDocument.ImportNode(floorElement, True))
+                fi2floorlist.AppendChild(newDocument.ImportNode(floorElement, True))
 
                 '		Store the current spaceId from the current property to be written to file.
                 Dim fi2spaceid As String
@@ -173,22 +173,22 @@ Public Class XmlSplitter
                 For Each spaceitem As XmlElement In flooritem.SelectNodes("fi2:fi2spaceitem", m_namespaceManager)
                     fi2spaceid = spaceitem.SelectSingleNode("fi2:fi2spaceid/fi2:fi2itemid", m_namespaceManager).InnerText
                     spaceElement = DirectCast(propertyXml.SelectSingleNode("//fi2:fi2datalist/fi2:fi2spacelist/fi2:fi2space[@id='" & fi2spaceid & "']", m_namespaceManager), XmlElement)
-                    fi2spacelist.AppendChild(inputDocument.ImportNode(spaceElement, True))
+                    fi2spacelist.AppendChild(newDocument.ImportNode(spaceElement, True))
 
                     '	Store all the appareaIds from the current property to be written to file.
                     For Each appareaitem As XmlElement In spaceitem.SelectNodes("fi2:fi2spaceid/fi2:fi2itemappareaitem", m_namespaceManager)
                         appareaId = appareaitem.SelectSingleNode("fi2:fi2apparea_id", m_namespaceManager).InnerText
                         appareaElement = DirectCast(propertyXml.SelectSingleNode("//fi2:fi2apparealist/fi2:fi2appareaitem[@id='" & appareaId & "']", m_namespaceManager), XmlElement)
-                        fi2apparealist.AppendChild(inputDocument.ImportNode(appareaElement, True))
+                        fi2apparealist.AppendChild(newDocument.ImportNode(appareaElement, True))
                     Next
                 Next
             Next
         Next
     End Sub
 
-    Private Sub ProcessFI2002(ByRef inputDocument As XmlDocument, rootElement As XmlElement, propertyXml As XmlElement)
+    Private Sub ProcessFI2002(ByRef newDocument As XmlDocument, rootElement As XmlElement, propertyXml As XmlElement)
         '	Lägg till fastigheten i det nya dokumentet.
-        rootElement.AppendChild(inputDocument.ImportNode(propertyXml.ParentNode, False)).AppendChild(inputDocument.ImportNode(propertyXml, True))
+        rootElement.AppendChild(newDocument.ImportNode(propertyXml.ParentNode, False)).AppendChild(newDocument.ImportNode(propertyXml, True))
 
         '	Eventuellt finns det bygginfo på fastigheten.
         If m_byggnadsverkElement IsNot Nothing Then
@@ -200,13 +200,13 @@ Public Class XmlSplitter
             Dim byggnadsverket As XmlElement
             ' The wrapper is added before any match is looked for. It therefore appears, possibly
             ' empty, whenever the source has a BYGGNADSVERK element.
-            Dim byggnadsverkElement As XmlElement = DirectCast(rootElement.AppendChild(inputDocument.ImportNode(m_byggnadsverkElement, False)), XmlElement)
+            Dim byggnadsverkElement As XmlElement = DirectCast(rootElement.AppendChild(newDocument.ImportNode(m_byggnadsverkElement, False)), XmlElement)
             For Each registerbyggnadElement As XmlElement In propertyXml.SelectNodes("f:REGISTERBYGGNADER/f:REGISTERBYGGNAD", m_namespaceManager)
                 registerbyggnadId = registerbyggnadElement.GetAttribute("XMLID")
 
                 '	Finns det något registerbyggnad så finns det nog också BYGGNADSVERK
                 For Each byggnadsverket In m_byggnadsverkElement.SelectNodes("f:BYGGNADSVERKET[@REGISTERBYGGNADIDS='" & registerbyggnadId & "']", m_namespaceManager)
-                    byggnadsverkElement.AppendChild(inputDocument.ImportNode(byggnadsverket, True))
+                    byggnadsverkElement.AppendChild(newDocument.ImportNode(byggnadsverket, True))
 
                     For Each attributeFI2UTRYMMESSYSTEMIDS As XmlAttribute In byggnadsverket.SelectNodes("f:UTRYMMEN/f:UTRYMME/@FI2UTRYMMESSYSTEMIDS", m_namespaceManager)
                         '			Splitta id-strängen som har följande utseende: "731c06eb ec768ae1 b2be1ef8 55814f79"
@@ -235,17 +235,17 @@ Public Class XmlSplitter
             '	det nya dokumentet i regel måste modifieras då det kan innehålla UTRYMMESSYSTEMET-element som inte ska med till det nya UTRYMMESSYSTEM-elementet. 
             '	Det kopierade UTRYMMESSYSTEM-elementet måste filtreras vid pluck ut de UTRYMMESSYSTEMET-element som ska med. Minns att det kan finnas flera 
             '	sådana element och att vi endast ska plocka ut det element vars XMLID-attributet finns med i strängen i idsAsString.
-            Dim utrymmessystemInNewDocument As XmlElement = DirectCast(rootElement.AppendChild(inputDocument.ImportNode(m_utrymmessystemElement, False)), XmlElement)
+            Dim utrymmessystemInNewDocument As XmlElement = DirectCast(rootElement.AppendChild(newDocument.ImportNode(m_utrymmessystemElement, False)), XmlElement)
 
             ' An element is kept when its XMLID occurs anywhere inside the space-separated id
             ' string. With ids "a1 b2 ", XMLID "b2" is kept and "c3" is dropped.
             For Each utrymmessystemet As XmlElement In m_utrymmessystemElement.SelectNodes("f:UTRYMMESSYSTEMET[contains('" & idsAsString.ToString() & "',@XMLID)]", m_namespaceManager)
-                utrymmessystemInNewDocument.AppendChild(inputDocument.ImportNode(utrymmessystemet, True))
+                utrymmessystemInNewDocument.AppendChild(newDocument.ImportNode(utrymmessystemet, True))
             Next
         End If
 
         '	Finns det TYPKODER så kopiera över dem till det nya dokumentet. De ska vara placerade sist.
-        If m_typkoderElement IsNot Nothing Then rootElement.AppendChild(inputDocument.ImportNode(m_typkoderElement, True))
+        If m_typkoderElement IsNot Nothing Then rootElement.AppendChild(newDocument.ImportNode(m_typkoderElement, True))
     End Sub
 
     ''' <summary>
