@@ -54,16 +54,16 @@ Partial Public Class AttributesControl
         End Get
     End Property
 
-    Public Sub Init(ByVal titlesCollection As Collection, ByVal numberOfEditedColumns As Integer, ByVal nodeUI As Torvirio.Lanmelix.Base.ProcessingNodeUI, ByVal attributeName As String)
+    Public Sub Init(ByVal titlesCollection As Collection, ByVal editedColumnIndex As Integer, ByVal nodeUI As Torvirio.Lanmelix.Base.ProcessingNodeUI, ByVal attributeName As String)
         ' Overload without comparison, so differing values are not marked.
-        Init(titlesCollection, numberOfEditedColumns, nodeUI, attributeName, False)
+        Init(titlesCollection, editedColumnIndex, nodeUI, attributeName, False)
     End Sub
 
 
-    Public Sub Init(ByVal titlesCollection As Collection, ByVal numberOfEditedColumns As Integer, ByVal nodeUI As Torvirio.Lanmelix.Base.ProcessingNodeUI, ByVal attributeName As String, ByVal compareValues As Boolean)
+    Public Sub Init(ByVal titlesCollection As Collection, ByVal editedColumnIndex As Integer, ByVal nodeUI As Torvirio.Lanmelix.Base.ProcessingNodeUI, ByVal attributeName As String, ByVal compareValues As Boolean)
 
         ' Used as a subitem index: the edit box is writable only on this column.
-        m_iEditedCol = numberOfEditedColumns
+        m_iEditedCol = editedColumnIndex
         m_ProcNodeUI = nodeUI
 
         m_sXMLIDName = nodeUI.ProcNode.XmlIdName

@@ -588,11 +588,11 @@ Public Class CommonUI
     Private Sub lvDocs_ListDoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles lvDocs.ListDoubleClick
         ' This follows the first link of the selected document to its DBObject. The first
         ' ObjectAttr of that object then identifies the HObject to select.
-        Dim ObjAttr As XmlElement = CType(DocInput.SelectSingleNode("//Links/ObjDocLinks/Link[LogDoc/@ID='" & lvDocs.LogDocId & "']/DBObject"), XmlElement)
-        If ObjAttr Is Nothing Then
+        Dim xeDBObject As XmlElement = CType(DocInput.SelectSingleNode("//Links/ObjDocLinks/Link[LogDoc/@ID='" & lvDocs.LogDocId & "']/DBObject"), XmlElement)
+        If xeDBObject Is Nothing Then
             Exit Sub
         End If
-        Dim objAttrInfo As XmlElement = CType(ObjAttr.SelectSingleNode("ObjectAttr"), XmlElement)
+        Dim objAttrInfo As XmlElement = CType(xeDBObject.SelectSingleNode("ObjectAttr"), XmlElement)
         Dim fieldName As String = objAttrInfo.GetAttribute("Name")
         Dim fieldValue As String = objAttrInfo.GetAttribute("Value")
         ' The attribute value goes through Quote4XmlSelect and the attribute name is inserted as

@@ -64,9 +64,9 @@ Public Class GenericUI
     End Sub
 
     Private Sub SaveDocAttrChange()
-        Dim sClassName As String
+        Dim sAttrName As String
         Dim sAttrValue As String
-        Dim xeDocAttrElement As XmlElement
+        Dim xeLinkedHObject As XmlElement
 
         DocumentAttributesList.SaveAttributeChange()
         If DocumentAttributesList.IsDirty Then
@@ -80,14 +80,14 @@ Public Class GenericUI
             If xeDBObjectLinked2Doc Is Nothing Then Return
 
             Dim xeDBObjectAttr As XmlElement = CType(xeDBObjectLinked2Doc.SelectSingleNode("ObjectAttr"), XmlElement)
-            sClassName = xeDBObjectAttr.GetAttribute("Name")
+            sAttrName = xeDBObjectAttr.GetAttribute("Name")
             sAttrValue = xeDBObjectAttr.GetAttribute("Value")
-            ' Finds the object whose class name and value match the DBObject linked to the
+            ' Finds the object whose attribute name and value match the DBObject linked to the
             ' document. Only the value is passed through Misc.Quote4XmlSelect.
-            xeDocAttrElement = CType(DocumentAttributesList.EditedObjectDocument.SelectSingleNode("//HObject[ObjectAttr/@Name='" _
-                                                        & sClassName & "' and ObjectAttr/@Value='" & Misc.Quote4XmlSelect(sAttrValue) + "']"), XmlElement)
-            AddChangedDocument2Log(GetXmlIdValue(xeDocAttrElement), _
-                                   xeDocAttrElement)
+            xeLinkedHObject = CType(DocumentAttributesList.EditedObjectDocument.SelectSingleNode("//HObject[ObjectAttr/@Name='" _
+                                                        & sAttrName & "' and ObjectAttr/@Value='" & Misc.Quote4XmlSelect(sAttrValue) + "']"), XmlElement)
+            AddChangedDocument2Log(GetXmlIdValue(xeLinkedHObject), _
+                                   xeLinkedHObject)
             DocumentAttributesList.IsDirty = False
         End If
 

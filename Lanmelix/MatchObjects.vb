@@ -46,13 +46,13 @@ Public Class MatchObjects
     End Sub
 
     Private Sub InitLV(ByVal sIDFieldName As String)
-        Const SCROLLBARWIDTH_MULTIPLIER As Integer = 4
+        Const COLUMN_MARGIN As Integer = 4
         If lvMatchObject.Items.Count > NUMBER_ROWS Then
             ' With more than NUMBER_ROWS items, room is left for the vertical scrollbar. At 220
             ' wide, no scrollbar gives 216.
-            lvMatchObject.Columns(0).Width = lvMatchObject.Width - SystemInformation.VerticalScrollBarWidth - SCROLLBARWIDTH_MULTIPLIER
+            lvMatchObject.Columns(0).Width = lvMatchObject.Width - SystemInformation.VerticalScrollBarWidth - COLUMN_MARGIN
         Else
-            lvMatchObject.Columns(0).Width = lvMatchObject.Width - SCROLLBARWIDTH_MULTIPLIER
+            lvMatchObject.Columns(0).Width = lvMatchObject.Width - COLUMN_MARGIN
         End If
         lvMatchObject.Columns(0).Text = sIDFieldName
 

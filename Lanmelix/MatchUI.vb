@@ -111,8 +111,8 @@ Public Class MatchUI
         'were made in relation to the ShowObjectAttributes in the AttributesControl
         Dim sAttrName As String
         Dim sAttrValue As String
-        Dim xeDoc As XmlElement
-        Dim xeLogDoc As XmlElement
+        Dim xeLinkedHObject As XmlElement
+        Dim xeDBObject As XmlElement
 
         documentAttributesList.SaveAttributeChange()
         If documentAttributesList.IsDirty Then
@@ -121,16 +121,16 @@ Public Class MatchUI
             'Save this hobject to changed hobject collection
             'Member "EditedHobject" of includes pointer to the element in main xml document,
             'it is not a disconnected copy!
-            xeLogDoc = documentAttributesList.EditedObjectDocument.SelectSingleNode("//Links/ObjDocLinks/Link[LogDoc/@ID='" & Me.lvDocs.LogDocId & "']/DBObject")
+            xeDBObject = documentAttributesList.EditedObjectDocument.SelectSingleNode("//Links/ObjDocLinks/Link[LogDoc/@ID='" & Me.lvDocs.LogDocId & "']/DBObject")
             ' Only the first ObjectAttr of the DBObject linked to the current LogDoc is used to
             ' find the document's HObject.
-            Dim xeAttrName As XmlElement = xeLogDoc.SelectSingleNode("ObjectAttr")
-            sAttrName = xeAttrName.GetAttribute("Name")
-            sAttrValue = xeAttrName.GetAttribute("Value")
-            xeDoc = documentAttributesList.EditedObjectDocument.SelectSingleNode( _
+            Dim xeObjectAttr As XmlElement = xeDBObject.SelectSingleNode("ObjectAttr")
+            sAttrName = xeObjectAttr.GetAttribute("Name")
+            sAttrValue = xeObjectAttr.GetAttribute("Value")
+            xeLinkedHObject = documentAttributesList.EditedObjectDocument.SelectSingleNode( _
                 "//HObject[ObjectAttr/@Name='" & sAttrName & "' and ObjectAttr/@Value='" & Misc.Quote4XmlSelect(sAttrValue) & "']" _
                 )
-            Me.AddChangedDocument2Log(Me.GetXmlIdValue(xeDoc), xeDoc)
+            Me.AddChangedDocument2Log(Me.GetXmlIdValue(xeLinkedHObject), xeLinkedHObject)
             documentAttributesList.IsDirty = False
         End If
     End Sub
@@ -276,7 +276,7 @@ Public Class MatchUI
         'In case new object is added, new IdBlock should be formed,
         'if it is done manually, there should be samples for IdBlock parts
         'in matching object attributes
-        Dim O As Collections.DictionaryEntry
+        Dim deIdBlockField As Collections.DictionaryEntry
         ' Matching (not manual) needs a template HObject to copy the key from. Without one nothing
         ' is prepared.
         If Not fManually And xeTemplHO Is Nothing Then
@@ -294,9 +294,9 @@ Public Class MatchUI
             Dim sMsg As String
             Dim sInput As String
             Dim xeAttr As XmlElement
-            For Each O In xiClassInfo.IdBlockFields
-                sMsg = String.Format(Globalization.CultureInfo.CurrentCulture, "Enter the proper key value for field {0}", O.Key)
-                xeAttr = xeHO.SelectSingleNode("ObjectAttr[@Name = '" & O.Key & "']")
+            For Each deIdBlockField In xiClassInfo.IdBlockFields
+                sMsg = String.Format(Globalization.CultureInfo.CurrentCulture, "Enter the proper key value for field {0}", deIdBlockField.Key)
+                xeAttr = xeHO.SelectSingleNode("ObjectAttr[@Name = '" & deIdBlockField.Key & "']")
                 ' InputBox returns an empty string on Cancel, so Cancel aborts the same way as an
                 ' empty entry.
                 sInput = InputBox(sMsg, MessageCaption, xeAttr.GetAttribute("Value"))
@@ -305,7 +305,7 @@ Public Class MatchUI
                 Else
                     ' Keyed by field name. The names come from a dictionary, so Collection.Add
                     ' never sees a duplicate key.
-                    coMarshallKey.Add(sInput, O.Key)
+                    coMarshallKey.Add(sInput, deIdBlockField.Key)
                 End If
             Next
             Misc.ReplaceKeyInXml(xeHO, NodeUI.ProcNode.OutputClassInfos(), coMarshallKey)
@@ -324,7 +324,7 @@ Public Class MatchUI
         Dim sMergeID As String
         Dim sMessage As String = ""
         Dim xiClassInfos As ClassInfoCollection
-        Dim O As DictionaryEntry
+        Dim deIdBlockField As DictionaryEntry
         Dim hobjsel As HobjectForCombo
         If bMatch Then
             If cbSiblings.SelectedItem Is Nothing Then Exit Sub
@@ -357,14 +357,14 @@ Public Class MatchUI
                 ' //HObject[ObjectAttr[@Name='A' and @Value='1'] and ObjectAttr[@Name='B' and
                 ' @Value='x']].
                 sSelXPath = "//HObject["
-                For Each O In xiClassInfos(xeHDoc.GetAttribute("Class")).IdBlockFields
+                For Each deIdBlockField In xiClassInfos(xeHDoc.GetAttribute("Class")).IdBlockFields
                     ' " and " goes before every predicate except the first, detected by the string
                     ' still equalling the opening.
                     If sSelXPath <> "//HObject[" Then sSelXPath &= " and "
-                    ' O.Value is a path prefix below xeHDoc where that key field's ObjectAttr
+                    ' deIdBlockField.Value is a path prefix below xeHDoc where that key field's ObjectAttr
                     ' sits.
-                    Dim xeOAtrr As XmlElement = xeHDoc.SelectSingleNode(O.Value & "/ObjectAttr[@Name='" & O.Key & "']")
-                    sSelXPath &= "ObjectAttr[@Name='" & O.Key & "' and @Value='" & Misc.Quote4XmlSelect(xeOAtrr.GetAttribute("Value")) & "']"
+                    Dim xeOAtrr As XmlElement = xeHDoc.SelectSingleNode(deIdBlockField.Value & "/ObjectAttr[@Name='" & deIdBlockField.Key & "']")
+                    sSelXPath &= "ObjectAttr[@Name='" & deIdBlockField.Key & "' and @Value='" & Misc.Quote4XmlSelect(xeOAtrr.GetAttribute("Value")) & "']"
                 Next
                 sSelXPath &= "]"
 

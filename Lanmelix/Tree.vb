@@ -74,10 +74,10 @@ Public Class Tree
             End If
         End Get
         Set(ByVal value As XmlElement)
-            Dim xe As TreeNode = FindNodeByHObject(value)
-            If xe Is Nothing Then Exit Property
-            If Not xe.IsVisible Then xe.EnsureVisible()
-            tvHier.SelectedNode = xe
+            Dim tn As TreeNode = FindNodeByHObject(value)
+            If tn Is Nothing Then Exit Property
+            If Not tn.IsVisible Then tn.EnsureVisible()
+            tvHier.SelectedNode = tn
         End Set
     End Property
 

@@ -229,7 +229,7 @@ Public Class UI4Validate
         Dim reply As Object
         Dim tdocWinHandle As IntPtr
 
-        Dim replyCloseDoc As Short
+        Dim replyCopyToFile As Short
         Dim replyLogicalToPhysical As SaveSpotsFromLogicalDocumentReplyData
 
         If Me.ValidateUI.WorkSpots.Spots Is Nothing Then
@@ -286,7 +286,7 @@ Public Class UI4Validate
         tcdFileName = System.IO.Path.ChangeExtension(replyLogicalToPhysical.OverlayPath, ".TCD")
         reply = hCompDoc.CopyToFile(tcdFileName)
         ' The reply is taken as a Short. Only 0 leads to reopening below.
-        replyCloseDoc = reply
+        replyCopyToFile = reply
 
         ' The temporary document is closed and its COM reference released before the saved
         ' composite is reopened.
@@ -294,7 +294,7 @@ Public Class UI4Validate
 
         If System.Runtime.InteropServices.Marshal.IsComObject(hTDoc) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(hTDoc)
 
-        If (replyCloseDoc = 0) Then
+        If (replyCopyToFile = 0) Then
             ' The composite is reopened with the sink so that the editor's notification reaches
             ' m_NotificationSink_OnNotified, where the user accepts or rejects the edits.
             hRvcApp.OpenDocumentWithNotification(tcdFileName, m_NotificationSink)

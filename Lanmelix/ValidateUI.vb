@@ -157,8 +157,8 @@ Public Class ValidateUI
         ' - Get spot from spotid
         '===============================================================================================================
 
-        Dim xmlIdForId As XmlElement
-        Dim xmlId As XmlElement
+        Dim xeSpotGroup As XmlElement
+        Dim xeLinkSpot As XmlElement
         Dim xnlList As XmlNodeList
         Dim sSpotId As String
         Dim sSpotList As String
@@ -186,16 +186,16 @@ Public Class ValidateUI
         svInput.SpotId = Nothing
         sSpotList = ""
 
-        For Each xmlId In xnlList
-            xmlIdForId = InputXml.SelectSingleNode( _
+        For Each xeLinkSpot In xnlList
+            xeSpotGroup = InputXml.SelectSingleNode( _
                             "/LANMELIXNodeInput/TorvirioDataExchangeFormat/HDocDatabase/LogDocs/LogDoc/PhysDoc" & _
                             "/Spots/svg:svg/svg:g/svg:g" & _
-                            "[@id='" & xmlId.GetAttribute("SpotID") & "']" _
+                            "[@id='" & xeLinkSpot.GetAttribute("SpotID") & "']" _
                             , m_oOriginalSpots.NamespaceManager)
 
-            If Not xmlIdForId Is Nothing Then
+            If Not xeSpotGroup Is Nothing Then
                 ' "Правильный" тип xmlID
-                sSpotId = xmlId.GetAttribute("SpotID")
+                sSpotId = xeLinkSpot.GetAttribute("SpotID")
 
                 ' With "All", every resolvable spot is joined into a comma list. With a single
                 ' layer, only the first spot whose parent group title equals that layer name is
@@ -208,7 +208,7 @@ Public Class ValidateUI
                     End If
                 Else
                     ' Ищем spotid, соответствующий sBoldLayer
-                    If xmlIdForId.ParentNode.SelectSingleNode("@title").InnerText = sBoldLayer Then
+                    If xeSpotGroup.ParentNode.SelectSingleNode("@title").InnerText = sBoldLayer Then
                         svInput.SpotId = sSpotId
                         Exit For
                     End If
@@ -226,16 +226,16 @@ Public Class ValidateUI
         svOutput.SpotId = Nothing
         sSpotList = ""
 
-        For Each xmlId In xnlList
-            xmlIdForId = MainXmlElementCopy.SelectSingleNode( _
+        For Each xeLinkSpot In xnlList
+            xeSpotGroup = MainXmlElementCopy.SelectSingleNode( _
                     "/LANMELIXNodeInput/TorvirioDataExchangeFormat/HDocDatabase/LogDocs/LogDoc/PhysDoc" & _
                     "/Spots/svg:svg/svg:g/svg:g" & _
-                    "[@id='" & xmlId.GetAttribute("SpotID") & "']" _
+                    "[@id='" & xeLinkSpot.GetAttribute("SpotID") & "']" _
                     , m_oValidateNode.Spots.NamespaceManager)
 
-            If Not xmlIdForId Is Nothing Then
+            If Not xeSpotGroup Is Nothing Then
                 ' "Правильный" тип xmlID
-                sSpotId = xmlId.GetAttribute("SpotID")
+                sSpotId = xeLinkSpot.GetAttribute("SpotID")
 
                 If m_iCurLayer = 0 Then
                     If sSpotList.Length = 0 Then
@@ -245,7 +245,7 @@ Public Class ValidateUI
                     End If
                 Else
                     ' Ищем spotid, соответствующий sBoldLayer
-                    If xmlIdForId.ParentNode.SelectSingleNode("@title").InnerText = sBoldLayer Then
+                    If xeSpotGroup.ParentNode.SelectSingleNode("@title").InnerText = sBoldLayer Then
                         svOutput.SpotId = sSpotId
                         Exit For
                     End If
@@ -451,7 +451,7 @@ Public Class ValidateUI
         svOutput.ResetView()
     End Sub
 
-    Private Sub ucValidateUI_SpliterekMoved(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.MainSplitterMoved
+    Private Sub ucValidateUI_MainSplitterMoved(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.MainSplitterMoved
         ucValidateUI_Resize(sender, e)
     End Sub
 
