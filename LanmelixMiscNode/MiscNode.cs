@@ -221,8 +221,8 @@ namespace Torvirio.Lanmelix {
       string sCopyPath;
 
       string sResult;
-      double c1 = 0;
-      double c2 = 0;
+      double maxX = 0;
+      double maxY = 0;
       double minX = 0;
       double minY = 0;
 
@@ -231,7 +231,7 @@ namespace Torvirio.Lanmelix {
 
       sBckFileName = "";
 
-      bool TaKeLeFT = true;
+      bool fFirstPoint = true;
 
       XmlDocument doc = xe.OwnerDocument;
       XmlNamespaceManager nsmgrPolygons = new XmlNamespaceManager(doc.NameTable);
@@ -269,8 +269,8 @@ namespace Torvirio.Lanmelix {
       sBckFileName = Path.Combine(sFileDirectory, sCopyPath);
 
       foreach(XmlElement xePolygon in xe.SelectNodes("//svg:polygon", nsmgrPolygons)) {
-        string aaa = xePolygon.GetAttribute("points");
-        aPoint = Strings.Split(aaa, " ", -1, CompareMethod.Binary);
+        string sPoints = xePolygon.GetAttribute("points");
+        aPoint = Strings.Split(sPoints, " ", -1, CompareMethod.Binary);
         // The last space-separated token is never read, so a trailing separator or a repeated
         // closing point is skipped. Each token must hold "x,y", or indexing aXY[1] throws.
         for(int i = 0; i <= Information.UBound(aPoint, 1) - 1; i++) {
@@ -279,40 +279,40 @@ namespace Torvirio.Lanmelix {
           string sy = aXY[1];
           double xx = Misc.ParseEngDouble(sx);
           double yy = Misc.ParseEngDouble(sy);
-          // The first point seeds both the minimum and the maximum (c1, c2) values. If there are
+          // The first point seeds both the minimum and the maximum (maxX, maxY) values. If there are
           // no points, all bounds stay 0.
-          if(TaKeLeFT) {
+          if(fFirstPoint) {
             minX = xx;
             minY = yy;
-            c1 = xx;
-            c2 = yy;
-            TaKeLeFT = false;
+            maxX = xx;
+            maxY = yy;
+            fFirstPoint = false;
           }
           else {
             if(xx < minX) {
               minX = xx;
             }
-            if(xx > c1) {
-              c1 = xx;
+            if(xx > maxX) {
+              maxX = xx;
             }
             if(yy < minY) {
               minY = yy;
             }
-            if(yy > c2) {
-              c2 = yy;
+            if(yy > maxY) {
+              maxY = yy;
             }
           }
         }
       }
 
-      double yRange = c2 - minY;
-      double xRange = c1 - minX;
+      double yRange = maxY - minY;
+      double xRange = maxX - minX;
 
       // Half of the larger extent makes the box square around the centre. Example: x 0..10 and y
       // 0..4 give a side of 10, a centre of (5,2), and a corner of (0,-3).
       double commonSide = 0.5 * Math.Max(yRange, xRange);
-      double centerX = 0.5 * (c1 + minX);
-      double centerY = 0.5 * (c2 + minY);
+      double centerX = 0.5 * (maxX + minX);
+      double centerY = 0.5 * (maxY + minY);
       double cornerX = centerX - commonSide;
       double cornerY = centerY - commonSide;
 
@@ -330,10 +330,10 @@ namespace Torvirio.Lanmelix {
       int length = int.Parse(sResult, CultureInfo.CurrentCulture);
       int width = int.Parse(sWidth, CultureInfo.CurrentCulture);
 
-      string sRasterDrawingParamsSECTION = Misc.GetProfileString(this.m_sEmptyTAF, sSECTION, "XResolution", "300.0");
-      string sRasterDrawingParamsEntry = Misc.GetProfileString(this.m_sEmptyTAF, sSECTION, "YResolution", "300.0");
-      double xRes = Misc.ParseEngDouble(sRasterDrawingParamsSECTION);
-      double yRes = Misc.ParseEngDouble(sRasterDrawingParamsEntry);
+      string sXResolution = Misc.GetProfileString(this.m_sEmptyTAF, sSECTION, "XResolution", "300.0");
+      string sYResolution = Misc.GetProfileString(this.m_sEmptyTAF, sSECTION, "YResolution", "300.0");
+      double xRes = Misc.ParseEngDouble(sXResolution);
+      double yRes = Misc.ParseEngDouble(sYResolution);
 
       string sScaleX = Misc.GetProfileString(this.m_sEmptyTAF, sSECTION, "XScale", "1.0");
       string sScaleY = Misc.GetProfileString(this.m_sEmptyTAF, sSECTION, "YScale", "1.0");

@@ -62,12 +62,12 @@ namespace Torvirio.Lanmelix
 
         protected override System.Xml.XmlElement ProcessRaw(System.Xml.XmlElement xmlInput)
         {
-            XmlNodeReader      MSXmlNodeReader;
-            System.Text.StringBuilder       MSXmlOut;
+            XmlNodeReader      nodeReader;
+            System.Text.StringBuilder       sbOutput;
             XmlElement         xmlOutput;
             string              exportPath = string.Empty;
             var xmlDocOut = new XmlDocument();
-            var nnDoc = new XmlDocument();
+            var wrapperDoc = new XmlDocument();
 
 
             InitDB();
@@ -112,24 +112,24 @@ namespace Torvirio.Lanmelix
 
             // Gets incoming Xml using MS xsl transform
             var nestedInput = 
-                (XmlElement)nnDoc.AppendChild(nnDoc.CreateElement("LANMELIXNodeInput"));
-            nestedInput = (XmlElement)nestedInput.AppendChild(nnDoc.CreateElement("TorvirioDataExchangeFormat"));
-            nestedInput.AppendChild(nnDoc.ImportNode(Misc.ConvertMSXmlToNet(xmlDocumentIn).DocumentElement, true));
+                (XmlElement)wrapperDoc.AppendChild(wrapperDoc.CreateElement("LANMELIXNodeInput"));
+            nestedInput = (XmlElement)nestedInput.AppendChild(wrapperDoc.CreateElement("TorvirioDataExchangeFormat"));
+            nestedInput.AppendChild(wrapperDoc.ImportNode(Misc.ConvertMSXmlToNet(xmlDocumentIn).DocumentElement, true));
 
             
 
-            MSXmlNodeReader = new XmlNodeReader(nnDoc);
+            nodeReader = new XmlNodeReader(wrapperDoc);
 
             // XslCompiledTransform reads through an XPathDocument built from the .NET DOM, not
             // from the MSXML document.
-            var msXmlNav = new System.Xml.XPath.XPathDocument(MSXmlNodeReader);
+            var xpathDoc = new System.Xml.XPath.XPathDocument(nodeReader);
 
-            MSXmlOut = new System.Text.StringBuilder();
-            XmlWriter msXmlWriter = System.Xml.XmlWriter.Create(MSXmlOut);
+            sbOutput = new System.Text.StringBuilder();
+            XmlWriter writer = System.Xml.XmlWriter.Create(sbOutput);
 
-            m_xslt.Transform(msXmlNav, msXmlWriter);
+            m_xslt.Transform(xpathDoc, writer);
 
-            xmlDocOut.LoadXml(MSXmlOut.ToString());
+            xmlDocOut.LoadXml(sbOutput.ToString());
 
             // The database components are released only after a successful transform; an exception
             // earlier in this method leaves m_HDocObj set, and InitDB reuses it on the next call
@@ -206,8 +206,8 @@ namespace Torvirio.Lanmelix
         XmlElement GetSecFromConfig(XmlElement xeConfig, string sSecName, ILogWriter.MessageType ErrType)
         {
             string strMessage;
-            var HDocDBSec = (XmlElement)xeConfig.SelectSingleNode((sSecName));
-            if (HDocDBSec == null)
+            var xeSection = (XmlElement)xeConfig.SelectSingleNode((sSecName));
+            if (xeSection == null)
             {
                 strMessage = string.Format(System.Globalization.CultureInfo.CurrentCulture,
                             "There is no section '{0}' in config file.", sSecName);
@@ -217,7 +217,7 @@ namespace Torvirio.Lanmelix
                     Logger.Write(NodeName, ErrType, Convert.ToString((int)MessageId.NoConfigSection, System.Globalization.CultureInfo.CurrentCulture), strMessage);
             }
 
-            return HDocDBSec;
+            return xeSection;
         }
     }
 }
