@@ -558,7 +558,6 @@ Public Class CommonUI
     End Sub
 
     Private Sub lvDocs_ChangeDocumentClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles lvDocs.ChangeDocumentClick
-        Dim sLogDocId As String = lvDocs.LogDocId
         If OpenFileDialog1.ShowDialog() <> DialogResult.OK Then
             Return
         End If
@@ -610,7 +609,6 @@ Public Class CommonUI
     ''' </summary>
     Private Function FindNode(ByVal tn As TreeNode, ByVal sXMLID As String, ByVal iRow As Integer) As Boolean
         Dim boolNextLevel As Boolean = False
-        Dim currentNode As TreeNode
         If tn Is Nothing Then Return False
         Do
             If sXMLID = GetXmlIdValue(CType(tn.Tag, XmlElement)) Then
@@ -618,12 +616,11 @@ Public Class CommonUI
                 rtLog.dgLog.Select(iRow)
                 Return True
             Else
-                currentNode = tn
-                currentNode.Expand()
+                tn.Expand()
                 If FindNode(tn.FirstNode, sXMLID, iRow) Then
                     Return True
                 End If
-                currentNode.Collapse()
+                tn.Collapse()
             End If
             boolNextLevel = False
             If (Not tn.NextNode Is Nothing) Then

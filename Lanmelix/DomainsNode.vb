@@ -216,11 +216,8 @@ Public Class DomainsNode
             End If
 
             ' fetch userid and password from config and crypt their values
-            Dim nc As New System.Net.NetworkCredential
-            nc = GetPasswordForTobis(xelTobis)
-
             ' pass crypted userid and password via proxy class
-            Me.m_TOBISProxy.Credentials = nc
+            Me.m_TOBISProxy.Credentials = GetPasswordForTobis(xelTobis)
         End If
 
         ' init actions
@@ -489,7 +486,7 @@ Public Class DomainsNode
             sClassName = xelHO.GetAttribute("Class")
             If classInfos.Contains(sClassName) Then
                 ' get class info
-                cls = CType(classInfos(sClassName), ClassInfo)
+                cls = classInfos(sClassName)
 
                 ' get xml id
                 Try
@@ -1283,7 +1280,6 @@ Public Class DomainsNode
         ' Returns "" only for result code 14, or when the reply has no GUID attribute, because
         ' GetAttribute gives "" for a missing attribute. Callers read "" as not registered. Any
         ' other nonzero code throws.
-        Dim sRes As String
         Dim rres As RequestResultWithXml
 
         ' call tobis and get result
@@ -1302,9 +1298,7 @@ Public Class DomainsNode
         End If
 
         ' now fetch result
-        sRes = rres.Xml.GetAttribute("GUID")
-
-        Return sRes
+        Return rres.Xml.GetAttribute("GUID")
     End Function
 
 

@@ -22,7 +22,7 @@ Public Class InputNode
         If (Not oXmlNode Is Nothing) Then
             ' Only the exact text "1" selects export. A missing attribute leaves the step as an
             ' import.
-            m_fIsExport = CBool(oXmlNode.InnerText = "1")
+            m_fIsExport = (oXmlNode.InnerText = "1")
         End If
 
         Dim oXsltParams As XmlNodeList

@@ -97,7 +97,7 @@ Public Class MatchObjects
         Dim lvi As ListViewItem
         Dim sa(0) As String
         For Each ho In m_alHObjs
-            sa(0) = CType(ho.GetDBObject.GetAttrVal(sIDFieldName, bFlag), _AttribVal).GetCurrValue
+            sa(0) = ho.GetDBObject.GetAttrVal(sIDFieldName, bFlag).GetCurrValue
             lvi = New ListViewItem(sa)
             lvMatchObject.Items.Add(lvi)
         Next
@@ -117,13 +117,10 @@ Public Class MatchObjects
 
     Private Shared Function GetXmlFromHobject(ByVal hobject As HObject) As XmlElement
         Dim xDom As New DOMDocument30
-        Dim ie As XmlDocument
         Dim n As IXMLDOMElement = xDom.createElement("RootElem")
         xDom.appendChild(n)
         hobject.ExportToXMLEx(n, ObjectExportModeEnum.objectExportXML, Reflection.Missing.Value)
-        ie = Torvirio.Lanmelix.Base.Misc.ConvertMSXmlToNet(xDom)
-
-        Return ie.SelectSingleNode("//HObject")
+        Return Torvirio.Lanmelix.Base.Misc.ConvertMSXmlToNet(xDom).SelectSingleNode("//HObject")
     End Function
 
     Private Sub btnCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCancel.Click

@@ -620,14 +620,14 @@ Public Class MatchUI
                 Dim deIdBlockField As DictionaryEntry
                 ' sIdBlock ends as the last IdBlock field key. Only that one is left out of the
                 ' columns below.
-                For Each deIdBlockField In CType(.OutputClassInfos(sClass), ClassInfo).IdBlockFields
+                For Each deIdBlockField In .OutputClassInfos(sClass).IdBlockFields
                     sIdBlock = CType(deIdBlockField.Key, String)
                 Next
                 ColumnsToDisplay = New ArrayList
-                For Each sAttr In CType(.DBConvertedInfo.GetDBConvertedClassByOutputName(sClass), DBConvertedBaseInfo).OutputAttributesNames
+                For Each sAttr In .DBConvertedInfo.GetDBConvertedClassByOutputName(sClass).OutputAttributesNames
                     ' XmlId, that IdBlock field and the class's global id field are not offered as
                     ' match fields.
-                    If sAttr <> Me.XmlIdName And sAttr <> sIdBlock And sAttr <> CType(.InputClassInfos(sClass), ClassInfo).GlobalIdFieldName Then
+                    If sAttr <> Me.XmlIdName And sAttr <> sIdBlock And sAttr <> .InputClassInfos(sClass).GlobalIdFieldName Then
                         ColumnsToDisplay.Add(sAttr)
                     End If
                 Next

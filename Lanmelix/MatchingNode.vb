@@ -389,10 +389,8 @@ Partial Public Class MatchingNode
         InitTOBISActions(xeToBeUpdated)
 
         'get Hdoc part from input XML       
-        Dim xeHL2 As XmlElement = xeToBeUpdated.SelectSingleNode("/LANMELIXNodeInput/TorvirioDataExchangeFormat/HDocDatabase")
-
         ' convert to 'HobjectXml' object
-        m_hoInputXML = New HobjectXml(xeHL2)
+        m_hoInputXML = New HobjectXml(xeToBeUpdated.SelectSingleNode("/LANMELIXNodeInput/TorvirioDataExchangeFormat/HDocDatabase"))
 
         If m_hoInputXML Is Nothing Then
             ThrowException("Invalid input XML format.")
@@ -491,9 +489,7 @@ Partial Public Class MatchingNode
         rRoot.SetAttribute("LabelText", sLT)
         rRoot.SetAttribute("RootLabel", sRL)
 
-        Dim r As XmlElement = CType(xeToBeUpdated.SelectSingleNode("/LANMELIXNodeInput"), XmlElement)
-
-        Return r
+        Return CType(xeToBeUpdated.SelectSingleNode("/LANMELIXNodeInput"), XmlElement)
     End Function
 
     ''' <summary>
@@ -1205,9 +1201,7 @@ Partial Public Class MatchingNode
     ''' A hit means another input object already claims the same database object.
     ''' </summary>
     Private Function IsHOFoundKeyInXML(xeHOFound As XmlElement, xeInputHO As XmlElement, sClass As String) As Boolean
-        Dim htAllInputKeys As New Hashtable
-
-        htAllInputKeys = Misc.GetAllKeys(xeInputHO, OutputClassInfos)
+        Dim htAllInputKeys As Hashtable = Misc.GetAllKeys(xeInputHO, OutputClassInfos)
 
         'remove proper key
         htAllInputKeys.Remove(Misc.MarshallKey(xeInputHO, OutputClassInfos(sClass)))
@@ -1757,7 +1751,7 @@ Partial Public Class MatchingNode
         End Try
         Write2Log(ILogWriter.MessageType.InfoMessage, MessageId.ActionEnd, "Comparing data is finished.")
 
-        Return CType(xd.DocumentElement, XmlElement)
+        Return xd.DocumentElement
 
     End Function
 

@@ -134,7 +134,7 @@ Public Class Spots
             Return DirectCast(m_DrwSpots, TSLVDB.Drawing)
         End Get
         Set(ByVal value As Drawing)
-            m_DrwSpots = DirectCast(value, IDrawing)
+            m_DrwSpots = value
         End Set
     End Property
 
@@ -229,7 +229,7 @@ Public Class Spots
     End Sub
 
     Public Function GetSpotsInLinksForXmlId(ByVal xmlId As String) As System.Xml.XmlNodeList
-        Dim xeHObject As XmlElement, xnlLinks As XmlNodeList
+        Dim xeHObject As XmlElement
         Dim sXPath As String
         ' The XPath starts with //, so it searches the whole input document, not only the
         ' Hierarchy. Nothing is returned when no object carries this id; an empty list means
@@ -239,8 +239,7 @@ Public Class Spots
             Return Nothing
         End If
         sXPath = CreateDBObjectXPathByKey(xeHObject, m_Parent.OutputClassInfos())
-        xnlLinks = m_xeSpotObjLinks.SelectNodes("Link[" & sXPath & "]/Spot")
-        Return xnlLinks
+        Return m_xeSpotObjLinks.SelectNodes("Link[" & sXPath & "]/Spot")
     End Function
 
     Public Function SaveSpotsFromLogicalDocument() As SaveSpotsFromLogicalDocumentReplyData
@@ -324,17 +323,17 @@ Public Class Spots
                         ByVal xmlProblems As XmlElement, _
                         ByVal xmlSolutions As XmlElement, _
                         ByVal profile As String)
-        Dim blnValidateOK As Boolean, lintInstOK As Integer
+        Dim blnValidateOK As Boolean
         blnValidateOK = ReadSpotsFromLogicalDocument()
         If blnValidateOK Then
             Dim lngHInstance As Long
             ' The profile ini is set, and this module's HINSTANCE is registered with the
             ' native layer only around ValidateSpots. Unregistering follows directly after.
-            lintInstOK = NativeMethods.BTL_SetIniFileName(profile)
+            NativeMethods.BTL_SetIniFileName(profile)
             lngHInstance = System.Runtime.InteropServices.Marshal.GetHINSTANCE(System.Reflection.Assembly.GetExecutingAssembly().GetModules()(0)).ToInt32()
-            lintInstOK = NativeMethods.VDB_Register(CInt(lngHInstance))
+            NativeMethods.VDB_Register(CInt(lngHInstance))
             blnValidateOK = Me.ValidateSpots(errorsToConsider)
-            lintInstOK = NativeMethods.VDB_UnRegister(CInt(lngHInstance))
+            NativeMethods.VDB_UnRegister(CInt(lngHInstance))
         End If
         ' ReportValidation matches error Source ids against the rewritten group ids and link
         ' SpotIDs, so WriteSpotsToLogDoc runs first. Links are pruned only after reporting, so
@@ -487,7 +486,6 @@ Public Class Spots
         Const sMsgReported As String = "Object has incomplete spot representation."
         Const sMsgMissing As String = "Object has no spot representation at all."
         Dim sClassName As String, sClassIdVal As String, sClassSpot As String
-        Dim sClassIdVal2 As String
         Dim xeHObject As XmlElement, xnlHobject As XmlNodeList, xnlLink As XmlNodeList, xeLink As XmlElement
         Dim xeObjAttrId As XmlElement, xnID As XmlNode
         Dim xeLinkSpot As XmlElement, xeSpot As XmlElement
@@ -530,8 +528,7 @@ Public Class Spots
                     vdbProblemsDictionary = New Hashtable
 
                     If xnID IsNot Nothing Then
-                        sClassIdVal2 = xnID.Value
-                        vdbProblemsDictionary.Add(m_sXMLIDName, sClassIdVal2)
+                        vdbProblemsDictionary.Add(m_sXMLIDName, xnID.Value)
                     End If
                     vdbProblemsDictionary.Add(sVDB2HDOCAttrMap, sClassIdVal)
 

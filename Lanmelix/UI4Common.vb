@@ -24,9 +24,7 @@ Public Class UI4Common
 
     Public Overrides Property CurrentObjectXmlId() As String
         Get
-            Dim xeResult As String
-            xeResult = m_ucCommUI.CurrentObjectByXmlId
-            Return xeResult
+            Return m_ucCommUI.CurrentObjectByXmlId
         End Get
         Set(ByVal Value As String)
             m_ucCommUI.CurrentObjectByXmlId = Value

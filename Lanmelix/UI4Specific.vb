@@ -135,7 +135,7 @@ Public Class UI4Update
 
         HostNode.Logger.SelectSection(HostNode.NodeName, "Processing for node '" & Me.HostNode.NodeName & "' started.")
         Me.CommonUI.ReloadLog(Me.HostNode.Logger.CurrentSection)
-        xeHObjects = CType(Misc.CopyXml(InputXmlCopy), System.Xml.XmlElement)
+        xeHObjects = Misc.CopyXml(InputXmlCopy)
         m_xeHObjects = UpdateNode.GetXmlNode(xeHObjects, "TorvirioDataExchangeFormat")
         m_xeTOBISActions = UpdateNode.GetXmlNode(xeHObjects, "TOBISActions")
         Me.UpdateNode.ValidateInputXml(xeHObjects)

@@ -486,8 +486,7 @@ Public Class UpdateNode
         ' one, and Hashtable enumeration order is unspecified, so the final layer order is not
         ' fixed.
         If xeSvg.HasChildNodes Then
-            Dim xeExisting As XmlElement = xeSvg.FirstChild
-            xeSvg.InsertBefore(xeLayer, xeExisting)
+            xeSvg.InsertBefore(xeLayer, CType(xeSvg.FirstChild, XmlElement))
         Else
             xeSvg.AppendChild(xeLayer)
         End If
@@ -539,8 +538,7 @@ Public Class UpdateNode
         hash.Add(Base.ActionDispatcher.Action.Abort, "Abort")
         hash.Add(Base.ActionDispatcher.Action.Skip, "Filter out objects to be deleted")
         hash.Add(Base.ActionDispatcher.Action.Proceed, "Proceed with delete")
-        Dim cntxt As ContextForEvent = New ContextForEvent("Deleting objects", msg + " " + optn, hash)
-        Actions.Context = cntxt
+        Actions.Context = New ContextForEvent("Deleting objects", msg + " " + optn, hash)
 
         ' Abort, or any action other than Proceed or Skip, stops processing.
         Select Case Actions.GetAction(EventId.ObjectsToBeDeletedFromDB.ToString())
@@ -627,9 +625,7 @@ Public Class UpdateNode
             If Not url Is Nothing AndAlso url <> "" Then
                 m_TOBISproxy.Url = url
             End If
-            Dim creds As System.Net.NetworkCredential = New System.Net.NetworkCredential
-            creds = GetPasswordForTobis(xeTOBIS)
-            m_TOBISproxy.Credentials = creds
+            m_TOBISproxy.Credentials = GetPasswordForTobis(xeTOBIS)
             Dim domainResult As RequestResultWithId
             ' Only this first call wraps communication failures in LanmelixException. Exceptions
             ' from later calls propagate unchanged.

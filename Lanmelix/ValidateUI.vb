@@ -330,10 +330,8 @@ Public Class ValidateUI
 
     Private Sub ucValidateUI_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize
         Dim iWidth, iHeight As Integer
-        Dim rest As Integer
 
-        rest = Me.Width - (MainSplitter.Left + MainSplitter.Width) - 4
-        iWidth = rest
+        iWidth = Me.Width - (MainSplitter.Left + MainSplitter.Width) - 4
 
         ' When too narrow for labels, the texts are cleared and only icons remain.
         If iWidth < m_itbWidth Then
@@ -356,7 +354,7 @@ Public Class ValidateUI
             tbButton_ZoomOut.Text = m_zOut_text
         End If
 
-        ' The free width is split into two equal panes, each at least 64. E.g. rest 500 gives 250
+        ' The free width is split into two equal panes, each at least 64. E.g. iWidth 500 gives 250
         ' each, with the output pane at x = 254. The Integer assignment rounds half to even, so
         ' 301 gives 150 and 303 gives 152.
         If iWidth > 2 * 64 Then

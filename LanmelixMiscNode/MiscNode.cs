@@ -113,7 +113,6 @@ namespace Torvirio.Lanmelix {
 
     private void FixDrwFileName(XmlElement xe) {
       string sNoExtensionFileName;  // initial file name w/o extension
-      string sSufix;          // loop index
       string[] aPossible;     // an array of the file extentions to be checked
       string[] aDirs;
 
@@ -163,10 +162,9 @@ namespace Torvirio.Lanmelix {
           // Example: "plan.dwg" gives "plan." and then "plan.cal".
           sNoExtensionFileName = fi.Name.Substring(0, fi.Name.Length - (fi.Extension.Length - 1));
           // Iterate through the file extentions queued to be checked
-          foreach(string sx in aPossible) {
-            sSufix = sx;
+          foreach(string sSuffix in aPossible) {
             // Determine if the file exists
-            sCandidateFileName = FindInDirs(sNoExtensionFileName + sSufix, aDirs);
+            sCandidateFileName = FindInDirs(sNoExtensionFileName + sSuffix, aDirs);
             if(String.Compare(sCandidateFileName, "", false)!=0) {
               break;
             }

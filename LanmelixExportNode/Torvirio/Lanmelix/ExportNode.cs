@@ -64,7 +64,6 @@ namespace Torvirio.Lanmelix
         {
             XmlNodeReader      nodeReader;
             System.Text.StringBuilder       sbOutput;
-            XmlElement         xmlOutput;
             string              exportPath = string.Empty;
             var xmlDocOut = new XmlDocument();
             var wrapperDoc = new XmlDocument();
@@ -136,8 +135,7 @@ namespace Torvirio.Lanmelix
             // if the ini file and user are unchanged.
             UnInitDB();
 
-            xmlOutput = xmlDocOut.DocumentElement;
-            return xmlOutput;
+            return xmlDocOut.DocumentElement;
         }
 
         private void InitDB()
