@@ -130,11 +130,11 @@ Public Class UpdateNode
     End Sub
 
     Private Sub LogInfo(ByVal str As String)
-        Logger.Write(NodeName, 3, errIds(0), str)
+        Logger.Write(NodeName, ILogWriter.MessageType.InfoMessage, errIds(0), str)
     End Sub
 
     Private Sub LogWarning(ByVal str As String)
-        Logger.Write(NodeName, 1, errIds(0), str)
+        Logger.Write(NodeName, ILogWriter.MessageType.WarningMessage, errIds(0), str)
     End Sub
 
 
@@ -432,9 +432,9 @@ Public Class UpdateNode
                     "WebService error num: {0}; Description: '{1}'.", _
                     result.ResultCode, result.ErrorMessage)
             If Not xeHObj Is Nothing Then
-                Misc.LogHobject(Logger, NodeName, sXMLIDName, 0, mi.ToString(), message, xeHObj, InputClassInfos())
+                Misc.LogHobject(Logger, NodeName, sXMLIDName, ILogWriter.MessageType.ErrorMessage, mi.ToString(), message, xeHObj, InputClassInfos())
             Else
-                Logger.Write(NodeName, 0, mi.ToString(), message)
+                Logger.Write(NodeName, ILogWriter.MessageType.ErrorMessage, mi.ToString(), message)
             End If
         End If
         ' This also runs on success, where CheckResult returns at once.

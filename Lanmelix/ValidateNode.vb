@@ -43,7 +43,7 @@ Public Class ValidateNode
     For Each xe In m_xeErrors.SelectNodes("Error")
       If m_xeProblems.SelectSingleNode("Problem[@Name='" & xe.GetAttribute("Problem") & "']") Is Nothing OrElse _
          m_xeActions.SelectSingleNode("Action[@Name='" & xe.GetAttribute("Action") & "']") Is Nothing Then
-        Err.Raise(-2147221203, "TFMOValidateNode", "Invalid specification of <Errors> collection in Config.")
+        Err.Raise(vbObjectError + 301, "TFMOValidateNode", "Invalid specification of <Errors> collection in Config.")
       End If
     Next
 
