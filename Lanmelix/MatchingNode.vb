@@ -427,7 +427,7 @@ Partial Public Class MatchingNode
             End If
         End If
 
-        ' For export of registered list objects: (New 1)       
+        ' For export of registered list objects:
         InitTopSiblingsIfNeeded(htTopSiblings, sHName, sRootTobis)
 
         'go thru all hobject elements with given class and match

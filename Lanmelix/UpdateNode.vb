@@ -526,7 +526,7 @@ Public Class UpdateNode
         End If
     End Sub
 
-    'verifica si es necesario y en ese caso emite al usuario: por control de la versión con D008
+    'verifica si es necesario y en ese caso emite al usuario: por control de la versión
     'el evento necesario para que se eliminen de la DB los objetos eliminados en el export
     Private Sub VerifyAndOptionallyEmitEvent(ByVal xeHObjs As XmlElement)
         Dim hash As Hashtable = New Hashtable
