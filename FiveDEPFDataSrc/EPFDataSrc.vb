@@ -114,11 +114,13 @@ Public Class EPFDataSrc
 
         ' A result value of "1" marks a failed login, and the message node holds the reason.
         If domLogin.SelectSingleNode("//VALUE[@type='result']").InnerText = "1" Then
-            xmlDoc.loadXML("<error>" & domLogin.SelectSingleNode("//VALUE[@type='message']").InnerText & "</error>")
+            xmlDoc.loadXML("<error/>")
+            xmlDoc.documentElement.text = domLogin.SelectSingleNode("//VALUE[@type='message']").InnerText
             Return xmlDoc.documentElement
         End If
 
         SessionID = domLogin.SelectSingleNode("//VALUE[@type='sessionid']").InnerText
+        Try
         ' An empty key collection is rejected only after the login has succeeded.
         If cKeyVals.Count = 0 Then
             Throw New System.ApplicationException(My.Resources.FiveDEPFDataSrc.NO_OBJECT_SPECIFIED)
@@ -176,8 +178,10 @@ Public Class EPFDataSrc
                 Param = "0"
         End Select
         domLAC.LoadXml(objLAC.LACExecCommand(SessionID, LACSystem, Param, WSCommand, IDForWS))
+        Finally
         ' The session serves this one command only, so it is closed before the reply is parsed.
         objLAC.LACLogout(SessionID)
+        End Try
         nrResult = New System.Xml.XmlNodeReader(domLAC)
         navResult = New System.Xml.XPath.XPathDocument(nrResult)
         If UCase(WSCommand) = "GETSPACESEDITINFO" Then
@@ -271,6 +275,7 @@ Public Class EPFDataSrc
         End If
 
         SessionID = domLogin.SelectSingleNode("//VALUE[@type='sessionid']").InnerText
+        Try
 
         If cKeyVals.Count = 0 Then
             Throw New System.ApplicationException(My.Resources.FiveDEPFDataSrc.NO_OBJECT_SPECIFIED)
@@ -337,7 +342,9 @@ Public Class EPFDataSrc
                 WSCommand = ""
         End Select
         domLAC.LoadXml(objLAC.LACExecCommand(SessionID, LACSystem, Param, WSCommand, IDForWS))
+        Finally
         objLAC.LACLogout(SessionID)
+        End Try
         nrResult = New System.Xml.XmlNodeReader(domLAC)
         navResult = New System.Xml.XPath.XPathDocument(nrResult)
         Dim ResultState As String
