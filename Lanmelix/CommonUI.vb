@@ -176,8 +176,8 @@ Public Class CommonUI
             Return tvHier.CurrentObjectByXmlId
         End Get
         Set(ByVal Value As String)
-            ' Kept in m_XmlId so ShowXml can reselect this object after a reload. The getter reads
-            ' the tree's live selection instead.
+            ' Kept in m_XmlId, like each object selected in the tree, so ShowXml can reselect it
+            ' after a reload. The getter reads the tree's live selection instead.
             m_XmlId = Value
             tvHier.CurrentObjectByXmlId = m_XmlId
         End Set
@@ -264,12 +264,14 @@ Public Class CommonUI
         End If
         ' The logged ids are passed before the tree is rebuilt, so the rebuild can use them.
         tvHier.SetIdCollectionFromLog(Me.IdCollectionFromLog)
+        ' The rebuilt tree selects its first node, so the object to restore is read before.
+        Dim sSelectedXmlId As String = m_XmlId
         tvHier.ShowXml(TreeInput, m_ProcNodeUI.ProcNode.XmlIdName, _
                m_ProcNodeUI.ProcNode.OutputClassInfos, info)
         lvDocs.ShowXml(DocInput)
         ' This restores the object that was selected before the reload, then the log is pointed at
         ' it.
-        CurrentObjectByXmlId = m_XmlId
+        CurrentObjectByXmlId = sSelectedXmlId
         ReloadLog(m_ProcNodeUI.ProcNode.Logger.CurrentSection)
     End Sub
     Public Sub ReloadLog(ByVal xmlLogCurrentSection As XmlElement)
@@ -344,6 +346,7 @@ Public Class CommonUI
     Private Sub SetCurrentState(ByVal StID As Base.ProcessingNodeUI.StateId)
         'Set current state and execute some initial operations
         m_CurrentStateID = StID
+        Dim oldIcon As System.Drawing.Icon = StBar.Panels(1).Icon
         Select Case m_CurrentStateID
             Case Base.ProcessingNodeUI.StateId.NotInit
                 StBar.Panels(1).Text = "Not initialized"
@@ -373,6 +376,7 @@ Public Class CommonUI
                 'Invalid state
                 Throw New LanmelixException("Invalid state.")
         End Select
+        If Not oldIcon Is Nothing AndAlso Not oldIcon Is StBar.Panels(1).Icon Then oldIcon.Dispose()
     End Sub
 
     'Gets icon for specified state from 'UIConfig' section
@@ -416,10 +420,14 @@ Public Class CommonUI
         If dlgres = DialogResult.Yes Then
             LogChangedObjects()
             LogChangedDocuments()
+            m_htChangedObjs.Clear()
+            m_htChangedDocs.Clear()
             m_xeMain = Base.Misc.CopyXml(m_xeMainCopy)
             m_fIsDirty = False
         ElseIf dlgres = DialogResult.No Then
             m_xeMainCopy = Base.Misc.CopyXml(m_xeMain)
+            m_htChangedObjs.Clear()
+            m_htChangedDocs.Clear()
             RaiseEvent ChangesNotApproved(Me, Nothing)
             m_fIsDirty = False
         Else
@@ -530,6 +538,7 @@ Public Class CommonUI
             'Reset changes
             m_xeMainCopy = Base.Misc.CopyXml(m_xeMain)
             m_htChangedObjs = New Hashtable
+            m_htChangedDocs = New Hashtable
             m_fIsDirty = False
             RaiseEvent ChangesNotApproved(Me, Nothing)
             Dim info As Base.ClassInfoCollection = Nothing
@@ -538,6 +547,7 @@ Public Class CommonUI
             End If
             tvHier.ShowXml(TreeInput, m_ProcNodeUI.ProcNode.XmlIdName, _
                     m_ProcNodeUI.ProcNode.OutputClassInfos, info)
+            lvDocs.ShowXml(DocInput)
             CurrentObjectByXmlId = xmlSavedCurrentObject
             RaiseEvent ResetFinished(Me, e)
         End If
@@ -549,6 +559,7 @@ Public Class CommonUI
     End Sub
 
     Private Sub tvHier_AfterSelect(ByVal sender As Object, ByVal e As System.Windows.Forms.TreeViewEventArgs) Handles tvHier.Selected
+        m_XmlId = CurrentObjectByXmlId
         RaiseEvent ObjectSelected(Me, e)
         ' Keeps the log's current object in step with the tree selection.
         rtLog.SetCurrentObject(CurrentObjectByXmlId)
