@@ -151,6 +151,7 @@ Public Class GenericUI
                 End If
         End Select
 
+        If xeObjectXml Is Nothing Then Return
         ' Without class info the raw Class attribute is used as the title.
         If ciClassInfo Is Nothing Then
             ObjectAttributesList.Title = xeObjectXml.GetAttribute("Class") & " attributes"
@@ -167,15 +168,15 @@ Public Class GenericUI
         'Если в списке только 2 колонки значит только одна ветвь показываеца. Можно выбирать просто в ней
         If DocumentAttributesList.lvAttrs.Columns.Count = 2 Then
             If ShownXml = "Inp" Then
-                ' Only the first LogDoc in the document is shown.
-                If Not InputXml Is Nothing Then oInputObjectDocs = CType(InputXml.SelectSingleNode("//LogDocs/LogDoc"), XmlElement)
+                ' Only the LogDoc selected in the documents list is shown.
+                If Not InputXml Is Nothing Then oInputObjectDocs = CType(InputXml.SelectSingleNode("//LogDocs/LogDoc[@ID='" & lvDocs.LogDocId & "']"), XmlElement)
             ElseIf Not MainXmlElementCopy Is Nothing Then
-                oInputObjectDocs = CType(MainXmlElementCopy.SelectSingleNode("//LogDocs/LogDoc"), XmlElement)
+                oInputObjectDocs = CType(MainXmlElementCopy.SelectSingleNode("//LogDocs/LogDoc[@ID='" & lvDocs.LogDocId & "']"), XmlElement)
             End If
             oMainObjectDocs = Nothing
         Else
-            If Not InputXml Is Nothing Then oInputObjectDocs = CType(InputXml.SelectSingleNode("//LogDocs/LogDoc"), XmlElement)
-            If Not MainXmlElementCopy Is Nothing Then oMainObjectDocs = CType(MainXmlElementCopy.SelectSingleNode("//LogDocs/LogDoc"), XmlElement)
+            If Not InputXml Is Nothing Then oInputObjectDocs = CType(InputXml.SelectSingleNode("//LogDocs/LogDoc[@ID='" & lvDocs.LogDocId & "']"), XmlElement)
+            If Not MainXmlElementCopy Is Nothing Then oMainObjectDocs = CType(MainXmlElementCopy.SelectSingleNode("//LogDocs/LogDoc[@ID='" & lvDocs.LogDocId & "']"), XmlElement)
         End If
 
         DocumentAttributesList.ShowObjectAttributes(oInputObjectDocs, oMainObjectDocs)
