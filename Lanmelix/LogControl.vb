@@ -285,7 +285,7 @@ Public Class LogControl
         dgLog.Height = Me.Height - labTitle.Height
         dgLog.Width = Me.Width
         dgLog.Location = New Point(0, labTitle.Height)
-        dgLog.Anchor = AnchorStyles.Left & AnchorStyles.Top
+        dgLog.Anchor = AnchorStyles.Left Or AnchorStyles.Top
         dgLog.Dock = DockStyle.Bottom
         dgLog.BackgroundColor = Color.White
         dgLog.Show()
@@ -373,9 +373,8 @@ Public Class LogControl
         Dim hti As DataGrid.HitTestInfo
         Dim point As Point
         point = Me.PointToClient(New Point(Control.MousePosition.X, Control.MousePosition.Y))
-        ' The grid sits directly under the title label, so the point is moved up by the label's
-        ' height to get grid coordinates.
-        point.Y -= labTitle.Height
+        ' The point is moved up by the grid's current top to get grid coordinates.
+        point.Y -= dgLog.Top
         hti = dgLog.HitTest(point.X, point.Y)
 
         If hti.Type = DataGrid.HitTestType.Cell Then
