@@ -56,14 +56,17 @@ Public Class MatchFields
             ' Disable all controls except chkUseIDBlock
             lvAllFields.Enabled = False
             lvMatchFields.Enabled = False
+            btnAddAll.Enabled = False
+            btnAddOne.Enabled = False
+            btnRemoveAll.Enabled = False
+            btnRemoveOne.Enabled = False
 
         Else
             If matchFields Is Nothing Then
                 m_htMatchFields = New Hashtable
             Else
-                ' The caller's hashtable is used directly, not cloned, so Fields returns the same
-                ' instance that was passed in.
-                m_htMatchFields = matchFields
+                ' The caller's hashtable is cloned, so edits reach the caller only through Fields.
+                m_htMatchFields = CType(matchFields.Clone, Hashtable)
             End If
             m_fUseIDBlock = False
             chkUseIDBlock.Enabled = False

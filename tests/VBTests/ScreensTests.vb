@@ -406,6 +406,23 @@ Public Class ScreensTests
                                                      End Sub)
                                 Click(ui, "btProcess")
                                 Assert.Equal("x5", MatchingTests.Value(MatchingTests.Find(ui.ProcessedXml, "B100-2-201"), "XMLID"))
+
+                                ' A field removed and then cancelled stays chosen.
+                                Dim chooseRoom As Func(Of Form, ListView) = Function(f)
+                                                                                Named(Of ComboBox)(f, "cbClass").SelectedItem = "ROOM"
+                                                                                Return Named(Of ListView)(f, "lvMatchFields")
+                                                                            End Function
+                                Answer(Sub(f)
+                                           chooseRoom(f).Items.Cast(Of ListViewItem)().First(Function(i) i.Text = "NAME").Selected = True
+                                           Press("<")(f)
+                                           Press("Cancel")(f)
+                                       End Sub)
+                                Click(ui, "btMatchFields")
+                                Answer(Sub(f)
+                                           Assert.Contains("NAME", chooseRoom(f).Items.Cast(Of ListViewItem)().Select(Function(i) i.Text))
+                                           Press("Cancel")(f)
+                                       End Sub)
+                                Click(ui, "btMatchFields")
                             End Sub)
     End Sub
 
