@@ -173,9 +173,7 @@ Public Class SpotView
         ' started with.
         If m_bMouseDown Then Exit Sub
         m_bMouseDown = True
-        If e.Button = MouseButtons.Right Then
-            m_bRightButton = True
-        End If
+        m_bRightButton = (e.Button = MouseButtons.Right)
         m_ZoomRect = Rectangle.FromLTRB(e.X, e.Y, e.X, e.Y)
         m_DownPoint.X = e.X
         m_DownPoint.Y = e.Y
@@ -248,7 +246,7 @@ Public Class SpotView
             ' The new centre is the box centre in scroll units.
             iX = CInt(HorizontalScrollBar.Value + (m_ZoomRect.Left + m_ZoomRect.Right - SpotPicture.Width) / 2.0)
             iY = CInt(VerticalScrollBar.Value + (m_ZoomRect.Top + m_ZoomRect.Bottom - SpotPicture.Height) / 2.0)
-            m_viewParameters = New ViewParameters((iY + 0.5 * SpotPicture.Height) / (VerticalScrollBar.Maximum - VerticalScrollBar.Minimum) / Math.Sqrt(Zoom), (iX + 0.5 * SpotPicture.Width) / (HorizontalScrollBar.Maximum - HorizontalScrollBar.Minimum) / Math.Sqrt(Zoom), dZoom)
+            m_viewParameters = New ViewParameters((iY + 0.5 * SpotPicture.Height) / (VerticalScrollBar.Maximum - VerticalScrollBar.Minimum) / Math.Sqrt(Zoom), (iX + 0.5 * SpotPicture.Width) / (HorizontalScrollBar.Maximum - HorizontalScrollBar.Minimum) / Math.Sqrt(Zoom), Math.Max(1.0 / 9.0, Math.Min(9.0, dZoom)))
         End If
 
         ' The view takes its new centre and zoom, then Window tells the handlers, which read View.
@@ -279,7 +277,7 @@ Public Class SpotView
         e.Graphics.ReleaseHdc(g)
 
         If (m_bMouseDown) Then
-            Dim sb As New SolidBrush(System.Drawing.Color.FromArgb(128, System.Drawing.Color.Cyan))
+            Using sb As New SolidBrush(System.Drawing.Color.FromArgb(128, System.Drawing.Color.Cyan))
             e.Graphics.CompositingMode = CompositingMode.SourceOver
             ' Zoom out shades the four strips that tile everything outside the box. Zoom in
             ' shades the box itself.
@@ -296,6 +294,7 @@ Public Class SpotView
             Else
                 e.Graphics.FillRectangle(sb, m_ZoomRect)
             End If
+            End Using
         End If
 
     End Sub
