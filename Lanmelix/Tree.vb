@@ -86,19 +86,20 @@ Public Class Tree
         m_imageList.Images.Clear()
         If xmlFilters Is Nothing Then Exit Sub
         LegendView.BeginUpdate()
+        LegendView.Clear()
         LegendView.Columns.Add(m_exFilters.GetAttribute("ColumnName"), -1, HorizontalAlignment.Center)
         LegendView.Columns(0).Width = LegendView.ClientRectangle.Width
         m_imageList.Images.Clear()
         ' empty.ico must come first, at index 0, so that each filter icon's index equals its
         ' position in the filter list.
         Dim sFullFN As String = System.IO.Path.Combine(System.IO.Path.GetDirectoryName(GetType(Tree).Assembly.Location), "empty.ico")
-        m_imageList.Images.Add(Image.FromFile(sFullFN))
+        m_imageList.Images.Add(LoadImageCopy(sFullFN))
 
         For Each xe As XmlElement In m_exFilters.SelectNodes("Filter")
             Dim sIconFN As String = xe.GetAttribute("icon")
             sFullFN = System.IO.Path.Combine(System.IO.Path.GetDirectoryName(GetType(Tree).Assembly.Location), sIconFN)
 
-            m_imageList.Images.Add(Image.FromFile(sFullFN))
+            m_imageList.Images.Add(LoadImageCopy(sFullFN))
             Dim lvItem As New ListViewItem(xe.GetAttribute("name"), m_imageList.Images.Count - 1)
             lvItem.Tag = xe.GetAttribute("expr")
             LegendView.Items.Add(lvItem)
@@ -115,7 +116,7 @@ Public Class Tree
 
         For Each sButtonFN As String In sButtons
             Dim sButtonFullFN As String = System.IO.Path.Combine(System.IO.Path.GetDirectoryName(GetType(Tree).Assembly.Location), sButtonFN)
-            m_ToolBarImageList.Images.Add(Image.FromFile(sButtonFullFN))
+            m_ToolBarImageList.Images.Add(LoadImageCopy(sButtonFullFN))
         Next
         ToolBar1.ImageList = m_ToolBarImageList
 
@@ -127,6 +128,12 @@ Public Class Tree
             ToolBar1.Buttons(iButton).Enabled = False
         Next iButton
     End Sub
+
+    Private Shared Function LoadImageCopy(ByVal sFileName As String) As Image
+        Using img As Image = Image.FromFile(sFileName)
+            Return New Bitmap(img)
+        End Using
+    End Function
 
     ''' <summary>
     ''' The returned index is the filter's 1-based position, because index 0 of the image list
@@ -283,7 +290,7 @@ Public Class Tree
         ' This event also fires when the selection is cleared, and then the find list is
         ' Nothing. For an empty match list, Item(0) returns Nothing and the selection does not
         ' change.
-        If sender.SelectedItems.Count > 0 Then
+        If sender.SelectedItems.Count > 0 AndAlso Not m_xnlFindList Is Nothing Then
             m_iFindPosition = 0
             CurrentObjectByHobject = m_xnlFindList.Item(m_iFindPosition)
         End If
