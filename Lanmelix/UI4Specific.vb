@@ -95,7 +95,7 @@ Public Class UI4Match
     Protected Sub AskForMatchObject(ByVal sender As Object, _
                ByVal eventArgs As AskMatchedObjectEventArgs) Handles m_pnMatchNode.AskMatchObj
 
-        Dim frmMatchObjects As New MatchObjects
+        Using frmMatchObjects As New MatchObjects
         Dim objNode As MatchingNode = CType(sender, MatchingNode)
 
         frmMatchObjects.Init(eventArgs.ObjectsFoundInHdocDB, eventArgs.ClassName, eventArgs.XmlInputHobject, eventArgs.IdFieldName, eventArgs.MatchedList)
@@ -108,6 +108,7 @@ Public Class UI4Match
                 objNode.NumberOfMatchedObjects = 0
 
         End Select
+        End Using
     End Sub
 
 End Class
