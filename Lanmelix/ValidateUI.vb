@@ -173,10 +173,9 @@ Public Class ValidateUI
         Dim sBoldLayer As String = ""
 
         If m_iCurLayer > 0 Then
-            ' m_Layers is a 1-based Collection with "All" at 1, so layer m_iCurLayer maps to the
-            ' (m_iCurLayer)-th StdLayer in config order; e.g. m_iCurLayer = 1 reads m_Layers(2),
-            ' the first StdLayer name.
-            sBoldLayer = CStr(m_Layers(m_iCurLayer + 1))
+            ' m_iCurLayer 1, 2 and 3 stand for the BRA, BTA and NTA layers, whatever order the
+            ' config lists its StdLayers in.
+            sBoldLayer = CStr(Choose(m_iCurLayer, "BRA", "BTA", "NTA"))
         End If
 
         svInput.Spots = m_oOriginalSpots.Spots

@@ -450,6 +450,11 @@ Public Class ScreensTests
                                 press(3)
                                 Assert.Null(input.SpotList)
                                 Assert.NotNull(input.SpotId)
+                                ' The configuration lists BRA and NTA only; NTA shows the room's other spot.
+                                Dim braSpot As String = input.SpotId
+                                press(5)
+                                Assert.NotNull(input.SpotId)
+                                Assert.NotEqual(braSpot, input.SpotId)
                                 press(2)
                                 Assert.NotNull(input.SpotList)
                                 press(7)
