@@ -398,7 +398,9 @@ Public Class DomainsNode
         ' prepare XmlReaderSettings 
         If Me.CheckSchema Then
 
-            xs = Xml.Schema.XmlSchema.Read(New XmlTextReader(Me.SchemaFile), Nothing)
+            Using xtrSchema As New XmlTextReader(Me.SchemaFile)
+                xs = Xml.Schema.XmlSchema.Read(xtrSchema, Nothing)
+            End Using
 
             ' The schema file's own target namespace is replaced by the configured one before
             ' validation.
