@@ -1073,7 +1073,7 @@ Namespace Base
 
                         End If
 
-                    Catch ex As ApplicationException
+                    Catch ex As Exception When TypeOf ex Is ApplicationException OrElse TypeOf ex Is NullReferenceException
                         message = String.Format(CultureInfo.CurrentCulture, _
                         "There is no Document Type '{0}' in HDocDB.", sDocType)
                         Return False

@@ -88,6 +88,10 @@ Public Class MatchingTests
         dir = CopyExamples("import/CrossDomainInfo.xml", "FI2Field=""AREA"" DBField=""AREA""", "FI2Field=""AREA"" DBField=""SIZE""")
         Assert.Equal(1, Run(dir))
         Assert.Equal("Field 'SIZE' in ObjectClass 'ROOM' from DBConfig does not exist in HDocDB.", LoggedError(dir))
+
+        dir = CopyExamples("import/CrossDomainInfo.xml", "</Objects>", "</Objects><Documents><Document DocType=""PLAN""><Attrib FI2Field=""SCALE"" DBField=""SCALE""/></Document></Documents>")
+        Assert.Equal(1, Run(dir))
+        Assert.Equal("There is no Document Type 'PLAN' in HDocDB.", LoggedError(dir))
     End Sub
 
     <Fact>
