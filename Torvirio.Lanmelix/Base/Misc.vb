@@ -170,7 +170,11 @@ Public Module Misc
             dbObjectXpathCommon = CreateDBObjectXPathByKey(xmlHobject, config)
 
             'Recursively remove child HObjects
+            Dim childHobjects As New ArrayList
             For Each xmlChild In xmlHobject.SelectNodes("HObject")
+                childHobjects.Add(xmlChild)
+            Next
+            For Each xmlChild In childHobjects
                 ' Children go first, so each descendant's links and DBObject entries are cleared
                 ' while its keys can still be read.
                 RemoveHobject(xmlChild, config)
@@ -413,10 +417,8 @@ Public Module Misc
     Public Function CopyXml(ByVal xmlElement As XmlElement) As XmlElement
         Dim xmlTbc As XmlDocument
         Dim xmt As XmlNodeReader
-        Dim ownerDoc As XmlDocument
         xmlTbc = New XmlDocument
-        ownerDoc = xmlElement.OwnerDocument
-        xmt = New XmlNodeReader(ownerDoc)
+        xmt = New XmlNodeReader(xmlElement)
         xmlTbc.Load(xmt)
 
         Return xmlTbc.DocumentElement
@@ -637,6 +639,7 @@ Public Module Misc
                 End If
 
                 result.ErrorFieldsArray.Add(keyName)
+                keyNewValue = ""
             Else
                 keyNewValue = xmlHObjKeyFieldPath.GetAttribute("Value")
             End If
@@ -1576,6 +1579,9 @@ Finally_1:
                     ' The schema cache is used only to see whether the schema loads.
                     xmlCache.add(targetNamespace, schemaFile)
                 Catch ex As XmlSchemaException
+                    result = New ValidateReplyData(ex.Message, False)
+                    GoTo Finally_1
+                Catch ex As System.Runtime.InteropServices.COMException
                     result = New ValidateReplyData(ex.Message, False)
                     GoTo Finally_1
                 End Try
