@@ -491,7 +491,9 @@ Namespace Base
       ' downstream step throws.
       m_Log.Save()
       ' Write output to debug file (if requested)
-      CheckDebug(m_xmlOutputElement, "Output")
+      If Not m_xmlOutputElement Is Nothing Then
+        CheckDebug(m_xmlOutputElement, "Output")
+      End If
       ' Pushing downstream means each Process runs all later nodes on the same call stack.
       If (Not m_NextNode Is Nothing) Then
         ' Start next processing node
@@ -578,9 +580,12 @@ Namespace Base
     End Function
 
     Protected Function GetXmlSchemaFromFile(ByVal schemaFile As String) As XmlSchema
-      Dim sr = New StreamReader(schemaFile)
       Dim vh As ValidationEventHandler = New ValidationEventHandler(AddressOf ValidationCallBack)
-      Return XmlSchema.Read(CreateSafeReader(sr), vh)
+      Using sr As New StreamReader(schemaFile)
+        Using xr As XmlReader = CreateSafeReader(sr)
+          Return XmlSchema.Read(xr, vh)
+        End Using
+      End Using
     End Function
 
     ''' <summary>
