@@ -81,11 +81,12 @@ Namespace Base
         ''' </returns>
         Private Shared Function DisplayExceptionHandlingDialog(ByVal e As Exception) As DialogResult
 
-            Dim dlg As New ErrorDialog
+            Using dlg As New ErrorDialog
 
-            dlg.Message.Rtf = PrepareRtfMsgForException(e)
-            dlg.Details.Text = e.ToString
-            Return dlg.ShowDialog
+                dlg.Message.Rtf = PrepareRtfMsgForException(e)
+                dlg.Details.Text = e.ToString
+                Return dlg.ShowDialog
+            End Using
 
         End Function
 
@@ -234,7 +235,7 @@ Namespace Base
         Public Sub AskForAction(ByVal sender As Object, ByVal e As ActionAskEventArgs)
 
             Dim dispat As ActionDispatcher
-            Dim ask As New ActionAsk
+            Using ask As New ActionAsk
 
             ' sender must be an ActionDispatcher, or CType throws InvalidCastException.
             dispat = CType(sender, ActionDispatcher)
@@ -246,6 +247,7 @@ Namespace Base
                 dispat.LastAction = ask.ReturnAction
                 dispat.ApplyForAll = ask.Apply4All
             End If
+            End Using
 
         End Sub
 
