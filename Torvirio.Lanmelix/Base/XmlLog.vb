@@ -18,7 +18,7 @@ Public Class XmlLog
     End Sub
     '-----------------------------------------------------------------
     Public Sub SelectSection(ByVal nodeId As String, ByVal message As String) Implements ILogWriter.SelectSection
-        m_xeCur = DirectCast(m_xeLog.SelectSingleNode("Node[@NodeName='" & nodeId & "']"), XmlElement)
+        m_xeCur = FindSection(nodeId)
         If m_xeCur Is Nothing Then
             m_xeCur = DirectCast(m_xeLog.AppendChild(m_xdLog.CreateElement("Node")), XmlElement)
             m_xeCur.SetAttribute("NodeName", nodeId)
@@ -39,9 +39,17 @@ Public Class XmlLog
         End Get
     End Property
     '-----------------------------------------------------------------
+    Private Function FindSection(ByVal nodeId As String) As XmlElement
+        ' The name is compared here, not in an XPath literal, so one with an apostrophe is found.
+        For Each xe As XmlElement In m_xeLog.SelectNodes("Node")
+            If xe.GetAttribute("NodeName") = nodeId Then Return xe
+        Next
+        Return Nothing
+    End Function
+    '-----------------------------------------------------------------
     Public Sub NewSection(ByVal nodeId As String, ByVal message As String) Implements ILogWriter.NewSection
         Dim xrSection As XmlElement
-        xrSection = DirectCast(m_xeLog.SelectSingleNode("Node[@NodeName='" & nodeId & "']"), XmlElement)
+        xrSection = FindSection(nodeId)
         If xrSection IsNot Nothing Then
             m_xeLog.RemoveChild(xrSection)
         End If
