@@ -402,10 +402,13 @@ Public Class Hdoc
          End If
 
          hierarchiesNode.appendChild(e)
-         ' AppendHDocXMLHeader returns a header element only in object-only mode, so the
-         ' Hierarchies element is attached only then.
+         ' AppendHDocXMLHeader returns a header element only in object-only mode; otherwise the
+         ' Hierarchies element becomes the document element and takes the header's place.
          If isObjectOnly Then
             hd.appendChild(hierarchiesNode)
+         Else
+            xdHDoc.appendChild(hierarchiesNode)
+            hd = hierarchiesNode
          End If
 
          ' Add extra document element, if required
