@@ -164,19 +164,20 @@ Public Class GenericUI
     Protected Overridable Sub ShowDocumentAttributes()
         Dim oMainObjectDocs As XmlElement = Nothing
         Dim oInputObjectDocs As XmlElement = Nothing
+        ' Only the LogDoc selected in the documents list is shown.
+        Dim sLogDocPath As String = "//LogDocs/LogDoc[@ID='" & lvDocs.LogDocId & "']"
 
         'Если в списке только 2 колонки значит только одна ветвь показываеца. Можно выбирать просто в ней
         If DocumentAttributesList.lvAttrs.Columns.Count = 2 Then
             If ShownXml = "Inp" Then
-                ' Only the LogDoc selected in the documents list is shown.
-                If Not InputXml Is Nothing Then oInputObjectDocs = CType(InputXml.SelectSingleNode("//LogDocs/LogDoc[@ID='" & lvDocs.LogDocId & "']"), XmlElement)
+                If Not InputXml Is Nothing Then oInputObjectDocs = CType(InputXml.SelectSingleNode(sLogDocPath), XmlElement)
             ElseIf Not MainXmlElementCopy Is Nothing Then
-                oInputObjectDocs = CType(MainXmlElementCopy.SelectSingleNode("//LogDocs/LogDoc[@ID='" & lvDocs.LogDocId & "']"), XmlElement)
+                oInputObjectDocs = CType(MainXmlElementCopy.SelectSingleNode(sLogDocPath), XmlElement)
             End If
             oMainObjectDocs = Nothing
         Else
-            If Not InputXml Is Nothing Then oInputObjectDocs = CType(InputXml.SelectSingleNode("//LogDocs/LogDoc[@ID='" & lvDocs.LogDocId & "']"), XmlElement)
-            If Not MainXmlElementCopy Is Nothing Then oMainObjectDocs = CType(MainXmlElementCopy.SelectSingleNode("//LogDocs/LogDoc[@ID='" & lvDocs.LogDocId & "']"), XmlElement)
+            If Not InputXml Is Nothing Then oInputObjectDocs = CType(InputXml.SelectSingleNode(sLogDocPath), XmlElement)
+            If Not MainXmlElementCopy Is Nothing Then oMainObjectDocs = CType(MainXmlElementCopy.SelectSingleNode(sLogDocPath), XmlElement)
         End If
 
         DocumentAttributesList.ShowObjectAttributes(oInputObjectDocs, oMainObjectDocs)
