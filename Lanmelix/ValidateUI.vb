@@ -11,7 +11,6 @@ Public Class ValidateUI
     Private m_oWorkSpots As Lanmelix.Spots
     Private m_fReadyState As Boolean
     Private m_dZoom As Double = 1.0
-    Private m_Layers As Collection
     ''' <summary>
     ''' 0 means All. 1, 2 and 3 are set by the BRA, BTA and NTA buttons.
     ''' </summary>
@@ -51,10 +50,6 @@ Public Class ValidateUI
 
         MyBase.Init(nodeUI)
         m_oValidateNodeUI = NodeUI
-
-        ' Для поля Спотов и списка слоев SE-дерева
-        ' Массив строк
-        m_Layers = New Collection
 
         tbButton_SE.Text = m_SE_text
         tbButton_LayersAll.Text = m_lAll_text
@@ -118,11 +113,8 @@ Public Class ValidateUI
         btApprove.Enabled = True
 
         xnlList = m_oValidateNode.Config.SelectNodes("StdLayers/StdLayer")
-        m_Layers.Add("All")
         For Each xnl In xnlList
-            ' Заполняем лист слоев
             strTemp = xnl.GetAttribute("Name")
-            m_Layers.Add(strTemp)
             ' Устанавливаем доступность кнопок для каждого стандартного слоя
             Select Case strTemp
                 Case "BRA"
@@ -134,7 +126,7 @@ Public Class ValidateUI
             End Select
         Next
 
-        ' Start on "All", matching m_Layers(1).
+        ' Start on "All".
         m_iCurLayer = 0
         SetLayerButtons()
 
