@@ -608,7 +608,7 @@ Public Class CommonUI
         ' The attribute value goes through Quote4XmlSelect and the attribute name is inserted as
         ' it is.
         Dim objXml As XmlElement = CType(DocInput.SelectSingleNode("//HObject[ObjectAttr/@Name='" & fieldName & _
-         "' and ObjectAttr/@Value='" & Base.Misc.Quote4XmlSelect(fieldValue) & "']"), XmlElement)
+         "' and ObjectAttr/@Value=" & Base.Misc.Quote4XmlSelect(fieldValue) & "]"), XmlElement)
         CurrentObjectByXmlId = GetXmlIdValue(objXml)
         RaiseEvent DocDoubleClick(Me, e)
     End Sub

@@ -85,7 +85,7 @@ Public Class GenericUI
             ' Finds the object whose attribute name and value match the DBObject linked to the
             ' document. Only the value is passed through Misc.Quote4XmlSelect.
             xeLinkedHObject = CType(DocumentAttributesList.EditedObjectDocument.SelectSingleNode("//HObject[ObjectAttr/@Name='" _
-                                                        & sAttrName & "' and ObjectAttr/@Value='" & Misc.Quote4XmlSelect(sAttrValue) + "']"), XmlElement)
+                                                        & sAttrName & "' and ObjectAttr/@Value=" & Misc.Quote4XmlSelect(sAttrValue) + "]"), XmlElement)
             AddChangedDocument2Log(GetXmlIdValue(xeLinkedHObject), _
                                    xeLinkedHObject)
             DocumentAttributesList.IsDirty = False

@@ -128,7 +128,7 @@ Public Class MatchUI
             sAttrName = xeObjectAttr.GetAttribute("Name")
             sAttrValue = xeObjectAttr.GetAttribute("Value")
             xeLinkedHObject = documentAttributesList.EditedObjectDocument.SelectSingleNode( _
-                "//HObject[ObjectAttr/@Name='" & sAttrName & "' and ObjectAttr/@Value='" & Misc.Quote4XmlSelect(sAttrValue) & "']" _
+                "//HObject[ObjectAttr/@Name='" & sAttrName & "' and ObjectAttr/@Value=" & Misc.Quote4XmlSelect(sAttrValue) & "]" _
                 )
             Me.AddChangedDocument2Log(Me.GetXmlIdValue(xeLinkedHObject), xeLinkedHObject)
             documentAttributesList.IsDirty = False
@@ -364,7 +364,7 @@ Public Class MatchUI
                     ' deIdBlockField.Value is a path prefix below xeHDoc where that key field's ObjectAttr
                     ' sits.
                     Dim xeOAtrr As XmlElement = xeHDoc.SelectSingleNode(deIdBlockField.Value & "/ObjectAttr[@Name='" & deIdBlockField.Key & "']")
-                    sSelXPath &= "ObjectAttr[@Name='" & deIdBlockField.Key & "' and @Value='" & Misc.Quote4XmlSelect(xeOAtrr.GetAttribute("Value")) & "']"
+                    sSelXPath &= "ObjectAttr[@Name='" & deIdBlockField.Key & "' and @Value=" & Misc.Quote4XmlSelect(xeOAtrr.GetAttribute("Value")) & "]"
                 Next
                 sSelXPath &= "]"
 

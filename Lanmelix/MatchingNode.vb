@@ -565,7 +565,7 @@ Partial Public Class MatchingNode
             ciCurr = InputClassInfos(sHOClass)
             s = String.Format(CultureInfo.CurrentCulture, "HObject[@Class='{0}'", sHOClass)
             For Each sAttrNameInKey As String In ciCurr.IdBlockFields.Keys
-                s = s & " and " & String.Format(CultureInfo.CurrentCulture, "ObjectAttr[@Name='{0}' and @Value='{1}']", sAttrNameInKey, Misc.Quote4XmlSelect(CStr(ho.GetDBObject.GetAttrVal(sAttrNameInKey).GetCurrValue)))
+                s = s & " and " & String.Format(CultureInfo.CurrentCulture, "ObjectAttr[@Name='{0}' and @Value={1}]", sAttrNameInKey, Misc.Quote4XmlSelect(CStr(ho.GetDBObject.GetAttrVal(sAttrNameInKey).GetCurrValue)))
             Next
             s = s & "]"
         End If
@@ -1235,7 +1235,7 @@ Partial Public Class MatchingNode
             End If
             xeFoundByKey = CType(xeHOFound.SelectSingleNode(di.Value & "/ObjectAttr[@Name='" & di.Key & "']"), XmlElement)
 
-            sXpathHObject += "ObjectAttr[@Name='" & di.Key & "' and @Value='" & Misc.Quote4XmlSelect(xeFoundByKey.GetAttribute("Value")) & "']"
+            sXpathHObject += "ObjectAttr[@Name='" & di.Key & "' and @Value=" & Misc.Quote4XmlSelect(xeFoundByKey.GetAttribute("Value")) & "]"
         Next
 
         sXpathHObject += "]"

@@ -383,7 +383,7 @@ Public Class Spots
                 xeObjectAttr = DirectCast(xeSpotObjLink.SelectSingleNode("ObjectAttr"), XmlElement)
                 sAttr = xeObjectAttr.GetAttribute("Name")
                 sAttrValue = xeObjectAttr.GetAttribute("Value")
-                xeHobject = DirectCast(m_xeData.SelectSingleNode("//HObject[ObjectAttr/@Name='" & sAttr & "' and ObjectAttr/@Value='" & Quote4XmlSelect(sAttrValue) & "']"), XmlElement)
+                xeHobject = DirectCast(m_xeData.SelectSingleNode("//HObject[ObjectAttr/@Name='" & sAttr & "' and ObjectAttr/@Value=" & Quote4XmlSelect(sAttrValue) & "]"), XmlElement)
 
                 vdbProblemsDictionary.Add(sAttr, sAttrValue)
                 sItem = xeSpotObjLink.GetAttribute("Type")
@@ -429,12 +429,12 @@ Public Class Spots
             sProblem = CStr(xeIntData.getAttribute("vdb:datavalue"))
             ' Maps the numeric problem code to its name through xmlProblems. A matching
             ' Problem entry must exist; solutions are mapped the same way below.
-            sProblem = DirectCast(xmlProblems.SelectSingleNode("Problem[@Value='" & Quote4XmlSelect(sProblem) & "']"), XmlElement).GetAttribute("Name")
+            sProblem = DirectCast(xmlProblems.SelectSingleNode("Problem[@Value=" & Quote4XmlSelect(sProblem) & "]"), XmlElement).GetAttribute("Name")
             vdbProblemsDictionary.Add("Problem", sProblem)
 
             xeIntData = DirectCast(xeDesc.selectSingleNode("vdb:intdata[@vdb:datakey='Solution']"), IXMLDOMElement)
             sSolution = CStr(xeIntData.getAttribute("vdb:datavalue"))
-            sSolution = DirectCast(xmlSolutions.SelectSingleNode("Solution[@Value='" & Quote4XmlSelect(sSolution) & "']"), XmlElement).GetAttribute("Name")
+            sSolution = DirectCast(xmlSolutions.SelectSingleNode("Solution[@Value=" & Quote4XmlSelect(sSolution) & "]"), XmlElement).GetAttribute("Name")
 
             SetFilters(xeHobject, sSolution)
 
@@ -512,7 +512,7 @@ Public Class Spots
 
             If xeObjAttrId IsNot Nothing Then
                 sClassIdVal = xeObjAttrId.GetAttribute("Value")
-                xnlLink = m_xeSpotObjLinks.SelectNodes("Link[Spot/@LogDocID='" & m_sLogDocID & "' and DBObject/@Type='" & sClassName & "' and DBObject/ObjectAttr/@Value='" & Quote4XmlSelect(sClassIdVal) & "']")
+                xnlLink = m_xeSpotObjLinks.SelectNodes("Link[Spot/@LogDocID='" & m_sLogDocID & "' and DBObject/@Type='" & sClassName & "' and DBObject/ObjectAttr/@Value=" & Quote4XmlSelect(sClassIdVal) & "]")
                 ' One link per standard layer is expected. With 3 StdLayer entries, 2 links
                 ' log IncompleteSpots and 0 links log MissedSpots. More links than layers are
                 ' never reported.
@@ -651,7 +651,7 @@ Public Class Spots
             sLayer1 = m_xeData.SelectSingleNode("/LANMELIXNodeInput/TorvirioDataExchangeFormat/HDocDatabase/LogDocs/LogDoc/PhysDoc/Spots/svg:svg/svg:g[svg:g/@id='" & sSpotId1 & "']/@title", Me.NamespaceManager).Value
             sName = xeLink1.SelectSingleNode("DBObject/ObjectAttr/@Name").Value
             sValue = xeLink1.SelectSingleNode("DBObject/ObjectAttr/@Value").Value
-            xeHObject = DirectCast(m_xeData.SelectSingleNode("//HObject[ObjectAttr/@Name='" & sName & "' and ObjectAttr/@Value='" & Quote4XmlSelect(sValue) & "']"), XmlElement)
+            xeHObject = DirectCast(m_xeData.SelectSingleNode("//HObject[ObjectAttr/@Name='" & sName & "' and ObjectAttr/@Value=" & Quote4XmlSelect(sValue) & "]"), XmlElement)
 
             xnID = xeHObject.SelectSingleNode("ObjectAttr[@Name='" & m_sXMLIDName & "']/@Value")
 
@@ -668,7 +668,7 @@ Public Class Spots
             End If
             sClassName = xeOtherHObject.GetAttribute("Class")
 
-            xnlTestedLinks = theOther.m_xeSpotObjLinks.SelectNodes("Link[DBObject/ObjectAttr/@Name='" & sName & "' and DBObject/ObjectAttr/@Value='" & Quote4XmlSelect(sValue) & "']")
+            xnlTestedLinks = theOther.m_xeSpotObjLinks.SelectNodes("Link[DBObject/ObjectAttr/@Name='" & sName & "' and DBObject/ObjectAttr/@Value=" & Quote4XmlSelect(sValue) & "]")
             blnLayerFound = False
             For Each xeTestedLink In xnlTestedLinks
                 sSpotId2 = xeTestedLink.SelectSingleNode("Spot/@SpotID").InnerText
@@ -718,7 +718,7 @@ Public Class Spots
             sLayer2 = theOther.m_xeData.SelectSingleNode("/LANMELIXNodeInput/TorvirioDataExchangeFormat/HDocDatabase/LogDocs/LogDoc/PhysDoc/Spots/svg:svg/svg:g[svg:g/@id='" & sSpotId2 & "']/@title", theOther.NamespaceManager).Value
             sName = xeLink2.SelectSingleNode("DBObject/ObjectAttr/@Name").Value
             sValue = xeLink2.SelectSingleNode("DBObject/ObjectAttr/@Value").Value
-            xeOtherHObject = DirectCast(theOther.m_xeData.SelectSingleNode("//HObject[ObjectAttr/@Name='" & sName & "' and ObjectAttr/@Value='" & Quote4XmlSelect(sValue) & "']"), XmlElement)
+            xeOtherHObject = DirectCast(theOther.m_xeData.SelectSingleNode("//HObject[ObjectAttr/@Name='" & sName & "' and ObjectAttr/@Value=" & Quote4XmlSelect(sValue) & "]"), XmlElement)
             xnID = xeOtherHObject.SelectSingleNode("ObjectAttr[@Name='" & m_sXMLIDName & "']/@Value")
             If xnID Is Nothing Then
                 Exit Sub
@@ -732,7 +732,7 @@ Public Class Spots
             End If
             sClassName = xeOtherHObject.GetAttribute("Class")
 
-            xnlTestedLinks = m_xeSpotObjLinks.SelectNodes("Link[DBObject/ObjectAttr/@Name='" & sName & "' and DBObject/ObjectAttr/@Value='" & Quote4XmlSelect(sValue) & "']")
+            xnlTestedLinks = m_xeSpotObjLinks.SelectNodes("Link[DBObject/ObjectAttr/@Name='" & sName & "' and DBObject/ObjectAttr/@Value=" & Quote4XmlSelect(sValue) & "]")
             blnLayerFound = False
             For Each xeTestedLink In xnlTestedLinks
                 sSpotId1 = xeTestedLink.SelectSingleNode("Spot/@SpotID").InnerText
@@ -810,7 +810,7 @@ Public Class Spots
         For Each xeLink In xnlLink
             sName = xeLink.SelectSingleNode("DBObject/ObjectAttr/@Name").Value
             sValue = xeLink.SelectSingleNode("DBObject/ObjectAttr/@Value").Value
-            xeHObject = DirectCast(m_xeData.SelectSingleNode("//HObject[ObjectAttr/@Name='" & sName & "' and ObjectAttr/@Value='" & Quote4XmlSelect(sValue) & "']"), XmlElement)
+            xeHObject = DirectCast(m_xeData.SelectSingleNode("//HObject[ObjectAttr/@Name='" & sName & "' and ObjectAttr/@Value=" & Quote4XmlSelect(sValue) & "]"), XmlElement)
             If xeHObject Is Nothing Then
                 Exit Sub
             End If

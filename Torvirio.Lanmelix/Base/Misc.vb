@@ -396,8 +396,8 @@ Public Module Misc
             If xpathConditon.Length <> 0 Then
                 xpathConditon = xpathConditon & " and "
             End If
-            xpathConditon = xpathConditon & "ObjectAttr[@Name='" & sKeyName & "' and @Value='" & _
-                                            Quote4XmlSelect(sKeyValue) & "']"
+            xpathConditon = xpathConditon & "ObjectAttr[@Name='" & sKeyName & "' and @Value=" & _
+                                            Quote4XmlSelect(sKeyValue) & "]"
         Next
         ' The result is a single location step, not a full path. Callers prefix it, as with
         ' //ObjectSet/, or place it inside a predicate.
@@ -1738,8 +1738,11 @@ Finally_1:
 #End Region
 
     Public Function Quote4XmlSelect(ByVal selectText As String) As String
-        ' Each apostrophe gets a backslash in front of it, so it's becomes it\'s.
-        Return selectText.Replace("'", "\'")
+        ' XPath 1.0 literals have no escape: the text is quoted with the quote it lacks, and
+        ' one holding both is joined with concat, so it's becomes "it's".
+        If Not selectText.Contains("'") Then Return "'" & selectText & "'"
+        If Not selectText.Contains("""") Then Return """" & selectText & """"
+        Return "concat('" & selectText.Replace("'", "', ""'"", '") & "')"
     End Function
 
 #Region "Password functionality"

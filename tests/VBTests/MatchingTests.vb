@@ -174,8 +174,10 @@ Public Class MatchingTests
 
     <Fact>
     Public Sub ADatabaseObjectWhoseKeyAnotherInputObjectCarriesLeavesTheObjectFoundByGuidNew()
+        ' That key, A102, holds an apostrophe.
         Dim dir As String = CopyExamples("import/hdoc.xml", "4a31654f-b158-4150-b01e-33928de6f91c", "x", _
-                                         "import/hdoc.xml", "ea15c3ab-67b0-4f8b-8912-10c633224ed6", "4a31654f-b158-4150-b01e-33928de6f91c")
+                                         "import/hdoc.xml", "ea15c3ab-67b0-4f8b-8912-10c633224ed6", "4a31654f-b158-4150-b01e-33928de6f91c", _
+                                         "import/hdoc.xml", "Value=""A102""", "Value=""A'102""", "input/estate.xml", "BETECKNING=""A102""", "BETECKNING=""A'102""")
 
         Assert.Equal(0, Run(dir))
 
