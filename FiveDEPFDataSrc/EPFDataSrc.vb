@@ -106,7 +106,7 @@ Public Class EPFDataSrc
         objLAC = New _5dlac.LacSoapConnector
         objLAC.Url = ServerURL
         Try
-            domLogin.LoadXml(objLAC.LACLogin("", "sys5d", "PASSWORD_PLACEHOLDER"))
+            domLogin.LoadXml(objLAC.LACLogin("", dnConfig.DocumentElement.Attributes("UserID").Value, dnConfig.DocumentElement.Attributes("Password").Value))
         Catch ex As Exception
             xmlDoc.loadXML("<error>" & String.Format(My.Resources.FiveDEPFDataSrc.WS_DOES_NOT_RESPOND, ServerURL) & "</error>")
             Return xmlDoc.documentElement
@@ -265,7 +265,7 @@ Public Class EPFDataSrc
         objLAC.Url = ServerURL
 
         Try
-            domLogin.LoadXml(objLAC.LACLogin("", "sys5d", "PASSWORD_PLACEHOLDER"))
+            domLogin.LoadXml(objLAC.LACLogin("", dnConfig.DocumentElement.Attributes("UserID").Value, dnConfig.DocumentElement.Attributes("Password").Value))
         Catch ex As Exception
             Throw New System.Exception(String.Format(My.Resources.FiveDEPFDataSrc.WS_DOES_NOT_RESPOND, ServerURL))
         End Try

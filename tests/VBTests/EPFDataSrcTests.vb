@@ -77,6 +77,9 @@ Public Class EPFDataSrcTests
         Assert.Equal("42", Attrib(room, "AREA"))
         Assert.Equal("RUM", room.getAttribute("ObjectClass"))
         Assert.Equal("Rum", room.getAttribute("ClassDisplayName"))
+        ' It logs in with the configuration's account.
+        SetConfig("Password", "wrong")
+        Assert.Equal("Unknown user or wrong password: 'sys5d'.", m_EPFSrc.GetObjProperties(m_HDBase, "FDRUM", "0101", New MSXML2.DOMDocument30()).text)
     End Sub
 
     <Fact>
