@@ -480,7 +480,9 @@ Module LanmelixStatGen
         ' output. The last branch covers both kinds at once, and also a ReportInput with no report
         ' output at all. In that case CheckOutputFiles later gives both kinds their default
         ' outputs. And binds tighter than OrElse there, so the test reads (added And deleted)
-        ' OrElse ReportInput.
+        ' OrElse ReportInput. Without a ReportInput nothing is split, so a report output then
+        ' fails with error 5.
+        If Not htFiles.Contains("ReportInput") Then Return True
         If (htFiles.Contains("AddedObjXMLOutput") OrElse _
                         htFiles.Contains("AddedObjHTMLOutput") OrElse _
                         htFiles.Contains("AddedObjCSVOutput")) And _

@@ -111,6 +111,12 @@ Public Class StatGenTests
 
         Assert.Contains("Error: Input file does not exist", output)
         Assert.Contains("Usage: tdxmstatgen [<XMLConf_File>] [Options]", output)
+
+        ' A report output without a report input.
+        Dim dir As String = NewDir()
+        WriteFile(dir, "log.xml", "<Log/>")
+        Assert.Equal(1, RunStatGen(dir, output, "/ins:log.xml", "/oax:added.xml"))
+        Assert.Contains("Error: You must specified input file or directory", output)
     End Sub
 
 End Class
