@@ -527,8 +527,10 @@ Namespace Base
 
       ' set the previous node that provides XML input
       m_PrevNode = supplier
-      ' Clearing the element makes GetInputXML pull from the supplier on the next Process.
+      ' Clearing the element makes GetInputXML pull from the supplier on the next Process, and
+      ' clearing m_isDataReady makes the next pull process again.
       m_xmlInputElement = Nothing
+      m_isDataReady = False
 
       If mode = StartMode.Start Then
         Process()
