@@ -88,7 +88,7 @@ Public Class UpdateNode
         End If
 
         'Register objects in TOBIS
-        If TobisAvailable Then
+        If TobisAvailable AndAlso Not xeTobisToDo Is Nothing Then
             RegisterObjectsInTobis(xeTobisToDo, xeHObjs)
         End If
         'import virtual HObjects to HyperDoc

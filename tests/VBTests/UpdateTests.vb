@@ -76,6 +76,11 @@ Public Class UpdateTests
         Assert.Equal("B", MatchingTests.Value(InDatabase(dir, "ROOM", "B101"), "BUILDINGID"))
         Assert.Equal("Hall", MatchingTests.Value(InDatabase(dir, "ROOM", "A101"), "NAME"))
         Assert.Null(InDatabase(dir, "ROOM", "A103"))
+
+        ' With TOBIS, an input without TOBISActions (Update right after Input) goes on to the
+        ' import, which refuses the input's own classes.
+        dir = Run(1, "import/" & Config, "<Node Name=""Domains""", "<!--Node Name=""Domains""", "import/" & Config, "<Node Name=""Update""", "--><Node Name=""Update""")
+        Assert.Equal("The hierarchy 'Estates' has no class 'FASTIGHET'.", MatchingTests.LoggedError(dir))
     End Sub
 
     <Fact>
