@@ -520,8 +520,8 @@ Public Class UpdateNode
         If m_fSelectiveSpotsUpdate Then
             InsertSelectiveVectorsUpdateAttr(xeImported, "Spots", "Sel", "1", m_htSpotLayers)
         End If
-        ' Sel=0 is added only when the option is off, as the field comment describes.
-        If Not m_fSelectiveRedlUpdate Then
+        ' Sel=0 is added when the option is on, as the field comment describes.
+        If m_fSelectiveRedlUpdate Then
             InsertSelectiveVectorsUpdateAttr(xeImported, "Redlining", "Sel", "0")
         End If
     End Sub

@@ -169,7 +169,9 @@ Public Class ScreensTests
 
     <Fact>
     Public Sub EachApprovedScreenHandsItsOutputToTheNextAndTheLastFinishesTheImportAndWritesTheOutput()
-        Dim dir As String = CopyExamples()
+        ' The plan's redlining in the database and in the input.
+        Dim dir As String = CopyExamples("hdoc/hdoc.xml", "</Spots>", "</Spots><Redlining><svg:svg><svg:g id=""r1""/></svg:svg></Redlining>", _
+                                         "interactive/floor.xml", "</Spots>", "</Spots><Redlining><svg:svg><svg:g id=""r2""/></svg:svg></Redlining>")
         Assert.Equal(0, RunInteractive(dir, Sub(tabs)
                                                  Dim pages As TabControl = Named(Of TabControl)(tabs, "tbNodes")
                                                  Assert.Equal(New String() {"Drawings", "Validation", "Matching", "Update"}, pages.TabPages.Cast(Of TabPage)().Select(Function(p) p.Text))
@@ -193,6 +195,8 @@ Public Class ScreensTests
         Assert.NotNull(result.SelectSingleNode("//LogDoc[@ID='DOC-B100-1']/PhysDoc/Spots//*[@id='1']"))
         Assert.Null(result.SelectSingleNode("//LogDoc[@ID='DOC-B100-1']/PhysDoc/Spots//*[@id='101']"))
         Assert.Contains("Value=""B100-1-104""", File.ReadAllText(Path.Combine(dir, "hdoc", "hdoc.xml")))
+        ' The input's redlining is added to the database's, as the Redlining option is on by default.
+        Assert.Equal(2, PipelineTests.Load(Path.Combine(dir, "hdoc"), "hdoc.xml").SelectNodes("//*[local-name()='Redlining']/*/*").Count)
         Dim log As XmlDocument = Load(dir, "log.xml")
         Assert.Equal(4, log.SelectNodes("/Log/Node[@NodeName='Misc' or @NodeName='Validate' or @NodeName='Match' or @NodeName='Update']").Count)
     End Sub
