@@ -197,8 +197,8 @@ Public Class MatchUI
 
         documentAttributesList.ShowObjectAttributes(xeLogDoc, xeHDoc)
         ' Setting Checked raises the CheckedChanged handlers below whenever the state actually
-        ' changes. Checking Import then rewrites any LogDoc status other than "add", including
-        ' "upd", to "add" and marks the panel dirty. Checking Ignore sets "unc".
+        ' changes. Checking Import then rewrites any LogDoc status other than "add" or "upd" to
+        ' "add" and marks the panel dirty. Checking Ignore sets "unc".
         If xeLogDoc Is Nothing Then
             rbDocIgnore.Checked = True
             rbDocImport.Checked = False
@@ -553,7 +553,7 @@ Public Class MatchUI
             Dim xeLogDoc As XmlElement
             If Not MainXmlElementCopy Is Nothing Then
                 xeLogDoc = MainXmlElementCopy.SelectSingleNode("//LogDocs/LogDoc")
-                If Not xeLogDoc Is Nothing AndAlso xeLogDoc.GetAttribute("Status") <> "add" Then
+                If Not xeLogDoc Is Nothing AndAlso xeLogDoc.GetAttribute("Status") <> "add" AndAlso xeLogDoc.GetAttribute("Status") <> "upd" Then
                     ApplyStatusToLogDoc(xeLogDoc, "add")
                     Me.IsDirty = True
                 End If

@@ -435,6 +435,11 @@ Public Class ScreensTests
         OnScreen(CopyExamples(), 2, Sub(tabs, ui)
                                 Assert.True(Named(Of RadioButton)(ui, "rbDocImport").Checked)
                                 Named(Of RadioButton)(ui, "rbDocIgnore").PerformClick()
+                                ' Reset shows the updated document as imported again, its status as it was.
+                                Answer(Press("Yes"))
+                                Click(ui, "btReset")
+                                Assert.False(ui.IsDirty)
+                                Named(Of RadioButton)(ui, "rbDocIgnore").PerformClick()
                                 Answer(Press("Yes"))
                                 Click(ui, "btApprove")
                                 Assert.Equal("unc", CType(ui.ProcessedXml.SelectSingleNode("//LogDoc[@ID='DOC-B100-1']"), XmlElement).GetAttribute("Status"))
