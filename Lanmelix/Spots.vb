@@ -652,6 +652,9 @@ Public Class Spots
             sName = xeLink1.SelectSingleNode("DBObject/ObjectAttr/@Name").Value
             sValue = xeLink1.SelectSingleNode("DBObject/ObjectAttr/@Value").Value
             xeHObject = DirectCast(m_xeData.SelectSingleNode("//HObject[ObjectAttr/@Name='" & sName & "' and ObjectAttr/@Value=" & Quote4XmlSelect(sValue) & "]"), XmlElement)
+            If xeHObject Is Nothing Then
+                Exit Sub
+            End If
 
             xnID = xeHObject.SelectSingleNode("ObjectAttr[@Name='" & m_sXMLIDName & "']/@Value")
 
@@ -719,6 +722,9 @@ Public Class Spots
             sName = xeLink2.SelectSingleNode("DBObject/ObjectAttr/@Name").Value
             sValue = xeLink2.SelectSingleNode("DBObject/ObjectAttr/@Value").Value
             xeOtherHObject = DirectCast(theOther.m_xeData.SelectSingleNode("//HObject[ObjectAttr/@Name='" & sName & "' and ObjectAttr/@Value=" & Quote4XmlSelect(sValue) & "]"), XmlElement)
+            If xeOtherHObject Is Nothing Then
+                Exit Sub
+            End If
             xnID = xeOtherHObject.SelectSingleNode("ObjectAttr[@Name='" & m_sXMLIDName & "']/@Value")
             If xnID Is Nothing Then
                 Exit Sub
@@ -781,17 +787,17 @@ Public Class Spots
         If Math.Abs(dblValueExp - dblValueFnd) > dblEpsilon Then
             Return False
         End If
-        ' The tolerance scales with the values, so centroid coordinates near the origin are
-        ' compared almost exactly.
+        ' The tolerance scales with the size of the values, so centroid coordinates near the
+        ' origin are compared almost exactly.
         dblValueExp = first.XCentrum
         dblValueFnd = second.XCentrum
-        dblEpsilon = 0.0005 * (dblValueExp + dblValueFnd)
+        dblEpsilon = 0.0005 * Math.Abs(dblValueExp + dblValueFnd)
         If Math.Abs(dblValueExp - dblValueFnd) > dblEpsilon Then
             Return False
         End If
         dblValueExp = first.YCentrum
         dblValueFnd = second.YCentrum
-        dblEpsilon = 0.0005 * (dblValueExp + dblValueFnd)
+        dblEpsilon = 0.0005 * Math.Abs(dblValueExp + dblValueFnd)
         If Math.Abs(dblValueExp - dblValueFnd) > dblEpsilon Then
             Return False
         End If

@@ -492,7 +492,9 @@ Public Class ScreensTests
 
     <Fact>
     Public Sub SuperEditChangesAreAcceptedIntoTheSpotsAndTheScreenIsValidatedAgain()
-        Dim dir As String = CopyExamples()
+        ' A spot with negative coordinates, and a link to an object the input lacks.
+        Dim dir As String = CopyExamples("interactive/floor.xml", "0,0 6,0 6,5 0,5", "-6,-5 0,-5 0,0 -6,0", "interactive/floor.xml", "</SpotObjLinks>", _
+                                         "<Link><Spot LogDocID=""DOC-B100-1"" SpotID=""107""/><DBObject Type=""ROOM""><ObjectAttr Name=""ROOMID"" Value=""X""/></DBObject></Link></SpotObjLinks>")
         OnScreen(dir, 1, Sub(tabs, ui)
                                 SelectObject(ui, "x3")
                                 Answer(Press("Yes"))
@@ -505,6 +507,8 @@ Public Class ScreensTests
                                 Click(ui, "btApprove")
                                 Assert.Equal(ProcessingNodeUI.StateId.InputValid, Screen(tabs, 2).ProcessingState)
                             End Sub)
+        ' The unchanged spots are not logged as changed.
+        Assert.Null(Load(dir, "log.xml").SelectSingleNode("//Warning[@ID='ObjectSpotsChange']"))
     End Sub
 
     <Fact>
