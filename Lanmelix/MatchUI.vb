@@ -430,7 +430,8 @@ Public Class MatchUI
 
     Private Shared Sub RemoveDeleted(ByVal xmlCurrentHobject As XmlElement)
         Dim xeDel As XmlElement
-        For Each xeDel In xmlCurrentHobject.SelectNodes(".//HObject[@Status='del']")
+        ' A copy of the list: removing nodes while the XPath list is read can end it early.
+        For Each xeDel In xmlCurrentHobject.SelectNodes(".//HObject[@Status='del']").Cast(Of XmlElement).ToList()
             xeDel.ParentNode.RemoveChild(xeDel)
         Next
     End Sub

@@ -287,7 +287,8 @@ Public Class Spots
         Dim xeGroup As XmlElement, sVDBId As String
 
         xnlSpots = m_xeSpotObjLinks.SelectNodes("Link/Spot")
-        For Each xeSpot In xnlSpots
+        ' A copy of the list: removing links while the XPath list is read can end it early.
+        For Each xeSpot In xnlSpots.Cast(Of XmlElement).ToList()
             sVDBId = xeSpot.GetAttribute("SpotID")
             xeGroup = DirectCast(m_xeInpSpots.SelectSingleNode("svg:svg/svg:g/svg:g[@id='" & sVDBId & "']", Me.NamespaceManager), XmlElement)
             If xeGroup Is Nothing Then
